@@ -1,0 +1,7 @@
+namespace CANLib
+{
+    /// <summary>
+    /// Carries one frame to each subscriber.
+    /// </summary>
+    public delegate void NewCanMsgDelegate(CanMessageData inData);
+}

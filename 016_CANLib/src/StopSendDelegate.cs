@@ -1,0 +1,7 @@
+namespace CANLib
+{
+    /// <summary>
+    /// Called by the sender once cyclic transmission stops.
+    /// </summary>
+    public delegate void StopSendDelegate();
+}

@@ -1,0 +1,5 @@
+namespace LoadLogFileCANLib
+{
+    // Worker thread finished
+    public delegate void DelegateThreadFinished();
+}
