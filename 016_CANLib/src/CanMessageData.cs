@@ -4,7 +4,6 @@ using System.Windows.Forms;
 
 namespace CANLib
 {
-    public delegate void StopSendDelegate();
     /// <summary>
     /// One CAN or CAN FD frame plus display and playback state. Bit 31 of CanId_32bit is the
     /// extended flag, and the low 29 bits hold the identifier.
