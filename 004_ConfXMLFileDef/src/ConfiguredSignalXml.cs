@@ -49,8 +49,8 @@ namespace ConfXMLFileDef
         public bool YAxisDragZoomEnabled { get; set; } = true;
 
         /// <summary>
-        /// The default used when no value has been set. The loading constructor never reads it, so
-        /// a loaded signal keeps 1000.
+        /// The default used when no value has been set. Saved and loaded for the Data tab only,
+        /// so a loaded Graph tab signal keeps 1000.
         /// </summary>
         public int DataValidityTime { get; set; } = 1000;
         #endregion
@@ -123,6 +123,9 @@ namespace ConfXMLFileDef
 
                 if (childElement.Name == "YAxisDragZoomEnabled")
                     YAxisDragZoomEnabled = bool.Parse(childElement.InnerText);
+
+                if (childElement.Name == "_timeToLive")
+                    DataValidityTime = int.Parse(childElement.InnerText);
 
             }//.. foreach
         }

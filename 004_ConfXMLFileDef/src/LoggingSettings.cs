@@ -62,6 +62,7 @@ namespace ConfXMLFileDef
             _hexNumberFormat = settings._hexNumberFormat;
             _isOkBool = settings._isOkBool;
             _handle = settings._handle;
+            _loggingFilePath = settings._loggingFilePath;
         }
 
 
