@@ -12,12 +12,20 @@ namespace ConfXMLFileDef
     /// </summary>
     internal static class ConfigXml
     {
-        public static XmlElement AppendChildXmlElement(XmlElement parentXmlElement, XmlDocument xmlDocument, string name, string innerText = null)
+        public static XmlElement AppendChildXmlElement(XmlElement parentXmlElement, XmlDocument xmlDocument, string name)
         {
             XmlElement xmlElement = xmlDocument.CreateElement(name);
-            if (innerText != null) xmlElement.InnerText = innerText;
             parentXmlElement.AppendChild(xmlElement);
             return xmlElement;
+        }
+
+        /// <summary>
+        /// A null or empty innerText gives an empty element, which reads back as "".
+        /// </summary>
+        public static void AppendChildXmlElement(XmlElement parentXmlElement, XmlDocument xmlDocument, string name, string innerText)
+        {
+            XmlElement xmlElement = AppendChildXmlElement(parentXmlElement, xmlDocument, name);
+            if (!string.IsNullOrEmpty(innerText)) xmlElement.InnerText = innerText;
         }
 
         public static string BoolText(bool value)
