@@ -29,6 +29,12 @@ Public Class DQSerialIO
     Private Const TICKS_PER_SECOND As Integer = 10000000
     Private Const MILLISECS_PER_MINUTE As Integer = 1000
     Private WithEvents comPort As IO.Ports.SerialPort
+    ''' <summary>
+    ''' Serial ports are COM1, COM2, ... on Windows and /dev/ttyS1, /dev/ttyS2, ... under Mono on
+    ''' Linux. This class and its callers number them as COMn; the system's names are mapped with
+    ''' this prefix.
+    ''' </summary>
+    Private Shared ReadOnly systemPortPrefix As String = If(IO.Path.DirectorySeparatorChar = "\"c, "COM", "/dev/ttyS")
     Private measTimeoutMs As Integer = MILLISECS_PER_MINUTE
 
     Public Sub New()
@@ -157,7 +163,7 @@ Public Class DQSerialIO
                 serialSuccess = True
                 flag = False
                 For i = 0 To UBound(portNameBuffer)
-                    buf = portNameBuffer(i)
+                    buf = portNameBuffer(i).Replace(systemPortPrefix, "COM")
                     ' Port names are read as "COM" plus a number; for example, "COM12" gives 12. A
                     ' name whose tail is not a number makes CInt throw, which ends the search with
                     ' Success False.
@@ -259,7 +265,7 @@ Public Class DQSerialIO
             ' Baud and PortNum changes take effect only here. The other port settings stay at the
             ' SerialPort defaults (8 data bits, no parity, 1 stop bit), which BITS_PER_CHAR
             ' assumes.
-            comPort = My.Computer.Ports.OpenSerialPort("COM" & comPortNum, baudRate)
+            comPort = My.Computer.Ports.OpenSerialPort(systemPortPrefix & comPortNum, baudRate)
             OpenPort = True
             serialSuccess = True
             ErrMessage = ""
@@ -705,7 +711,7 @@ Public Class DQSerialIO
 
         Try
             For Each Port In My.Computer.Ports.SerialPortNames
-                portList.Add(Port)
+                portList.Add(Port.Replace(systemPortPrefix, "COM"))
             Next
             ' Names sort as text, so COM10 comes before COM2.
             portList.Sort()
@@ -977,7 +983,7 @@ Public Class DQSerialIO
                 cntr3 = 1
 
                 ' Replies are split at CRLF using 1-based InStr positions. The loop ends on the
-                ' returned broadcast line "*9900VR".
+                ' returned broadcast line "*9900VR", or when no complete line is left.
                 Do
                     Application.DoEvents()
                     loop_index += 1
@@ -994,7 +1000,7 @@ Public Class DQSerialIO
                     End If
 
                     Application.DoEvents()
-                Loop While respLine <> "*9900VR"
+                Loop While respLine <> "*9900VR" And exclamPos <> 0
 
                 ' Index 0 holds the baud rate, so only indexes 1 and up are devices.
                 If initialLineData.GetUpperBound(0) >= 1 Then

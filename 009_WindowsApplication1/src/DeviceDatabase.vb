@@ -1,8 +1,8 @@
-Imports System.Data.OleDb
+Imports Mono.Data.Sqlite
 
 ''' <summary>
-''' Loads command, group and device-type data from a password-protected Jet database and keeps an
-''' editable CommandValues table. All callers share one instance through Instance, so DQDatabase and
+''' Loads command, group and device-type data from the SQLite database file and keeps an editable
+''' CommandValues table in it. All callers share one instance through Instance, so DQDatabase and
 ''' con are shared state.
 ''' </summary>
 Public Class DeviceDatabase
@@ -30,9 +30,7 @@ Public Class DeviceDatabase
         Dim CommandCount As Integer
     End Structure
 
-    Private dbProvider As String    ' OLE DB provider
-    Private dbSource As String      ' mdb file location and security information
-    Private con As New OleDbConnection
+    Private con As New SqliteConnection
     Private numCommands As Integer = 0
 
     ' Create an instance of the main database (contains commands and command ranges).
@@ -49,6 +47,41 @@ Public Class DeviceDatabase
     ''' </summary>
     Private Sub New()
     End Sub
+
+    ''' <summary>
+    ''' Connection string for the SQLite file. SQLite opens the file itself, so the "\" of the
+    ''' Windows path are turned into this system's separator.
+    ''' </summary>
+    Private Shared Function ConnectionString(ByVal databaseFilename As String) As String
+        Return "Data Source=" & databaseFilename.Replace("\"c, IO.Path.DirectorySeparatorChar) & ";Version=3;"
+    End Function
+
+    ''' <summary>
+    ''' Builds the database file from the schema and seed data that ship beside the program
+    ''' (DQI3db.sql) when there is no file yet. Returns False if it cannot be built.
+    ''' </summary>
+    Public Function CreateDatabaseIfNonexistent(ByVal databaseFilename As String) As Boolean
+        Dim dbFile As String = databaseFilename.Replace("\"c, IO.Path.DirectorySeparatorChar)
+        Dim script As String = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(DeviceDatabase).Assembly.Location), "DQI3db.sql")
+
+        Try
+            If IO.File.Exists(dbFile) Then Return True
+            IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(dbFile))
+            Using dbConnection As New SqliteConnection(ConnectionString(databaseFilename))
+                dbConnection.Open()
+                Using createCommand As New SqliteCommand(IO.File.ReadAllText(script), dbConnection)
+                    createCommand.ExecuteNonQuery()
+                End Using
+            End Using
+            Return True
+        Catch ex As Exception
+            MsgBox("CreateDatabaseIfNonexistent(): " & ex.Message)
+            clsGlobal.AppendToErrorLog("CreateDatabaseIfNonexistent(): " & ex.Message)
+            ' A half-built file would be taken for a good one on the next start.
+            If IO.File.Exists(dbFile) Then IO.File.Delete(dbFile)
+            Return False
+        End Try
+    End Function
 
 
     Public ReadOnly Property Database() As DQData
@@ -79,18 +112,15 @@ Public Class DeviceDatabase
 
     Function GetCommandDataFromDB(ByVal DeviceType As String, ByVal FirmwareVersion As String, ByVal databaseFilename As String, ByVal quiet As Boolean) As Boolean
         Dim DataDB As New System.Data.DataSet                               ' dataset to hold mdb data
-        Dim dbConnection As New OleDb.OleDbConnection                       ' database access object
-        Dim MdbDataAdapter As OleDb.OleDbDataAdapter                        ' database access object
+        Dim dbConnection As New SqliteConnection                            ' database access object
+        Dim MdbDataAdapter As SqliteDataAdapter                             ' database access object
         Dim sqlcmd As String                                                ' SQL statement
         Dim deviceKey As String                                             ' device type value used in the query
-        Dim conStr As String, strSource As String                           ' connection string (strSource - Microsoft.Jet.OLEDB.4.0 version needed to open prior .mdb files)
         Dim i As Integer                                                    ' array indexing variable
 
         Try
-            ' Setup database connection with password.
-            conStr = "PROVIDER=Microsoft.Jet.OLEDB.4.0;"
-            strSource = "Data Source = " & databaseFilename & "; Jet OLEDB:Database Password=YOUR_DB_PASSWORD;"
-            dbConnection.ConnectionString = conStr & strSource
+            ' Setup database connection.
+            dbConnection.ConnectionString = ConnectionString(databaseFilename)
             dbConnection.Open()
 
             ' Build sql statement to query the command database.
@@ -107,14 +137,14 @@ Public Class DeviceDatabase
             End If
 
             ' Get the variables from the Database table for the specified device type and store values.
-            MdbDataAdapter = New OleDb.OleDbDataAdapter(sqlcmd, dbConnection)
+            MdbDataAdapter = New SqliteDataAdapter(sqlcmd, dbConnection)
             MdbDataAdapter.SelectCommand.Parameters.AddWithValue("?", deviceKey)
             MdbDataAdapter.Fill(DataDB, "Commands")
 
             ' Fill the command array.
             For i = 0 To DataDB.Tables("Commands").Rows.Count - 1
                 ' Convert/store the command data from the Commands table.
-                ReDim Preserve DQDatabase.Commands(i + 1)
+                ReDim Preserve DQDatabase.Commands(i)
 
                 ' Columns are read by position: column 0 is not read, then 1 is the name, 2 the
                 ' description, 3 the range and 4 the menu items. A null in columns 1 to 3 cannot
@@ -174,24 +204,21 @@ Public Class DeviceDatabase
 
     Function IFSupported(ByVal DeviceType As String, ByVal FirmwareVersion As String, ByVal databaseFilename As String, ByRef Value As Boolean) As Boolean
         Dim DataDB As New System.Data.DataSet                               ' dataset to hold mdb data
-        Dim dbConnection As New OleDb.OleDbConnection                       ' database access object
-        Dim MdbDataAdapter As OleDb.OleDbDataAdapter                        ' database access object
+        Dim dbConnection As New SqliteConnection                            ' database access object
+        Dim MdbDataAdapter As SqliteDataAdapter                             ' database access object
         Dim sqlcmd As String                                                ' SQL statement
-        Dim conStr As String, strSource As String                           ' connection string (strSource - Microsoft.Jet.OLEDB.4.0 version needed to open prior .mdb files)
         Dim numRecords As Integer                                           ' number of records found
 
         Try
-            ' Setup database connection with password.
-            conStr = "PROVIDER=Microsoft.Jet.OLEDB.4.0;"
-            strSource = "Data Source = " & databaseFilename & "; Jet OLEDB:Database Password=YOUR_DB_PASSWORD;"
-            dbConnection.ConnectionString = conStr & strSource
+            ' Setup database connection.
+            dbConnection.ConnectionString = ConnectionString(databaseFilename)
             dbConnection.Open()
 
             ' Build sql statement to query the command database.
             sqlcmd = "SELECT * FROM IFSupported WHERE DeviceType = ?"
 
             ' Get the variables from the Database table for the specified device type and store values.
-            MdbDataAdapter = New OleDb.OleDbDataAdapter(sqlcmd, dbConnection)
+            MdbDataAdapter = New SqliteDataAdapter(sqlcmd, dbConnection)
             MdbDataAdapter.SelectCommand.Parameters.AddWithValue("?", DeviceType & "_" & FirmwareVersion)
             MdbDataAdapter.Fill(DataDB, "IFSupported")
             numRecords = DataDB.Tables("IFSupported").Rows.Count
@@ -220,11 +247,10 @@ Public Class DeviceDatabase
 
     Function GetCommandGroups(ByVal DeviceType As String, ByVal FirmwareVersion As String, ByVal databaseFilename As String, ByVal quiet As Boolean, ByRef cmdGroups() As DQCommandGroup) As Boolean
         Dim DataDB As New System.Data.DataSet                               ' dataset to hold mdb data
-        Dim dbConnection As New OleDb.OleDbConnection                       ' database access object
-        Dim MdbDataAdapter As OleDb.OleDbDataAdapter                        ' database access object
+        Dim dbConnection As New SqliteConnection                            ' database access object
+        Dim MdbDataAdapter As SqliteDataAdapter                             ' database access object
         Dim sqlcmd As String                                                ' SQL statement
         Dim deviceKey As String                                             ' device type value used in the query
-        Dim conStr As String, strSource As String                           ' connection string (strSource - Microsoft.Jet.OLEDB.4.0 version needed to open prior .mdb files)
         Dim i As Integer, j As Integer                                      ' array indexing variables
         Dim cmdGroupCount As Integer                                        ' number of command groups for a specified unit type
         ' Starts with one element so ReDim Preserve can grow it row by row.
@@ -234,10 +260,8 @@ Public Class DeviceDatabase
         GetCommandGroups = False
 
         Try
-            ' Setup database connection with password.
-            conStr = "PROVIDER=Microsoft.Jet.OLEDB.4.0;"
-            strSource = "Data Source = " & databaseFilename & "; Jet OLEDB:Database Password=YOUR_DB_PASSWORD;"
-            dbConnection.ConnectionString = conStr & strSource
+            ' Setup database connection.
+            dbConnection.ConnectionString = ConnectionString(databaseFilename)
             dbConnection.Open()
 
             ' Build sql statement to query the command database.
@@ -251,7 +275,7 @@ Public Class DeviceDatabase
             End If
 
             ' Get the variables from the Database table for the specified device type and store values.
-            MdbDataAdapter = New OleDb.OleDbDataAdapter(sqlcmd, dbConnection)
+            MdbDataAdapter = New SqliteDataAdapter(sqlcmd, dbConnection)
             MdbDataAdapter.SelectCommand.Parameters.AddWithValue("?", deviceKey)
             MdbDataAdapter.Fill(DataDB, "CommandGroups")
             cmdGroupCount = DataDB.Tables("CommandGroups").Rows.Count
@@ -305,23 +329,20 @@ Public Class DeviceDatabase
 
     Public Function GetDeviceType(ByVal firmwareVersion As String, ByVal databaseFilename As String, ByRef deviceType As String) As Boolean
         Dim DataDB As New System.Data.DataSet                               ' dataset to hold mdb data
-        Dim dbConnection As New OleDb.OleDbConnection                       ' database access object
-        Dim MdbDataAdapter As OleDb.OleDbDataAdapter                        ' database access object
+        Dim dbConnection As New SqliteConnection                            ' database access object
+        Dim MdbDataAdapter As SqliteDataAdapter                             ' database access object
         Dim sqlcmd As String                                                ' SQL statement
-        Dim conStr As String, strSource As String                           ' connection string (strSource - Microsoft.Jet.OLEDB.4.0 version needed to open prior .mdb files)
 
         Try
-            ' Setup database connection with password.
-            conStr = "PROVIDER=Microsoft.Jet.OLEDB.4.0;"
-            strSource = "Data Source = " & databaseFilename & "; Jet OLEDB:Database Password=YOUR_DB_PASSWORD;"
-            dbConnection.ConnectionString = conStr & strSource
+            ' Setup database connection.
+            dbConnection.ConnectionString = ConnectionString(databaseFilename)
             dbConnection.Open()
 
             ' Query the command values database for command type.
             sqlcmd = "SELECT * FROM DeviceType WHERE FirmwarePrefix = ?"
 
             ' Get the variables from the Database table for the specified device type and store values.
-            MdbDataAdapter = New OleDb.OleDbDataAdapter(sqlcmd, dbConnection)
+            MdbDataAdapter = New SqliteDataAdapter(sqlcmd, dbConnection)
             ' Only the first character of the firmware version is matched, e.g. "1.20" looks up
             ' prefix "1". An empty string throws here; the exception is caught and the call
             ' returns False.
@@ -368,7 +389,7 @@ Public Class DeviceDatabase
     End Function
 
     Function AddRecordToCommandValueDatabase(ByVal command As String, ByVal description As String, ByVal value As String) As Boolean
-        Dim myOleDbCommand As OleDb.OleDbCommand                ' command object
+        Dim myOleDbCommand As SqliteCommand                ' command object
         Dim InsertRecordString As String
 
         Try
@@ -376,11 +397,11 @@ Public Class DeviceDatabase
             ' description, value. QueryCommandValueTable reads description and value from columns
             ' 1 and 2 on the same basis.
             InsertRecordString = "INSERT INTO CommandValues VALUES(?,?,?)"
-            myOleDbCommand = New OleDb.OleDbCommand(InsertRecordString, con)
+            myOleDbCommand = New SqliteCommand(InsertRecordString, con)
             ' Nothing arguments are stored as empty strings.
-            myOleDbCommand.Parameters.AddWithValue("?", If(command, ""))
-            myOleDbCommand.Parameters.AddWithValue("?", If(description, ""))
-            myOleDbCommand.Parameters.AddWithValue("?", If(value, ""))
+            myOleDbCommand.Parameters.AddWithValue(Nothing, If(command, ""))
+            myOleDbCommand.Parameters.AddWithValue(Nothing, If(description, ""))
+            myOleDbCommand.Parameters.AddWithValue(Nothing, If(value, ""))
             myOleDbCommand.ExecuteNonQuery()
             myOleDbCommand.Dispose()
             AddRecordToCommandValueDatabase = True
@@ -393,11 +414,8 @@ Public Class DeviceDatabase
 
     Function OpenCommandValueTable(ByVal databaseFilename As String) As Boolean
         Try
-            dbProvider = "PROVIDER=Microsoft.Jet.OLEDB.4.0;"
-            dbSource = "Data Source = " & databaseFilename & "; Jet OLEDB:Database Password=YOUR_DB_PASSWORD;"
-
             ' Open the database, which will be in a folder located in the same directory as the executable.
-            con.ConnectionString = dbProvider & dbSource
+            con.ConnectionString = ConnectionString(databaseFilename)
             con.Open()
 
             Return True
@@ -422,13 +440,13 @@ Public Class DeviceDatabase
     End Function
 
     Function ClearCommandValueTable() As Boolean
-        Dim myOleDbCommand As New OleDb.OleDbCommand
+        Dim myOleDbCommand As New SqliteCommand
 
         'Clear the CommandValues table in preparation for inserting new device specific data.
         Try
             ' This removes every row. Rows must be re-added with AddRecordToCommandValueDatabase
             ' before UpdateCommandValueRecord can change anything.
-            myOleDbCommand = New OleDb.OleDbCommand("DELETE FROM CommandValues", con)
+            myOleDbCommand = New SqliteCommand("DELETE FROM CommandValues", con)
             myOleDbCommand.ExecuteNonQuery()
             myOleDbCommand.Dispose()
             ClearCommandValueTable = True
@@ -449,7 +467,7 @@ Public Class DeviceDatabase
     ''' <returns>True if successful, otherwise false.</returns>
     ''' <remarks></remarks>
     Public Function QueryCommandValueTable(ByVal command As String, ByRef value As String, ByRef description As String, Optional ByVal quiet As Boolean = False) As Boolean
-        Dim cvDataAdapter As OleDb.OleDbDataAdapter          ' database access object
+        Dim cvDataAdapter As SqliteDataAdapter          ' database access object
         Dim sqlcmd As String                                 ' query string
         Dim cvData As New DataSet                               ' container for CommandValues database data
 
@@ -460,7 +478,7 @@ Public Class DeviceDatabase
             sqlcmd = "SELECT * FROM CommandValues WHERE Command = ?"
 
             ' Create data adapter and filter based on query.
-            cvDataAdapter = New OleDb.OleDbDataAdapter(sqlcmd, con)
+            cvDataAdapter = New SqliteDataAdapter(sqlcmd, con)
             cvDataAdapter.SelectCommand.Parameters.AddWithValue("?", If(command, ""))
             cvDataAdapter.Fill(cvData, "CommandValues")
 
@@ -496,7 +514,7 @@ Public Class DeviceDatabase
 
     Function UpdateCommandValueRecord(ByVal command, ByVal value) As Boolean
         Dim sqlString As String
-        Dim myOleDbCommand As OleDb.OleDbCommand
+        Dim myOleDbCommand As SqliteCommand
         Dim recordsUpdated As Integer
 
         ' Update a single record in the CommandValues table.
@@ -506,12 +524,12 @@ Public Class DeviceDatabase
         ' A check has been added to check the results of the update and report a MsgBox status notification 
         ' if the records affected is not equal to 1.
         sqlString = "UPDATE CommandValues SET [Value] = ? WHERE [Command] = ?"
-        myOleDbCommand = New OleDb.OleDbCommand(sqlString, con)
-        ' OLE DB binds "?" parameters by position, not by name, so the value must be added before
-        ' the command to match the SQL text. The "" & prefix turns Nothing into an empty string
-        ' and passes both as strings.
-        myOleDbCommand.Parameters.AddWithValue("?", "" & value)
-        myOleDbCommand.Parameters.AddWithValue("?", "" & command)
+        myOleDbCommand = New SqliteCommand(sqlString, con)
+        ' "?" parameters are bound by position to parameters without a name, so the value must be
+        ' added before the command to match the SQL text. The "" & prefix turns Nothing into an
+        ' empty string and passes both as strings.
+        myOleDbCommand.Parameters.AddWithValue(Nothing, "" & value)
+        myOleDbCommand.Parameters.AddWithValue(Nothing, "" & command)
         Try
             recordsUpdated = myOleDbCommand.ExecuteNonQuery()
             ' 0 means the command has no row, e.g. after ClearCommandValueTable, since UPDATE

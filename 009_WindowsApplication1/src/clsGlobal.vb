@@ -25,7 +25,7 @@ Module clsGlobal
 
         Try
             'Get directory location of database file
-            dbPath = System.Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) & "\Prinozo\DQI3\DQI3db.mdb"
+            dbPath = DatabasePath()
 
             If TNPUtil.FileExists(dbPath) Then
                 foundFilename = dbPath
@@ -41,6 +41,17 @@ Module clsGlobal
         End Try
 
         Return foundFilename
+    End Function
+
+
+    'Gets the path and filename where the database file belongs, whether it is there or not
+    Public Function DatabasePath() As String
+        Return System.Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData) & "\Prinozo\DQI3\DQI3db.mdb"
+    End Function
+
+    'Gets the folder of the executable, ending with a path separator
+    Public Function AppPath() As String
+        Return Application.StartupPath & IO.Path.DirectorySeparatorChar
     End Function
 
 

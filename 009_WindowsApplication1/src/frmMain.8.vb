@@ -10,10 +10,6 @@ Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
 
-    Private Const SECONDS_PER_MINUTE As Double = 60
-    Private Const SECONDS_PER_HOUR As Double = 3600
-    Private Const SECONDS_PER_DAY As Double = 86400
-
     Private Sub UpdateGraph(ByVal clearGraph As Boolean)
         Dim temp, value As String
         Dim elapsedString As String
