@@ -841,7 +841,9 @@ Public Class DQSerialIO
             ' runs its full length even after data arrives.
             comPort.DiscardInBuffer()
             Do
-                serialData &= comPort.ReadExisting()
+                ' Mono's ReadExisting waits for a byte when none is there, so it is called only when
+                ' there is one.
+                If comPort.BytesToRead > 0 Then serialData &= comPort.ReadExisting()
                 Application.DoEvents()  'Flush any queued operations on the form
             Loop Until DateTime.Now.Ticks > (serialTimeout + CLng(maxWaitTimeSec * TICKS_PER_SECOND))
             If serialData.Length > 0 Then

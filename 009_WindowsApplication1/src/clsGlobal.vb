@@ -14,8 +14,8 @@ Module clsGlobal
     Public Const DEV_MET4A As String = "MET4A"
     Public Const DEV_OTHER As String = "OTHER"
 
-    'Hardcoded filepaths
-    Public Const DQI_DATA_PATH As String = "C:\DQI3_Data"
+    'Hardcoded filepaths; where there is no drive C: (Mono on Linux), the folder is in the user's home folder
+    Public ReadOnly DQI_DATA_PATH As String = If(Path.DirectorySeparatorChar = "\"c, "C:\DQI3_Data", Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "DQI3_Data"))
 
     'Gets the path and filename of the Access database file
     Public Function GetDatabaseFilename() As String

@@ -217,7 +217,9 @@ Public Class frmGraphicOptions
     Public Sub SaveGraphicConfigDataToRegistry()
         Try
             Dim regWritePermission As RegistryPermission
-            regWritePermission = New RegistryPermission(RegistryPermissionAccess.Write Or RegistryPermissionAccess.Create, "HKEY_CURRENT_USER\Software\VB and VBA Program Settings")
+            ' Write and Create are given one at a time, as Mono refuses the two together in the constructor.
+            regWritePermission = New RegistryPermission(RegistryPermissionAccess.Write, "HKEY_CURRENT_USER\Software\VB and VBA Program Settings")
+            regWritePermission.AddPathList(RegistryPermissionAccess.Create, "HKEY_CURRENT_USER\Software\VB and VBA Program Settings")
 
             ' SaveSetting writes strings under HKEY_CURRENT_USER\Software\VB and VBA Program
             ' Settings\DQI3\GraphicSettings. Booleans are written as "True"/"False", which
@@ -277,8 +279,8 @@ Public Class frmGraphicOptions
             End If
 
             ' This overwrites the main form's log folder every time it runs, defaulting to
-            ' C:\DQI3_Data.
-            frmMain.logFilePath = GetSetting("DQI3", "GraphicSettings", "LogFilePath", "C:\DQI3_Data")
+            ' DQI_DATA_PATH.
+            frmMain.logFilePath = GetSetting("DQI3", "GraphicSettings", "LogFilePath", DQI_DATA_PATH)
         Catch ex As Exception
             MsgBox("GetGraphicConfigDataFromRegistry(): " & ex.Message)
             clsGlobal.AppendToErrorLog("GetGraphicConfigDataFromRegistry(): " & ex.Message)

@@ -675,7 +675,7 @@ Partial Public Class frmMain
             ' Or evaluates both sides. The fixed fallback folder is preselected even if it does
             ' not exist.
             If setupFilePath = "" Or Not Directory.Exists(setupFilePath) Then
-                fbdia.SelectedPath = "C:\DQI3_Data"
+                fbdia.SelectedPath = DQI_DATA_PATH
             Else
                 fbdia.SelectedPath = setupFilePath       ' the folder is preselected based on the setupFilePath registry key
             End If

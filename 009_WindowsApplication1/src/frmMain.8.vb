@@ -431,8 +431,9 @@ Partial Public Class frmMain
         Dim regPerm As RegistryPermission
 
         Try
-            regPerm = New RegistryPermission(RegistryPermissionAccess.Write Or _
-                        RegistryPermissionAccess.Create, "HKEY_CURRENT_USER\Software\VB and VBA Program Settings")
+            ' Write and Create are given one at a time, as Mono refuses the two together in the constructor.
+            regPerm = New RegistryPermission(RegistryPermissionAccess.Write, "HKEY_CURRENT_USER\Software\VB and VBA Program Settings")
+            regPerm.AddPathList(RegistryPermissionAccess.Create, "HKEY_CURRENT_USER\Software\VB and VBA Program Settings")
 
             ' SaveSetting writes under HKEY_CURRENT_USER\Software\VB and VBA Program
             ' Settings\DQI3\Settings.
@@ -454,10 +455,10 @@ Partial Public Class frmMain
         Try
             regPerm = New RegistryPermission(RegistryPermissionAccess.Read, "HKEY_CURRENT_USER\Software\VB and VBA Program Settings")
 
-            ' Each path falls back to C:\DQI3_Data when the key has no stored value.
-            setupFilePath = GetSetting("DQI3", "Settings", "SetupFilePath", "C:\DQI3_Data")
-            configReportPath = GetSetting("DQI3", "Settings", "ConfigReportPath", "C:\DQI3_Data")
-            IFReportPath = GetSetting("DQI3", "Settings", "IFReportPath", "C:\DQI3_Data")
+            ' Each path falls back to DQI_DATA_PATH when the key has no stored value.
+            setupFilePath = GetSetting("DQI3", "Settings", "SetupFilePath", DQI_DATA_PATH)
+            configReportPath = GetSetting("DQI3", "Settings", "ConfigReportPath", DQI_DATA_PATH)
+            IFReportPath = GetSetting("DQI3", "Settings", "IFReportPath", DQI_DATA_PATH)
 
         Catch ex As Exception
             MsgBox("GetFilePathsFromRegistry(): " & ex.Message)

@@ -69,10 +69,11 @@ namespace DevExpress.XtraEditors
             set { Inner.Text = value == null ? "" : value.ToString(); }
         }
 
+        // The base constructor reads and sets Text before Inner exists.
         public override string Text
         {
-            get { return Convert.ToString(EditValue); }
-            set { EditValue = value; }
+            get { return Inner == null ? base.Text : Convert.ToString(EditValue); }
+            set { if (Inner == null) base.Text = value; else EditValue = value; }
         }
 
         protected override void OnGotFocus(EventArgs e)

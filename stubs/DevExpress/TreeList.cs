@@ -273,7 +273,9 @@ namespace DevExpress.XtraTreeList
             Nodes.Add(node);
             var cells = new object[Columns.Count];
             for (int i = 0; i < cells.Length; i++) cells[i] = values[i];
-            grid.Rows.Add(cells);
+            syncing = true;
+            try { grid.Rows.Add(cells); }
+            finally { syncing = false; }
             return node;
         }
 
@@ -366,13 +368,18 @@ namespace DevExpress.XtraTreeList
         internal void LayoutColumns()
         {
             grid.Columns.Clear();
+            grid.RowHeadersVisible = OptionsView.ShowIndicator;
+            grid.AutoSizeColumnsMode = OptionsView.AutoWidth ? DataGridViewAutoSizeColumnsMode.Fill : DataGridViewAutoSizeColumnsMode.None;
+            if (RowHeight > 0) grid.RowTemplate.Height = RowHeight;
+            if (Appearance.Empty.Options.UseBackColor) grid.BackgroundColor = Appearance.Empty.BackColor;
+            if (Appearance.HeaderPanel.Options.UseFont) grid.ColumnHeadersDefaultCellStyle.Font = Appearance.HeaderPanel.Font;
+            if (Appearance.Row.Options.UseFont) grid.DefaultCellStyle.Font = Appearance.Row.Font;
             foreach (TreeListColumn c in Columns)
             {
                 var gc = new DataGridViewTextBoxColumn
                 {
                     HeaderText = c.Caption,
                     Name = c.Name,
-                    Width = c.Width,
                     Visible = c.Visible,
                     SortMode = DataGridViewColumnSortMode.NotSortable,
                     Resizable = c.OptionsColumn.AllowSize ? DataGridViewTriState.True : DataGridViewTriState.False,
@@ -380,19 +387,13 @@ namespace DevExpress.XtraTreeList
                 if (c.AppearanceCell.Options.UseTextOptions && c.AppearanceCell.TextOptions.HAlignment == HorzAlignment.Center)
                     gc.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter;
                 grid.Columns.Add(gc);
+                gc.Width = c.Width;
             }
             foreach (TreeListColumn c in Columns)
                 if (c.VisibleIndex >= 0 && c.VisibleIndex < grid.ColumnCount) grid.Columns[c.AbsoluteIndex].DisplayIndex = c.VisibleIndex;
             if (focusedColumn == null)
                 foreach (TreeListColumn c in Columns)
                     if (c.OptionsColumn.AllowFocus) { focusedColumn = c; break; }
-
-            grid.RowHeadersVisible = OptionsView.ShowIndicator;
-            grid.AutoSizeColumnsMode = OptionsView.AutoWidth ? DataGridViewAutoSizeColumnsMode.Fill : DataGridViewAutoSizeColumnsMode.None;
-            if (RowHeight > 0) grid.RowTemplate.Height = RowHeight;
-            if (Appearance.Empty.Options.UseBackColor) grid.BackgroundColor = Appearance.Empty.BackColor;
-            if (Appearance.HeaderPanel.Options.UseFont) grid.ColumnHeadersDefaultCellStyle.Font = Appearance.HeaderPanel.Font;
-            if (Appearance.Row.Options.UseFont) grid.DefaultCellStyle.Font = Appearance.Row.Font;
         }
 
         private void FocusCell(int row, int column)
@@ -409,7 +410,8 @@ namespace DevExpress.XtraTreeList
             syncing = true;
             try
             {
-                if (row >= 0 && grid.ColumnCount > 0) grid.CurrentCell = grid.Rows[row].Cells[grid.Columns.GetFirstColumn(DataGridViewElementStates.Visible).Index];
+                foreach (DataGridViewColumn c in grid.Columns)
+                    if (row >= 0 && c.Visible) { grid.CurrentCell = grid.Rows[row].Cells[c.Index]; break; }
             }
             finally { syncing = false; }
         }
