@@ -373,7 +373,7 @@ namespace CanCommon
 
                                                 // Colours are assigned only in the online view;
                                                 // other views keep the signal's existing colour.
-                                                if (_currentSourceView == SignalConfigurationView.SourceView.Online)
+                                                if (_currentSourceView == SignalConfigurationView.SourceView.GraphView)
                                                 {
                                                     AddColorToSignal(signal);
                                                 }
@@ -540,7 +540,7 @@ namespace CanCommon
         private void SettingWarningLabelVisibility()
         {
             // The Y-axis note applies to the online single graph view only.
-            if (_currentSourceView == SignalConfigurationView.SourceView.Online)
+            if (_currentSourceView == SignalConfigurationView.SourceView.GraphView)
             {
                 WarningLabel.Visible = true;
             }

@@ -7,6 +7,7 @@ namespace CanCommon
     using System.IO;
     using System.Windows.Forms;
     using SystemDefinitions;
+    using CANLib;
 
     /// <summary>
     /// Process-wide store of the loaded CAN databases. Per-channel internal statistics databases

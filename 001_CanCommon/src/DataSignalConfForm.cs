@@ -9,12 +9,6 @@ using System.Collections.Generic;
 namespace CanCommon
 {
     /// <summary>
-    /// The handler is expected to add signals to the list it is given. It receives an empty list
-    /// and should not replace it.
-    /// </summary>
-    public delegate void CopySignalsDataDelegate(List<DBCSignal> _SignalList);
-
-    /// <summary>
     /// Dialog that edits the display settings of a list of DBC signals for either the data view or
     /// the graph view. The view is chosen by the name given to SetSignals. All edits are written
     /// straight into the DBCSignal objects of the list that was passed in.

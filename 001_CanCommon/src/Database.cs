@@ -4,6 +4,7 @@ using System.Collections;
 using System.Xml.Serialization;
 using System.Windows.Forms;
 using J1939;
+using CANLib;
 
 namespace CanCommon
 {

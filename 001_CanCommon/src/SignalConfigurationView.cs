@@ -25,7 +25,8 @@ namespace CanCommon
         public enum SourceView
         {
             GraphView = 0,
-            DataView = 1
+            DataView = 1,
+            SendTable = 2
         }
 
         /// <summary>
@@ -529,13 +530,13 @@ namespace CanCommon
 
         private ValueFormats GetCommonDisplayType(List<DBCSignal> selectedSignals)
         {
-            // ValueFormats.None stands for differing formats.
+            // ValueFormats.Empty stands for differing formats.
             ValueFormats common_display_type = selectedSignals[0].ValueFormat;
             foreach (DBCSignal signal in selectedSignals)
             {
                 if (signal.ValueFormat != common_display_type)
                 {
-                    return ValueFormats.None;
+                    return ValueFormats.Empty;
                 }
             }
             return common_display_type;

@@ -115,6 +115,12 @@ namespace DBCReader
             set { _sendingNodeName = value; }
         }
 
+        public String SourceNode
+        {
+            get { return _sendingNodeName; }
+            set { _sendingNodeName = value; }
+        }
+
         public int DataType
         {
             get { return _dataType; }
@@ -140,6 +146,12 @@ namespace DBCReader
         }
 
         public String strSignalName
+        {
+            get { return _strSignalName; }
+            set { _strSignalName = value; }
+        }
+
+        public String SignalName
         {
             get { return _strSignalName; }
             set { _strSignalName = value; }
