@@ -24,7 +24,7 @@ namespace CANopenLibrary
                 }
 
                 //LSS 
-                if (((canData.CanId_32bit == 0x7E5) || (canData.CanId_32bit == 0x7E4)) && (canData.Dlc == 7))
+                if (((canData.CanId_32bit == 0x7E5) || (canData.CanId_32bit == 0x7E4)) && (canData.Dlc == 8))
                 {
                     return LSSCommand(canData);
                 }
@@ -62,12 +62,12 @@ namespace CANopenLibrary
             StringBuilder sb = new StringBuilder();
 
             // Only ids 0x7E4 and 0x7E5 reach this method, so one of the two branches always
-            // applies.
-            if (canData.CanId_32bit == 0x7E4)
+            // applies: the master requests on 0x7E5, the slaves respond on 0x7E4.
+            if (canData.CanId_32bit == 0x7E5)
             {
                 sb.Append("LSS request");
             }
-            else if (canData.CanId_32bit == 0x7E5)
+            else if (canData.CanId_32bit == 0x7E4)
             {
                 sb.Append("LSS responce");
             }

@@ -291,7 +291,8 @@ namespace CANopenLibrary
 
         public void ClearData()
         {
-            ui_canOpenNodeScannerGridView.Rows.Clear();
+            // The grid is bound to the list, so its rows go with the list's items.
+            _nodeScannerList.Clear();
             ui_canOpenNodeScannerGridView.Invalidate();
         }
 

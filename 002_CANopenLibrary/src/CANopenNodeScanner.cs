@@ -251,6 +251,11 @@ namespace CANopenLibrary
                 {
                     newMessage.CanData[0] = 0x81;
                 }
+                else
+                {
+                    // Only the four button columns send a command.
+                    return;
+                }
 
                 NewCanFrameToSendEvent(newMessage);
             }

@@ -193,10 +193,10 @@ namespace NSDataPresenter
         }
 
         /// <summary>
-        /// Writes an entered raw integer into the signal's bits in destinationDataParam and keeps
-        /// all other bits. Returns false when the payload is too short, and in that case writes
-        /// nothing. Convert throws FormatException or OverflowException on text that does not parse
-        /// into the target type.
+        /// Writes an entered raw value (an integer, or a number for float and double signals) into
+        /// the signal's bits in destinationDataParam and keeps all other bits. Returns false when
+        /// the payload is too short, and in that case writes nothing. Convert throws FormatException
+        /// or OverflowException on text that does not parse into the target type.
         /// </summary>
         public virtual bool GetCanData(ref byte[] destinationDataParam, string sourceData, IFormatProvider iFormatProvider)
         {
@@ -205,9 +205,8 @@ namespace NSDataPresenter
             int firstByte = 0;
             int indexByte = 0;
             int lengthBytes = 0;
-            mask = 1;
-            mask <<= Length;
-            mask--;
+            // A 64-bit field takes the whole mask; shifting a ulong by 64 would shift by 0.
+            mask = Length >= 64 ? UInt64.MaxValue : (1UL << Length) - 1;
             if (this.DataType == DataTypes.DataType_Signed)
             {
                 // A negative entry is kept as its two's complement bits. The field mask later
@@ -217,6 +216,15 @@ namespace NSDataPresenter
             if (this.DataType == DataTypes.DataType_Unsigned)
             {
                 value = Convert.ToUInt64(sourceData);
+            }
+            // Float and double values are sent as their IEEE 754 bits, the way they are decoded.
+            if (this.DataType == DataTypes.DataType_Float && Length <= 32)
+            {
+                value = BitConverter.ToUInt32(BitConverter.GetBytes(Convert.ToSingle(sourceData)), 0);
+            }
+            else if (this.DataType == DataTypes.DataType_Float || this.DataType == DataTypes.DataType_Double)
+            {
+                value = (ulong)BitConverter.DoubleToInt64Bits(Convert.ToDouble(sourceData));
             }
 
             if (ByteOrder == 1) //Intel

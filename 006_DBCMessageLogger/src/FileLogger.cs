@@ -92,9 +92,8 @@ namespace DBCMessageLogger
                     {
                         outString.Append("x");
                     }
-                    // The name is added only when the message has a non-empty comment, not based
-                    // on the name itself.
-                    if (msgObject.STRCOMMENT != "")
+                    // A message no database knows comes back with an empty name.
+                    if (msgObject.STRMESSAGE != "")
                     {
                         outString.Append(" Msg Name: ");
                         outString.Append(msgObject.STRMESSAGE);

@@ -43,8 +43,11 @@ namespace DBCReader
             using (StreamReader fileReadStream = new StreamReader(fileName, Encoding.Default))
             {
                 String readLine;
-                while ((readLine = fileReadStream.ReadLine()) != null)
+                // The line that ends a message block, kept to be read as the next statement.
+                String pendingLine = null;
+                while ((readLine = pendingLine ?? fileReadStream.ReadLine()) != null)
                 {
+                    pendingLine = null;
                     lineCount++;
                     // The keyword is matched against the first token only, so a line starting with
                     // whitespace is never recognised except signal lines read inside the BO_
@@ -74,16 +77,14 @@ namespace DBCReader
                     {
                         ArrayList LINESOFSIGNALSINMESSAGE = new ArrayList();
                         string[] strArraySignalObjects = new string[1] ;
-                        // Consumes lines up to and including the first line that is not a signal;
-                        // that line is dropped and never dispatched, so a keyword directly after a
-                        // message block is lost unless a blank line precedes it.
+                        // Reads the signal lines; the first line that is not a signal is
+                        // dispatched next.
                         while ((readLine = fileReadStream.ReadLine()) != null && readLine.StartsWith(" SG_"))
                         {
                             lineCount++;
                             LINESOFSIGNALSINMESSAGE.Add(readLine);
                         }
-                        // Counts the consumed terminating line as well.
-                        lineCount++;
+                        pendingLine = readLine;
                         if(LINESOFSIGNALSINMESSAGE!=null)
                         {
                             strArraySignalObjects = new string[LINESOFSIGNALSINMESSAGE.Count];
