@@ -40,6 +40,7 @@ namespace CanCommon
             CurrentMaximumValue = org.CurrentMaximumValue;
             DataValidityTime = org.DataValidityTime;
             ValueFormat = org.ValueFormat;
+            RingBufferSize = org.RingBufferSize;
         }
 
         /// <summary>
@@ -98,5 +99,10 @@ namespace CanCommon
         /// </summary>
         public int DataValidityTime { get; set; } = 1000;
         public ValueFormats ValueFormat { get; set; } = ValueFormats.Physical;
+
+        /// <summary>
+        /// How many points the graph keeps for this signal; the oldest go first.
+        /// </summary>
+        public int RingBufferSize { get; set; } = 500000;
     }
 }

@@ -3,7 +3,6 @@ using System.Drawing;
 using System.Windows.Forms;
 using CanCommon;
 using System.Collections.Concurrent;
-using CANLibWrapper;
 
 namespace GraphControl
 {

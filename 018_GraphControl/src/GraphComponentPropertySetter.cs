@@ -54,7 +54,7 @@ namespace GraphControl
         #endregion
         #region YAxis properties
 
-        public static void SetYAxisProperties(PlotYAxis yAxis, PlotControl.ViewState viewState, DBCSignal signal)
+        public static void SetYAxisProperties(PlotYAxis yAxis, PlotControl.ViewState viewState, DBCSignal signal = null)
         {
             // Disabled by default; only the single view turns it back on, and only when the signal
             // allows drag zoom.

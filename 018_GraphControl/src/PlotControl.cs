@@ -62,7 +62,7 @@ namespace GraphControl {
         readonly Dictionary<string, double> _previousTimeStamp = new Dictionary<string, double>();
 
         private ProgressDialogue _progressDialogue;
-        private SignalConfigurationView _signalConfigurationView = new SignalConfigurationView(SignalConfigurationView.SourceView.isGraphView);
+        private SignalConfigurationView _signalConfigurationView = new SignalConfigurationView(SignalConfigurationView.SourceView.GraphView);
         private ExportGraphDataForm _exportGraphDataView = new ExportGraphDataForm();
         private DBCMessageLogger.FileLogger _logger = new DBCMessageLogger.FileLogger();
         private ConfXMLFileDef.LoggingSettings _logSettings;
