@@ -215,10 +215,13 @@ namespace GraphControl {
         }
 
         private void SetPrintPreviewMenuItems() {
-            // Relies on the preview dialog's own layout: control 1 is its tool strip, and item 1
-            // on it is the zoom button. Only zoom is kept. Print and printer settings replace the
-            // rest.
-            ToolStrip toolStrip = (ToolStrip)PrintPreviewDialog.Controls[1];
+            // Relies on the preview dialog's own layout: its tool strip, and item 1 on it is the
+            // zoom button. Only zoom is kept. Print and printer settings replace the rest. A
+            // dialog built without a tool strip (Mono's has a ToolBar) keeps its own buttons.
+            ToolStrip toolStrip = PrintPreviewDialog.Controls.OfType<ToolStrip>().FirstOrDefault();
+            if(toolStrip == null) {
+                return;
+            }
 
             ToolStripItem zoomMenuItem = toolStrip.Items[1];
             zoomMenuItem.Text = "Zoom";
