@@ -135,7 +135,7 @@ namespace Iocomp.Instrumentation.Plotting
                 List<int> widths = columns.Select(c => c.Max(a => YAxisWidth(g, a))).ToList();
                 List<int> heights = xAxes.Select(a => XAxisHeight(g, a)).ToList();
                 int left = bounds.X + widths.Sum();
-                view.Data = new Rectangle(left, bounds.Y + Gap, Math.Max(1, bounds.Right - Gap - left), Math.Max(1, bounds.Height - Gap - heights.Sum()));
+                view.Data = new Rectangle(left, bounds.Y + Gap, Math.Max(1, bounds.Right - 2 * Gap - left), Math.Max(1, bounds.Height - Gap - heights.Sum()));
 
                 int right = view.Data.Left;
                 for (int column = 0; column < columns.Count; column++) {
