@@ -138,10 +138,10 @@ class Device:
             self.write(name, value)
             return [me + "%s=%s" % (name, self.values[name])], broadcast
         if body.startswith("BR=") and broadcast:
-            if self.values["BL"] == "1":
-                return [], True
-            self.write("BR", body[3:])
-            return [me + "BR=" + self.values["BR"]], True
+            # Each device takes the new rate as the command passes; none answers it.
+            if self.values["BL"] == "0":
+                self.write("BR", body[3:])
+            return [], True
         if body in PARAMETERS:
             return [me + "%s=%s" % (body, self.values[body])], broadcast
         if body in ("P1", "P3", "Q1", "Q3", "TT", "RH") and not broadcast:
