@@ -55,9 +55,9 @@ UNITS = {"1": (1.0, "psi"), "2": (68.94757, "hPa"), "3": (0.06894757, "bar"), "4
 
 
 class Device:
-    def __init__(self, device_id, iq):
+    def __init__(self, device_id, iq, baud):
         self.values = {name: value for name, (value, _) in PARAMETERS.items()}
-        self.values["ID"] = device_id
+        self.values["ID"], self.values["BR"] = device_id, str(baud)
         if iq:
             self.values["VR"], self.values["MN"] = "1.30", "745-IQ"
         self.iq = iq
@@ -159,10 +159,11 @@ def main():
     parser.add_argument("--port", type=int, default=45, help="n of COMn; the link is /dev/ttyS<n> (default 45)")
     parser.add_argument("--ids", default="01", help="IDs of the devices in the loop, e.g. 01,02 (default 01)")
     parser.add_argument("--iq", action="store_true", help="devices with IQ support (type 745)")
+    parser.add_argument("--baud", type=int, default=9600, choices=sorted(SPEEDS.values()), help="their baud rate (default 9600)")
     parser.add_argument("-v", "--verbose", action="store_true", help="show the traffic on stderr")
     args = parser.parse_args()
 
-    devices = [Device(i, args.iq) for i in args.ids.split(",")]
+    devices = [Device(i, args.iq, args.baud) for i in args.ids.split(",")]
     master, slave = pty.openpty()
     tty.setraw(slave)
     link = "/dev/ttyS%d" % args.port
