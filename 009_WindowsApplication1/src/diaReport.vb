@@ -597,11 +597,11 @@ Public Class diaReport
                     ' This saves the on-screen copy as rich text, so the file has no page footers
                     ' or repeated headers.
                     rtbReport.SaveFile(.FileName)
-                End If
 
-                'Save all the file paths back to the registry.
-                clsGlobal.configReportPath = IO.Path.GetDirectoryName(SaveFileDialog1.FileName)
-                frmMain.SaveFilePathsToRegistry()
+                    'Save all the file paths back to the registry.
+                    clsGlobal.configReportPath = IO.Path.GetDirectoryName(SaveFileDialog1.FileName)
+                    frmMain.SaveFilePathsToRegistry()
+                End If
             End With
 
         Catch ex As Exception

@@ -56,7 +56,11 @@ Partial Public Class frmMain
         Text = "DQI 3 Configuration and Monitoring          Version " & Application.ProductVersion
         thisProcess = Process.GetCurrentProcess()
         ' This raises the priority class of the whole process, so it applies to every thread.
-        thisProcess.PriorityClass = ProcessPriorityClass.High
+        ' Linux allows it to privileged users only; others go on at normal priority.
+        Try
+            thisProcess.PriorityClass = ProcessPriorityClass.High
+        Catch ex As System.ComponentModel.Win32Exception
+        End Try
         databaseFilename = GetDatabaseFilename()
         ' End stops the process at once, and no closing handlers run.
         If databaseFilename = "" Then

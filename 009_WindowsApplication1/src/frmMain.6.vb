@@ -714,7 +714,7 @@ Partial Public Class frmMain
 
                     'If the setupFileName already exits, check with the user if the file should be overwritten
                     If FileExists(setupFilename) Then
-                        If MsgBox("Setup file " & setupFilename & "already exists.  Overwrite existing file?", MsgBoxStyle.YesNo) = MsgBoxResult.No Then
+                        If MsgBox("Setup file " & setupFilename & " already exists.  Overwrite existing file?", MsgBoxStyle.YesNo) = MsgBoxResult.No Then
                             Exit Sub        'If the user does not want to overwrite the setup file, exit the sub
                         End If
                     End If

@@ -160,6 +160,30 @@ Public Class DeviceTests
     End Sub
 
     <Fact>
+    Public Sub DeviceWithIQSupportOpensWithTheParametersItDescribes()
+        StartDevice("--iq")
+        Dim startUp As New frmDetectDevices()
+        startUp.Show()
+        Answering(Nothing, Sub() Assert.True(startUp.FindDevicesOnPort(PORT)))
+        Assert.Equal("745", startUp.lvDevices.Items(0).SubItems(4).Text)
+        Assert.True(CBool(startUp.lvDevices.Items(0).Tag))
+
+        Dim main As frmMain = Nothing
+        Answering(Nothing, Sub()
+                               startUp.btnOpen.PerformClick()
+                               main = Application.OpenForms.OfType(Of frmMain).Single()
+                               Wait(Function() main.TreeList1.Nodes.Count > 0 And main.cboSetups.Enabled)
+                           End Sub)
+
+        Assert.True(SelectedDevice.Instance.IQSupported)
+        Assert.Equal({"All parameters", "Device information"}, main.cboSetups.Items.Cast(Of String))
+        Dim pi As TreeListNode = NodeOf(main.TreeList1, "PI")
+        Assert.Equal({"PI", "Pressure integration time (ms)", "1 - 10000", "200"}, Enumerable.Range(0, 4).Select(Function(i) pi.GetValue(i)))
+        ' A 745 does not show its baud and display settings.
+        Assert.DoesNotContain(main.TreeList1.Nodes, Function(n) {"BL", "BR", "DO"}.Contains(n.GetValue(0)))
+    End Sub
+
+    <Fact>
     Public Sub ConfigurationTabListsTheDeviceValuesAndKeepsOnlyWritesTheDeviceTakes()
         Dim main As frmMain = OpenMain()
         Dim tree As TreeList = main.TreeList1
