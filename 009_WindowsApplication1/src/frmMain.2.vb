@@ -101,9 +101,9 @@ Partial Public Class frmMain
         ' selection and rebuild the whole tree through PopulateTreeList.
         If Not cboSetups.DroppedDown Then
             ' WinForms passes HandledMouseEventArgs for wheel events; setting Handled stops the
-            ' default selection change.
-            Dim mouseArgs As HandledMouseEventArgs = DirectCast(e, HandledMouseEventArgs)
-            mouseArgs.Handled = True
+            ' default selection change. Mono passes plain MouseEventArgs, with nothing to set.
+            Dim mouseArgs As HandledMouseEventArgs = TryCast(e, HandledMouseEventArgs)
+            If mouseArgs IsNot Nothing Then mouseArgs.Handled = True
         End If
     End Sub
 

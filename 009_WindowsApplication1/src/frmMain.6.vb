@@ -626,11 +626,11 @@ Partial Public Class frmMain
         Dim HandledMouseEvent As System.Windows.Forms.HandledMouseEventArgs
 
         If cboMeasurementType.DroppedDown = False Then     'if the combo box is closed...
-            ' The cast succeeds because Windows Forms raises MouseWheel with
-            ' HandledMouseEventArgs. Setting Handled to True stops a closed combo box from
-            ' changing its selection under the wheel.
-            HandledMouseEvent = CType(e, System.Windows.Forms.HandledMouseEventArgs) 'convert to a different class that has handled available
-            HandledMouseEvent.Handled = True                'set the handled flag so the event Is no longer handled
+            ' Windows Forms raises MouseWheel with HandledMouseEventArgs; Mono passes plain
+            ' MouseEventArgs, with nothing to set. Setting Handled to True stops a closed combo
+            ' box from changing its selection under the wheel.
+            HandledMouseEvent = TryCast(e, System.Windows.Forms.HandledMouseEventArgs) 'convert to a different class that has handled available
+            If HandledMouseEvent IsNot Nothing Then HandledMouseEvent.Handled = True 'set the handled flag so the event Is no longer handled
         End If
     End Sub
 
