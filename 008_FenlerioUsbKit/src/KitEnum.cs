@@ -35,7 +35,7 @@ namespace Fenlerio.UsbKit
 		/// CommonDocuments.
 		/// </summary>
 		protected const string SENSOR_PATH = "{0}\\sensors";
-		protected const string DEVICE_PATH = "{0}\\devices";
+		protected const string DEVICE_PATH = "devices";
 		protected const string SENSOR_EXT = ".tsp";
 		protected List<DaqDeviceType> SupportedDevices;
 		/// <summary>
@@ -168,7 +168,7 @@ namespace Fenlerio.UsbKit
 			// Select all the dll files
 			string[] FileList;
 			string DirSpec = string.Format("*.dll");
-			string PluginDir = string.Format(DEVICE_PATH,Application.StartupPath);
+			string PluginDir = Path.Combine(Application.StartupPath, DEVICE_PATH);
 
 			// Sanity check: does the directory exist?
 			if (false == Directory.Exists(PluginDir)) return false;

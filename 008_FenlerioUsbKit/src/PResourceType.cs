@@ -118,4 +118,41 @@ namespace Fenlerio.UsbKit
 			}
 		}
 	}
+
+	class PResourceDO : PResource
+	{
+		protected DigitalSingleChannelWriter Writer;
+
+		public PResourceDO(ref LResource Resource, string IoPath)
+		{
+			// Copy resource path
+			ResourcePath = IoPath;
+
+			// Create the task
+			m_IoTask = new Task();
+
+			// Create the channel
+			m_IoTask.DOChannels.CreateChannel(ResourcePath,"",ChannelLineGrouping.OneChannelForEachLine);
+
+			// Create the writer
+			this.Writer = new DigitalSingleChannelWriter(m_IoTask.Stream);
+
+			// Setup the parent
+			m_Parent = Resource;
+		}
+
+		public override bool PerformIO()
+		{
+			try
+			{
+				// Write current state
+				this.Writer.WriteSingleSampleSingleLine(true, Convert.ToBoolean(PhysicalValue));
+				return true;
+			}
+			catch (DaqException /*ex*/)
+			{
+				return false;
+			}
+		}
+	}
 }

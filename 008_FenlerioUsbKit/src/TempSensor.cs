@@ -61,7 +61,7 @@ namespace Fenlerio.UsbKit
 			get
 			{
 				return Path.Combine(System.Environment.GetFolderPath(
-					System.Environment.SpecialFolder.CommonDocuments), "Northwind", "Sensors");
+					System.Environment.SpecialFolder.CommonDocuments), "Fenlerio", "Sensors");
 			}
 		}
 
@@ -860,7 +860,7 @@ namespace Fenlerio.UsbKit
 							break;
 
 						case "description":
-							this.Description = nd.FirstChild.Value.Trim();
+							this.Description = nd.InnerText.Trim();
 							break;
 
 						// Any element other than version, name or description rejects the whole

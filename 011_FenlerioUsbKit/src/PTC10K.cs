@@ -72,7 +72,7 @@ namespace Fenlerio.UsbKit
 
 		public override DeviceViewType DeviceType
 		{
-			get { return DeviceViewType.VirtualDevice; }
+			get { return DeviceViewType.TempController; }
 		}
 
 		public override string DisplayName
@@ -350,10 +350,10 @@ namespace Fenlerio.UsbKit
 		private void CreateIoFunctions()
 		{
 			// create the base settings for I/O requirements
-			m_SetT = this.CreateLogical(IoFunctionEnum.Laser, IoTypeEnum.AnalogOut, (double)0.0, (double)5.0, "Temp Set", "Sets the temperature set point via the remote set point input");
-			m_ActT = this.CreateLogical(IoFunctionEnum.Center, IoTypeEnum.AnalogIn, (double)0.0, (double)5.0, "Temp Act", "Indicates the measured temperature of the load");
-			m_SetTMon = this.CreateLogical(IoFunctionEnum.Temperature, IoTypeEnum.AnalogIn, (double)0.0, (double)5.0, "Set Monitor", "Indicates the set point monitor value from the unit");
-			m_Enabled = this.CreateLogical(IoFunctionEnum.TempEnable, IoTypeEnum.DigitalOut, false, true, "Temp Enable", "Enables or disables the temperature controller via the remote enable");
+			m_SetT = this.CreateLogical(IoFunctionEnum.TempSetpoint, IoTypeEnum.IoAnalogOut, (double)0.0, (double)5.0, "Temp Set", "Sets the temperature set point via the remote set point input");
+			m_ActT = this.CreateLogical(IoFunctionEnum.TempActualMonitor, IoTypeEnum.IoAnalogInSingleEnded, (double)0.0, (double)5.0, "Temp Act", "Indicates the measured temperature of the load");
+			m_SetTMon = this.CreateLogical(IoFunctionEnum.TempSetMonitor, IoTypeEnum.IoAnalogInSingleEnded, (double)0.0, (double)5.0, "Set Monitor", "Indicates the set point monitor value from the unit");
+			m_Enabled = this.CreateLogical(IoFunctionEnum.TempEnable, IoTypeEnum.IoDigitalOut, false, true, "Temp Enable", "Enables or disables the temperature controller via the remote enable");
 		}
 
 		#endregion
@@ -382,7 +382,7 @@ namespace Fenlerio.UsbKit
 		{
 			Img = null;
 			Assembly Asm = Assembly.GetExecutingAssembly();
-			if (ImageType == ImageTypeEnum.LargeImage)
+			if (ImageType == ImageTypeEnum.ImageFull)
 			{
 				// The stream stays open because Image.FromStream needs it for the life of the
 				// image.

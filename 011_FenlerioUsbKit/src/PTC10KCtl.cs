@@ -292,7 +292,7 @@ namespace Fenlerio.UsbKit {
 
         private void NewCalBtn_Click(object sender, EventArgs e) {
             TempSensor Sensor = new TempSensor();
-            Sensor.SensorType = SensorTypeEnum.Type_0;
+            Sensor.SensorType = SensorTypeEnum.None;
             SaveFileDialog Save = new SaveFileDialog();
             Save.AddExtension = true;
             Save.DefaultExt = TempSensor.DefaultExtension;
@@ -429,7 +429,7 @@ namespace Fenlerio.UsbKit {
             this.TrimpotInp.TabIndex = 15;
             this.TrimpotInp.Temperature = 0D;
             this.TrimpotInp.Voltage = 0D;
-            this.TrimpotInp.InputChanged += new LORDERELInputEvent(this.TrimpotInp_InputChanged);
+            this.TrimpotInp.InputChanged += new WEIInputEvent(this.TrimpotInp_InputChanged);
             // 
             // EnableSrcGrp
             // 
@@ -599,7 +599,7 @@ namespace Fenlerio.UsbKit {
             this.TLimLowInp.TabIndex = 27;
             this.TLimLowInp.Temperature = 0D;
             this.TLimLowInp.Voltage = 0D;
-            this.TLimLowInp.InputChanged += new LORDERELInputEvent(this.TLimLowInp_InputChanged);
+            this.TLimLowInp.InputChanged += new WEIInputEvent(this.TLimLowInp_InputChanged);
             // 
             // TLimHighInp
             // 
@@ -610,7 +610,7 @@ namespace Fenlerio.UsbKit {
             this.TLimHighInp.TabIndex = 26;
             this.TLimHighInp.Temperature = 0D;
             this.TLimHighInp.Voltage = 0D;
-            this.TLimHighInp.InputChanged += new LORDERELInputEvent(this.TLimHighInp_InputChanged);
+            this.TLimHighInp.InputChanged += new WEIInputEvent(this.TLimHighInp_InputChanged);
             // 
             // SetpointInp
             // 
@@ -621,7 +621,7 @@ namespace Fenlerio.UsbKit {
             this.SetpointInp.TabIndex = 25;
             this.SetpointInp.Temperature = 0D;
             this.SetpointInp.Voltage = 0D;
-            this.SetpointInp.InputChanged += new LORDERELInputEvent(this.SetpointInp_InputChanged);
+            this.SetpointInp.InputChanged += new WEIInputEvent(this.SetpointInp_InputChanged);
             // 
             // TLimLowLbl
             // 

@@ -26,7 +26,7 @@ namespace Fenlerio.UsbKit
 
             System.Reflection.Assembly executing_assembly = System.Reflection.Assembly.GetExecutingAssembly();
             System.IO.Stream ResourceStrm;
-            if (ImageType == ImageTypeEnum.LargeImage)
+            if (ImageType == ImageTypeEnum.ImageFull)
                 ResourceStrm = executing_assembly.GetManifestResourceStream(RESOURCE_IMAGE_LARGE);
             else
                 ResourceStrm = executing_assembly.GetManifestResourceStream(RESOURCE_IMAGE_SMALL);

@@ -50,10 +50,10 @@ namespace Fenlerio.UsbKit {
             return resource;
         }
         protected void CreateIoFunctions() {
-            m_Setpoint = CreateLogical(IoFunctionEnum.Setpoint, IoTypeEnum.Input, 0.0d, VSET_MAX, "Laser Setpt", "Set point value in units of PD or LD feedback depending on feedback mode");
-            m_Imon = CreateLogical(IoFunctionEnum.StateFeedback, IoTypeEnum.Output, 0.0d, VSET_MAX, "Laser IMon", "Laser diode actual current in units of amps");
-            m_Pmon = CreateLogical(IoFunctionEnum.ConditionMonitor, IoTypeEnum.Output, 0.0d, 5.0d, "Laser PMon", "Photodiode power feedback monitor");
-            m_Enable = CreateLogical(IoFunctionEnum.EnableSignal, IoTypeEnum.OnOff, false, true, "Laser Enable", "Asserts the state of the laser driver's remote enable input");
+            m_Setpoint = CreateLogical(IoFunctionEnum.LaserSetpoint, IoTypeEnum.IoAnalogOut, 0.0d, VSET_MAX, "Laser Setpt", "Set point value in units of PD or LD feedback depending on feedback mode");
+            m_Imon = CreateLogical(IoFunctionEnum.LaserCurrentMonitor, IoTypeEnum.IoAnalogInSingleEnded, 0.0d, VSET_MAX, "Laser IMon", "Laser diode actual current in units of amps");
+            m_Pmon = CreateLogical(IoFunctionEnum.LaserPowerMonitor, IoTypeEnum.IoAnalogInSingleEnded, 0.0d, 5.0d, "Laser PMon", "Photodiode power feedback monitor");
+            m_Enable = CreateLogical(IoFunctionEnum.LaserEnable, IoTypeEnum.IoDigitalOut, false, true, "Laser Enable", "Asserts the state of the laser driver's remote enable input");
         }
         private void SetUnits(LResource ior, string pUnits, string lUnits, object pVal, object lVal) {
             ior.IoNode.PhysicalUnits = pUnits;
@@ -107,7 +107,7 @@ namespace Fenlerio.UsbKit {
             get { return @"1000 mA chassis-mount laser driver"; }
         }
         public override DeviceViewType DeviceType {
-            get { return DeviceViewType.External; }
+            get { return DeviceViewType.LaserDriver; }
         }
         public override string DeviceClass {
             get { return DEVICE_CLASS; }
@@ -190,7 +190,7 @@ namespace Fenlerio.UsbKit {
         public override bool GetProductImage(out System.Drawing.Image Img, ImageTypeEnum ImageType) {
             Img = null;
             Assembly asm = Assembly.GetExecutingAssembly();
-            if (ImageType == ImageTypeEnum.Large) {
+            if (ImageType == ImageTypeEnum.ImageFull) {
                 Img = System.Drawing.Image.FromStream(asm.GetManifestResourceStream(IMAGE_LARGE));
             } else {
                 Img = System.Drawing.Image.FromStream(asm.GetManifestResourceStream(IMAGE_SMALL));

@@ -52,7 +52,7 @@ namespace Fenlerio.UsbKit
 		{
 			Img = null;
 			System.Reflection.Assembly executingAssembly = System.Reflection.Assembly.GetExecutingAssembly();
-			if (ImageType == ImageTypeEnum.Large)
+			if (ImageType == ImageTypeEnum.ImageFull)
 			{
 				Img = System.Drawing.Image.FromStream(executingAssembly.GetManifestResourceStream("Fenlerio.UsbKit.img.LDTC2-2USB-large-TC2.png"));
 			}

@@ -71,7 +71,7 @@ namespace Fenlerio.UsbKit
 		{
 			get
 			{
-				return DeviceViewType.Instrument;
+				return DeviceViewType.TempController;
 			}
 		}
 
@@ -142,9 +142,9 @@ namespace Fenlerio.UsbKit
 		/// </summary>
 		protected void CreateIoFunctions()
 		{
-			m_Setpoint = CreateLogical(IoFunctionEnum.CT_TSet, IoTypeEnum.AnalogOut, 0.0, 5.0, "Temp Set", "Temperature set point");
-			m_SetTMon = CreateLogical(IoFunctionEnum.CT_SetTMon, IoTypeEnum.AnalogIn, 0.0, 5.0, "SetT Mon", "Set point temperature monitor");
-			m_ActTMon = CreateLogical(IoFunctionEnum.CT_ActTMon, IoTypeEnum.AnalogIn, 0.0, 5.0, "ActT Mon", "Actual temperature monitor");
+			m_Setpoint = CreateLogical(IoFunctionEnum.TempSetpoint, IoTypeEnum.IoAnalogOut, 0.0, 5.0, "Temp Set", "Temperature set point");
+			m_SetTMon = CreateLogical(IoFunctionEnum.TempSetMonitor, IoTypeEnum.IoAnalogInSingleEnded, 0.0, 5.0, "SetT Mon", "Set point temperature monitor");
+			m_ActTMon = CreateLogical(IoFunctionEnum.TempActualMonitor, IoTypeEnum.IoAnalogInSingleEnded, 0.0, 5.0, "ActT Mon", "Actual temperature monitor");
 		}
 
 		private void SetUnits(LResource ior, string pUnits, string lUnits, object pVal, object lVal)
@@ -515,7 +515,7 @@ namespace Fenlerio.UsbKit
 		{
 			Img = null;
 			Assembly executingAssembly = Assembly.GetExecutingAssembly();
-			if (ImageType == ImageTypeEnum.Large)
+			if (ImageType == ImageTypeEnum.ImageFull)
 			{
 				Img = Image.FromStream(executingAssembly.GetManifestResourceStream("Fenlerio.UsbKit.LDTC-USB5large-B.png"));
 			}

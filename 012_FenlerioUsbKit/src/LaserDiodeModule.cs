@@ -91,7 +91,7 @@ namespace Fenlerio.UsbKit
             set { 
                 // Zero and negative values are both rejected.
                 if(value <= 0.0) {
-                    throw(new Exception("The PD transfer function must be >= 0."));
+                    throw(new Exception("The PD transfer function must be > 0."));
                 }
                 this.m_PDTransferFunction = value;
             }
@@ -101,7 +101,7 @@ namespace Fenlerio.UsbKit
         {
             get { return this.m_Trimpot; }
             set {
-                if(this.Trimpot < 0.0) {
+                if(value < 0.0) {
                     throw(new Exception("Trimpot value must be >= 0."));
                 }
                 this.m_Trimpot      = value;
@@ -176,7 +176,7 @@ namespace Fenlerio.UsbKit
         {
             get { return this.m_Setpoint; }
             set { 
-                if(this.m_Setpoint < 0.0) {
+                if(value < 0.0) {
                     throw(new Exception("The set point must be greater than 0."));
                 } else if(value > this.MaxSetpoint) {
                     throw(new Exception("The specified set point current is too great."));
@@ -366,7 +366,7 @@ namespace Fenlerio.UsbKit
 
         public override DeviceViewType DeviceType 
         {
-            get { return(DeviceViewType.Bench); }
+            get { return(DeviceViewType.LaserDriver); }
         }
 
         public override string DeviceClass 
@@ -496,7 +496,7 @@ namespace Fenlerio.UsbKit
         {
             Img                 = null;
             Assembly    asm     = Assembly.GetExecutingAssembly();
-            if(ImageType == ImageTypeEnum.Large) {
+            if(ImageType == ImageTypeEnum.ImageFull) {
                 Img             = Image.FromStream(asm.GetManifestResourceStream(IMAGE_LARGE));
             } else {
                 Img             = Image.FromStream(asm.GetManifestResourceStream(IMAGE_SMALL));
@@ -586,8 +586,8 @@ namespace Fenlerio.UsbKit
             //  Create LaserCurrSet I/O instance                                                                     
             m_Setpoint          = CreateLogical
                 (
-                    IoFunctionEnum.CTL_SET,
-                    IoTypeEnum.AnalogOut, 
+                    IoFunctionEnum.LaserSetpoint,
+                    IoTypeEnum.IoAnalogOut, 
                     (double) +0.0,
 					(double) +2.0,
 					"Laser Setpt",
@@ -597,8 +597,8 @@ namespace Fenlerio.UsbKit
             //Create LaserCurrMon I/O instance                                                                    
             m_Imon              = CreateLogical
                 (
-                    IoFunctionEnum.CTL_IMON, 
-                    IoTypeEnum.AnalogIn, 
+                    IoFunctionEnum.LaserCurrentMonitor, 
+                    IoTypeEnum.IoAnalogInSingleEnded, 
                     (double) +0.0,
 					(double) +2.0,
 					"Laser IMon",
@@ -606,10 +606,10 @@ namespace Fenlerio.UsbKit
 				);
             
             //  Create LaserPwrMon I/O instance                                                                    
-            m_Pmon              = CreateLogical(IoFunctionEnum.CTL_PMON, IoTypeEnum.AnalogIn, 0.0, 5.0, "Laser PMon", "Photodiode power feedback monitor");
+            m_Pmon              = CreateLogical(IoFunctionEnum.LaserPowerMonitor, IoTypeEnum.IoAnalogInSingleEnded, 0.0, 5.0, "Laser PMon", "Photodiode power feedback monitor");
 
             //  Create LaserEnable I/O instance                                                                     
-            m_Enable            = CreateLogical(IoFunctionEnum.EN_SET, IoTypeEnum.DigitalOut, false, true, "Laser Enable", "Asserts the state of the laser driver's remote enable input");
+            m_Enable            = CreateLogical(IoFunctionEnum.LaserEnable, IoTypeEnum.IoDigitalOut, false, true, "Laser Enable", "Asserts the state of the laser driver's remote enable input");
             
         }
 
@@ -786,7 +786,7 @@ namespace Fenlerio.UsbKit
 
             //Write the values to the XML
             NumberFormatInfo    NFI   = new CultureInfo("en-US", false).NumberFormat;
-            XmlDocument         Doc   = CreateXmlDocument(DEVICE_CLASS);                
+            XmlDocument         Doc   = CreateXmlDocument(DeviceClass);                
             Elt                       = Doc.DocumentElement;
 
 			Doc.DocumentElement.AppendChild(AddXmlNode(Doc, "fbmode", FBModeEnumToStr[Cfg.Mode])); 
@@ -811,7 +811,7 @@ namespace Fenlerio.UsbKit
             try {
                 // The namespace is checked before the schema so documents for other device classes
                 // are rejected cheaply.
-                if(Doc.DocumentElement.NamespaceURI != DEVICE_CLASS) {
+                if(Doc.DocumentElement.NamespaceURI != DeviceClass) {
                     return(false);
                 }
                 ResourceManager rm = new ResourceManager("Fenlerio.UsbKit.Properties.Resources", this.GetType().Assembly);

@@ -137,7 +137,7 @@ namespace Fenlerio.UsbKit
 		{
 			get
 			{
-				if (FeedbackMode == LaserFeedbackModeEnum.Current)
+				if (FeedbackMode == LaserFeedbackModeEnum.LaserModeCurrent)
 					return "A";
 				else
 					return "\u00B5A";
@@ -317,19 +317,19 @@ namespace Fenlerio.UsbKit
 		private void CreateIoFunctions()
 		{
 			// All analog channels span 0 to 5 V physically.
-			m_Setpoint = CreateLogical(IoFunctionEnum.Control, IoTypeEnum.AnalogOutput, 0.0, 5.0, "Laser Setpt", "Set point value in units of PD or LD feedback depending on feedback mode");
+			m_Setpoint = CreateLogical(IoFunctionEnum.LaserSetpoint, IoTypeEnum.IoAnalogOut, 0.0, 5.0, "Laser Setpt", "Set point value in units of PD or LD feedback depending on feedback mode");
 			
-			m_IMon = CreateLogical(IoFunctionEnum.ExpectedValue, IoTypeEnum.AnalogInput, 0.0, 5.0, "Laser IMon", "Laser diode actual current in units of amps");
+			m_IMon = CreateLogical(IoFunctionEnum.LaserCurrentMonitor, IoTypeEnum.IoAnalogInSingleEnded, 0.0, 5.0, "Laser IMon", "Laser diode actual current in units of amps");
 
-			m_PMon = CreateLogical(IoFunctionEnum.Monitor, IoTypeEnum.HighSpeedAnalogInput, 0.0, 5.0, "Laser PMon", "Photodiode power feedback monitor");
+			m_PMon = CreateLogical(IoFunctionEnum.LaserPowerMonitor, IoTypeEnum.IoAnalogInSingleEnded, 0.0, 5.0, "Laser PMon", "Photodiode power feedback monitor");
 
-			m_LMon = CreateLogical(IoFunctionEnum.LimitedValue, IoTypeEnum.HighSpeedAnalogInput, 0.0, 5.0, "Laser Limit", "Laser diode current limit monitor");
+			m_LMon = CreateLogical(IoFunctionEnum.LaserLimitMonitor, IoTypeEnum.IoAnalogInSingleEnded, 0.0, 5.0, "Laser Limit", "Laser diode current limit monitor");
 			
 			// Min and max are true and false, in that order, matching the inverted reading in
 			// LimitStatus.
-			m_LimitStatus = CreateLogical(IoFunctionEnum.LimitStatus, IoTypeEnum.DigitalInput, true, false, "Laser LStat", "Laser driver current limit status flag");
+			m_LimitStatus = CreateLogical(IoFunctionEnum.LaserLimitFlag, IoTypeEnum.IoDigitalIn, true, false, "Laser LStat", "Laser driver current limit status flag");
 			
-			m_Enable = CreateLogical(IoFunctionEnum.Enable, IoTypeEnum.DigitalOutput, false, true, "Laser Enable", "Asserts the state of the laser driver's remote enable input");
+			m_Enable = CreateLogical(IoFunctionEnum.LaserEnable, IoTypeEnum.IoDigitalOut, false, true, "Laser Enable", "Asserts the state of the laser driver's remote enable input");
 		}
 
 		/// <summary>
@@ -353,7 +353,7 @@ namespace Fenlerio.UsbKit
 
 		public override DeviceViewType DeviceType
 		{
-			get { return DeviceViewType.OutputDevice; }
+			get { return DeviceViewType.LaserDriver; }
 		}
 
 		public override string DisplayName
@@ -422,8 +422,8 @@ namespace Fenlerio.UsbKit
 			rangemap.Add(PLD12K5CHPDRange.PDRange5mA, "high");
 
 			Dictionary<LaserFeedbackModeEnum, string> fbmap = new Dictionary<LaserFeedbackModeEnum, string>();
-			fbmap.Add(LaserFeedbackModeEnum.Current, "current");
-			fbmap.Add(LaserFeedbackModeEnum.Power, "power");
+			fbmap.Add(LaserFeedbackModeEnum.LaserModeCurrent, "current");
+			fbmap.Add(LaserFeedbackModeEnum.LaserModePower, "power");
 
 			CultureInfo enUS = new CultureInfo("en-US");
 
@@ -453,8 +453,8 @@ namespace Fenlerio.UsbKit
 			rangemap.Add("low", PLD12K5CHPDRange.PDRange500uA);
 
 			Dictionary<string, LaserFeedbackModeEnum> fbmap = new Dictionary<string, LaserFeedbackModeEnum>();
-			fbmap.Add("current", LaserFeedbackModeEnum.Current);
-			fbmap.Add("power", LaserFeedbackModeEnum.Power);
+			fbmap.Add("current", LaserFeedbackModeEnum.LaserModeCurrent);
+			fbmap.Add("power", LaserFeedbackModeEnum.LaserModePower);
 
 			CultureInfo enUS = new CultureInfo("en-US");
 
@@ -561,7 +561,7 @@ namespace Fenlerio.UsbKit
 
 			Assembly assy = Assembly.GetExecutingAssembly();
             // Load image resources
-			if (ImageType == ImageTypeEnum.ImageLarge)
+			if (ImageType == ImageTypeEnum.ImageFull)
 			{
                 // Names must match embedded resource names, including the namespace prefix.
                 Img = Image.FromStream(assy.GetManifestResourceStream(IMAGE_LARGE));
@@ -596,7 +596,7 @@ namespace Fenlerio.UsbKit
 		/// </summary>
 		private void TransformIMon()
 		{
-			bool mapNodeIsNull = (m_LMon.IoNode == null);
+			bool mapNodeIsNull = (m_IMon.IoNode == null);
 			double iMonRaw = mapNodeIsNull ? 0.0d : Convert.ToDouble(m_IMon.IoNode.PhysicalValue);
 			// Example: 0.99 V / 0.198 gives 5.0 A.
 			double iMonVal = iMonRaw/0.198;

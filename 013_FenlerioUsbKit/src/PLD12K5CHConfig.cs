@@ -18,7 +18,7 @@ namespace Fenlerio.UsbKit
 
 		public PLD12K5CHConfig()
 		{
-			Feedback = LaserFeedbackModeEnum.Current;
+			Feedback = LaserFeedbackModeEnum.LaserModeCurrent;
 			PDRange = PLD12K5CHPDRange.PDRange500uA;
 			PDTransferFunction = 1.0;
 			Trimpot = 0.0;
@@ -70,7 +70,7 @@ namespace Fenlerio.UsbKit
 		{
 			get
 			{
-				if (Feedback == LaserFeedbackModeEnum.Current)
+				if (Feedback == LaserFeedbackModeEnum.LaserModeCurrent)
 					return 12.5;
 				double val = 0.0;
 
@@ -119,7 +119,7 @@ namespace Fenlerio.UsbKit
 		{
 			// Zero is accepted in current feedback because the transfer function only scales power
 			// there.
-			if (Feedback == LaserFeedbackModeEnum.Power)
+			if (Feedback == LaserFeedbackModeEnum.LaserModePower)
 			{
 				if (PDTransferFunction <= 0)
 					return false;

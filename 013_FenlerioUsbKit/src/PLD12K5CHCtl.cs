@@ -114,7 +114,7 @@ public class PLD12K5CHCtl:System.Windows.Forms.UserControl{
 		}else{
 			PDRngHighRad.Checked=true;
 		}
-		if(Config.Feedback==LaserFeedbackModeEnum.ConstantCurrent){
+		if(Config.Feedback==LaserFeedbackModeEnum.LaserModeCurrent){
 			CCRad.Checked=true;
 		}else{
 			CPRad.Checked=true;
@@ -179,7 +179,7 @@ public class PLD12K5CHCtl:System.Windows.Forms.UserControl{
 
 		if(ParentModule.ComputePower){
 			PMonPwrTxt.Text=ParentModule.CurrentToPower(ParentModule.PMon).ToString();
-			if(FBMode==LaserFeedbackModeEnum.ConstantPower){
+			if(FBMode==LaserFeedbackModeEnum.LaserModePower){
 				SetPwrTxt.Text=ParentModule.CurrentToPower(Setpoint).ToString();
 				TrimpotPwrTxt.Text=ParentModule.CurrentToPower(Trimpot).ToString();
 			}
@@ -223,7 +223,7 @@ public class PLD12K5CHCtl:System.Windows.Forms.UserControl{
 				ParentModule.FeedbackMode=value;
 			}
 			string Units="";
-			if(value==LaserFeedbackModeEnum.ConstantCurrent){
+			if(value==LaserFeedbackModeEnum.LaserModeCurrent){
 				CCRad.Checked=true;
 				SetTrimpotLbl.Text="LD Setpoint Trimpot:";
 				SetLbl.Text="LD Set:";
@@ -250,7 +250,7 @@ public class PLD12K5CHCtl:System.Windows.Forms.UserControl{
 			double rawT=UIGetTrimpotRaw();
 			// The output is switched off before the feedback mode changes.
 			EnableChk.Checked=false;
-			FBMode=LaserFeedbackModeEnum.ConstantCurrent;
+			FBMode=LaserFeedbackModeEnum.LaserModeCurrent;
 			UIUpdateTrimpot(UIGetTrimpotFromRaw(rawT),InputUpdateSource.UpdateFromMode);
 			UIUpdateSetpoint(0,InputUpdateSource.UpdateFromMode);
 		}
@@ -259,7 +259,7 @@ public class PLD12K5CHCtl:System.Windows.Forms.UserControl{
 		if(CPRad.Checked){
 			double rawT=UIGetTrimpotRaw();
 			EnableChk.Checked=false;
-			FBMode=LaserFeedbackModeEnum.ConstantPower;
+			FBMode=LaserFeedbackModeEnum.LaserModePower;
 			UIUpdateTrimpot(UIGetTrimpotFromRaw(rawT),InputUpdateSource.UpdateFromMode);
 			UIUpdateSetpoint(0,InputUpdateSource.UpdateFromMode);
 		}
@@ -268,7 +268,7 @@ public class PLD12K5CHCtl:System.Windows.Forms.UserControl{
 	private void UIUpdatePowerDisplay(){
 		// Setpoint and trimpot power apply only in constant power mode, where they are photodiode
 		// currents. The monitor power shows whenever conversion is on.
-		bool Enabled=((FBMode==LaserFeedbackModeEnum.ConstantPower) && PowerChk.Checked);
+		bool Enabled=((FBMode==LaserFeedbackModeEnum.LaserModePower) && PowerChk.Checked);
 		TrimpotPwrLbl.Visible=Enabled;
 		TrimpotPwrTxt.Visible=Enabled;
 		TrimpotPwrUnits.Visible=Enabled;
@@ -316,7 +316,7 @@ public class PLD12K5CHCtl:System.Windows.Forms.UserControl{
 	}
 
 	private double UIGetTrimpotRaw(){
-		if(FBMode==LaserFeedbackModeEnum.ConstantCurrent){
+		if(FBMode==LaserFeedbackModeEnum.LaserModeCurrent){
 			return ParentModule.CurrentToRawSet(Trimpot);
 		}else{
 			return ParentModule.PowerToRaw(Trimpot,PDRange);
@@ -324,7 +324,7 @@ public class PLD12K5CHCtl:System.Windows.Forms.UserControl{
 	}
 	
 	private double UIGetTrimpotFromRaw(double Raw){
-		if(FBMode==LaserFeedbackModeEnum.ConstantCurrent){
+		if(FBMode==LaserFeedbackModeEnum.LaserModeCurrent){
 			return ParentModule.RawSetToCurrent(Raw);
 		}else{
 			return ParentModule.RawToPower(Raw,PDRange);
@@ -332,14 +332,14 @@ public class PLD12K5CHCtl:System.Windows.Forms.UserControl{
 	}
 	
 	private void UIUpdateTrimpot(double NewVal,InputUpdateSource Reason){
-		bool PowerEnabled=((FBMode==LaserFeedbackModeEnum.ConstantPower) && PowerChk.Checked);
+		bool PowerEnabled=((FBMode==LaserFeedbackModeEnum.LaserModePower) && PowerChk.Checked);
 		// The value is rounded to three decimals so the stored value matches the N3 text.
 		NewVal=Math.Round(NewVal,3);
 		string NewValStr=NewVal.ToString("N3");
 		string SetTrimpotStr=Trimpot.ToString("N3");
 		string PowerStr=Math.Round(ParentModule.CurrentToPower(NewVal),3).ToString("N3");
 		string TrimpotPwrStr=ParentModule.CurrentToPower(Trimpot).ToString("N3");
-		string Units=(FBMode==LaserFeedbackModeEnum.ConstantPower)?"µA":"A";
+		string Units=(FBMode==LaserFeedbackModeEnum.LaserModePower)?"µA":"A";
 		
 		// Config goes through Input, and Input goes through Mode, which writes the display and the
 		// module. After an input, the setpoint is re-clamped because the trimpot is its lower
@@ -368,7 +368,7 @@ public class PLD12K5CHCtl:System.Windows.Forms.UserControl{
 			case InputUpdateSource.UpdateFromRange:
 				// The constant current conversion does not use PDRange, so a range change leaves
 				// the trimpot in amps untouched.
-				if(FBMode==LaserFeedbackModeEnum.ConstantCurrent){return;}
+				if(FBMode==LaserFeedbackModeEnum.LaserModeCurrent){return;}
 				UIUpdateTrimpot(NewVal,InputUpdateSource.UpdateFromMode);
 				break;
 		}
@@ -447,8 +447,8 @@ public class PLD12K5CHCtl:System.Windows.Forms.UserControl{
 		string SetpointStr=Setpoint.ToString("N3");
 		string PowerStr=Math.Round(ParentModule.CurrentToPower(Set),3).ToString("N3");
 		string PowerStr2=Math.Round(ParentModule.CurrentToPower(Setpoint),3).ToString("N3");
-		string Units=(FBMode==LaserFeedbackModeEnum.ConstantPower)?"µA":"A";
-		bool PowerEnabled=((FBMode==LaserFeedbackModeEnum.ConstantPower) && PowerChk.Checked);
+		string Units=(FBMode==LaserFeedbackModeEnum.LaserModePower)?"µA":"A";
+		bool PowerEnabled=((FBMode==LaserFeedbackModeEnum.LaserModePower) && PowerChk.Checked);
 		switch(Reason){
 			// The slider is not moved here because it is the source of the change.
 			case InputUpdateSource.UpdateFromSlider:
@@ -495,7 +495,7 @@ public class PLD12K5CHCtl:System.Windows.Forms.UserControl{
 			case InputUpdateSource.UpdateFromRange:
 				// In constant current mode the setpoint and its maximum do not depend on the
 				// photodiode range.
-				if(FBMode==LaserFeedbackModeEnum.ConstantCurrent){return;}
+				if(FBMode==LaserFeedbackModeEnum.LaserModeCurrent){return;}
 				SetMaxLbl.Text=ParentModule.MaxSetpoint.ToString()+" " +Units;
 				UIUpdateSetpoint(0,InputUpdateSource.UpdateFromConfig);
 				break;

@@ -69,7 +69,7 @@ namespace Fenlerio.UsbKit
 
 		override public DeviceViewType DeviceType
 		{
-			get{return DeviceViewType.NullDevice;}
+			get{return DeviceViewType.LaserDriver;}
 		}
 
 		override public string DeviceClass

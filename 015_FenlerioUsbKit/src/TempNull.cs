@@ -70,7 +70,7 @@ public override int SystemOrdinal
 
 public override DeviceViewType DeviceType
 {
-	get { return DeviceViewType.SYSTEM; }
+	get { return DeviceViewType.TempController; }
 }
 
 public override string DeviceClass
