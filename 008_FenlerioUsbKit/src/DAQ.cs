@@ -56,8 +56,7 @@ namespace Fenlerio.UsbKit
 
 				if (bIsOwner) 
 				{
-					// The owner takes the mutex a second time here, so the single ReleaseMutex in
-					// ReleaseIoLock leaves one acquisition still held until Close.
+					// The owner takes the mutex a second time here; ReleaseIoLock releases both.
 					IoLock.WaitOne(0, true);
 				}
 				else
@@ -115,6 +114,9 @@ namespace Fenlerio.UsbKit
 			// Release and close the mutex
 			if (null != IoLock)
 			{
+				// Both acquisitions are released: a mutex still owned when its handle closes keeps
+				// its name taken where the runtime does not destroy it on Close (Mono).
+				IoLock.ReleaseMutex();
 				IoLock.ReleaseMutex();
 				IoLock.Close();
 			}
