@@ -307,6 +307,7 @@ namespace Fenlerio.UsbKit
 			// only after the fit succeeds.
 			if (!ts.InvertForSHH())
 				throw new Exception("Unable to perform matrix inversion for SHH coefficients using the specified temperature pairs.");
+			ts.Bias = ibias;
 
 			return ts;
 		}
