@@ -19,6 +19,8 @@ namespace LoadLogFileCANLib
     {
         private string _logFileName = "";
         private bool _realTimeLogPlayBack = false;
+        private bool _loopPlayback = false;
+        private LoadLogWorkerThread _worker;
         private int _playbackChannel = -1;
         private bool _normalPlayback = false;
         private static ILog log = LogManager.GetLogger(System.Reflection.MethodBase.GetCurrentMethod().DeclaringType);
@@ -34,14 +36,14 @@ namespace LoadLogFileCANLib
             // Events used to signal the threads to stop and pause.
             _EventStopThread      = new ManualResetEvent(false);
             _EventThreadStopped   = new ManualResetEvent(false);
-            // PauseThread(true) resets this event and PauseThread(false) sets it. It starts in the
-            // reset state.
-            _EventPauseThread     = new ManualResetEvent(false);
+            // PauseThread(true) resets this event and PauseThread(false) sets it. It starts set, so
+            // playback runs until paused.
+            _EventPauseThread     = new ManualResetEvent(true);
 
             // Set the names and the serial number for this CAN-device
             base.Name             = Name;
-            // Runs WMI queries against drive C and the processor during construction. A failure
-            // there throws out of the constructor.
+            // Runs WMI queries against drive C and the processor during construction; where WMI
+            // can't answer, the serial number is empty.
             base.SerialNumber     = HardwareSerialNumber;
         }
 
@@ -57,7 +59,15 @@ namespace LoadLogFileCANLib
             get
             {
                 // for now just make a unique S/N using drive C and CPU info
-                return getUniqueID("C");
+                try
+                {
+                    return getUniqueID("C");
+                }
+                catch (NotImplementedException)
+                {
+                    // WMI is not implemented on this platform
+                    return string.Empty;
+                }
             }
         }
 
@@ -71,6 +81,23 @@ namespace LoadLogFileCANLib
         {
             get { return _realTimeLogPlayBack; }
             set { _realTimeLogPlayBack = value; }
+        }
+
+        /// <summary>
+        /// When set, playback starts again from the beginning of the file at its end.
+        /// </summary>
+        public bool LoopPlayback
+        {
+            get { return _loopPlayback; }
+            set { _loopPlayback = value; }
+        }
+
+        /// <summary>
+        /// How far the running or last playback got through the file, 0 to 100.
+        /// </summary>
+        public int PlaybackProgress
+        {
+            get { return _worker == null ? 0 : _worker.Progress; }
         }
 
         public int PlaybackChannel
@@ -100,9 +127,10 @@ namespace LoadLogFileCANLib
             log.Debug("Setup worker thread");
             
             // Settings are copied into the worker when the thread starts. Changing LogFileName,
-            // RealTimeLogPlayBack or PlaybackChannel afterwards does not affect a replay already
-            // running.
-            LoadLogWorkerThread ItemLoadLogWorkerThread = new LoadLogWorkerThread(CanMessageEvent, _EventStopThread, _EventPauseThread, forceCANtraceToGoOffBusHandle, _logFileName, _realTimeLogPlayBack, _playbackChannel);
+            // RealTimeLogPlayBack, PlaybackChannel or LoopPlayback afterwards does not affect a
+            // replay already running.
+            LoadLogWorkerThread ItemLoadLogWorkerThread = new LoadLogWorkerThread(CanMessageEvent, _EventStopThread, _EventPauseThread, forceCANtraceToGoOffBusHandle, _logFileName, _realTimeLogPlayBack, _playbackChannel, _loopPlayback);
+            _worker = ItemLoadLogWorkerThread;
 
             ItemLoadLogWorkerThread.Run();
         }

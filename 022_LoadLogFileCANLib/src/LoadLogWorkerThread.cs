@@ -32,6 +32,11 @@ namespace LoadLogFileCANLib
         private string _logFileName;
         private int _playbackChannel;
         private bool _realTimeLogPlayBack;
+        private bool _loopPlayback;
+
+        // for the playback progress: messages in the file and read so far in this pass
+        private int _messagesInFile;
+        private int _messagesRead;
         /// <summary>
         /// Negative while no file is open; Run resets it to -1 after closing.
         /// </summary>
@@ -58,7 +63,7 @@ namespace LoadLogFileCANLib
         /// PlaybackChannel -1 keeps each message's logged channel, 0 uses channel 0, and a positive
         /// value forces every message onto that channel as a transmitted playback frame.
         /// </summary>
-        public LoadLogWorkerThread(NewCanMsgDelegate TransmitNewCANmsgHandler, System.Threading.ManualResetEvent eventStopThread, System.Threading.ManualResetEvent eventPauseThread, ForceCANtraceToGoOffBus forceCANtraceOffBus, string LogFileName, bool RealTimeLogPlayBack, int PlaybackChannel)
+        public LoadLogWorkerThread(NewCanMsgDelegate TransmitNewCANmsgHandler, System.Threading.ManualResetEvent eventStopThread, System.Threading.ManualResetEvent eventPauseThread, ForceCANtraceToGoOffBus forceCANtraceOffBus, string LogFileName, bool RealTimeLogPlayBack, int PlaybackChannel, bool LoopPlayback)
         {
             log.Debug("Load log worker thread " + LogFileName);
 
@@ -69,6 +74,7 @@ namespace LoadLogFileCANLib
             this._logFileName = LogFileName;
             this._realTimeLogPlayBack = RealTimeLogPlayBack;
             this._playbackChannel = PlaybackChannel;
+            this._loopPlayback = LoopPlayback;
 
             // determine the log file type based on the file extension
             string logFileExtension = System.IO.Path.GetExtension(this._logFileName).ToLowerInvariant();
@@ -96,6 +102,39 @@ namespace LoadLogFileCANLib
             }
 
             return;
+        }
+
+        /// <summary>
+        /// Percentage of the file's messages played in the current pass.
+        /// </summary>
+        public int Progress
+        {
+            get { return this._messagesInFile == 0 ? 0 : (int)(100L * this._messagesRead / this._messagesInFile); }
+        }
+
+        // reads the file once to count its messages, for the playback progress
+        private int CountMessages(char[] fileName)
+        {
+            double timeStamp = 0;
+            short channel = 0;
+            int canId = 0, dlc = 0, count = 0;
+            bool isErrorFrame = false, isExtended = false, isTx = false, isRemoteFrame = false;
+            bool isFDChannel = false, isFDFormatIndicator = false, isBitRateSwitch = false, isFDErrorStateIndicator = false;
+            Byte[] data = new Byte[64];
+
+            int handle = LogWrapper.LogWrapper.CML_OpenFile(fileName, this._format, 1);
+            int errorCode = 0;
+            // frames (0) and lines that don't parse (-4) are both read steps of the playback
+            while (handle >= 0 && (errorCode == 0 || errorCode == -4))
+            {
+                errorCode = LogWrapper.LogWrapper.CML_ReadNextMessage(handle, ref timeStamp, ref channel, ref canId, ref isExtended, ref isTx, ref isRemoteFrame, ref dlc, data, ref isErrorFrame, ref isFDChannel, ref isFDFormatIndicator, ref isBitRateSwitch, ref isFDErrorStateIndicator);
+                if (errorCode == 0 || errorCode == -4)
+                {
+                    count++;
+                }
+            }
+            LogWrapper.LogWrapper.CML_CloseFile(handle);
+            return count;
         }
 
         public void Run()
@@ -126,7 +165,13 @@ namespace LoadLogFileCANLib
                 // Opening waits 200 ms before reading the file.
                 System.Threading.Thread.Sleep(200); // making sure that the hardware is ready when in playback mode
 
-                this._fileHandle = LogWrapper.LogWrapper.CML_OpenFile(this._logFileName.ToCharArray(), this._format, 1);
+                // the native call takes the name with its terminating NUL
+                char[] fileName = (this._logFileName + "\0").ToCharArray();
+                this._fileHandle = LogWrapper.LogWrapper.CML_OpenFile(fileName, this._format, 1);
+                if (this._fileHandle >= 0)
+                {
+                    this._messagesInFile = CountMessages(fileName);
+                }
 
                 // Negative handles are error codes; the loop below is skipped, so only the warning
                 // and taking the tool off the bus happen.
@@ -161,6 +206,20 @@ namespace LoadLogFileCANLib
                 while ((this._fileHandle >= 0) )
                 {
                     errorCode = LogWrapper.LogWrapper.CML_ReadNextMessage(this._fileHandle, ref timeStamp, ref channel, ref canId, ref isExtended, ref isTx, ref isRemoteFrame, ref dlc, data, ref isErrorFrame, ref isFDChannel, ref isFDFormatIndicator, ref isBitRateSwitch, ref isFDErrorStateIndicator);
+                    if (errorCode != -5)
+                    {
+                        this._messagesRead++;
+                    }
+                    // Looping starts the file again from its first message, with the real-time
+                    // offset taken anew; a file without messages isn't looped.
+                    if (errorCode == -5 && this._loopPlayback && this._messagesRead > 0)
+                    {
+                        LogWrapper.LogWrapper.CML_CloseFile(this._fileHandle);
+                        this._fileHandle = LogWrapper.LogWrapper.CML_OpenFile(fileName, this._format, 1);
+                        this._messagesRead = 0;
+                        TimeDiffErrorLastCall = 0;
+                        continue;
+                    }
                     // End of file does not return at once: setting the stop event makes the stop
                     // check after this message end the thread.
                     if (errorCode == -5)         // check for end of log file
