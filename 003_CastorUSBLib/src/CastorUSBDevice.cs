@@ -403,7 +403,7 @@ namespace CastorUSBLib
 			catch(CastorUSBHWException)
 			{
 				//Thread finish with exception; invoke unplug.
-                onDeviceUnplugged(this);
+                onDeviceUnplugged?.Invoke(this);
 				return;
 			}
             finally

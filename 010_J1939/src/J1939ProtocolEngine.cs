@@ -145,11 +145,12 @@ namespace J1939
 								}
 								case (byte)J1939ControlByteTransportProtocol.ClearToSend:
 								{
-									// A clear-to-send comes from the receiver, so its source
-									// address is the key the request-to-send used.
-									if (_multiPacketsSessionList.ContainsKey(_layer.GetKeyCMDT_SA(newMessageData.CanId_32bit, newMessageData.SoftwareChannel, newMessageData.IsTx)))
+									// A clear-to-send comes from the receiver, so its destination
+									// is the sender whose request-to-send keyed the session, and it
+									// travels the other way.
+									if (_multiPacketsSessionList.ContainsKey(_layer.GetKeyCMDT_DA(newMessageData.CanId_32bit, newMessageData.SoftwareChannel, !newMessageData.IsTx)))
 									{
-										MultiPackageSession session = this._multiPacketsSessionList[_layer.GetKeyCMDT_SA(newMessageData.CanId_32bit, newMessageData.SoftwareChannel, newMessageData.IsTx)];
+										MultiPackageSession session = this._multiPacketsSessionList[_layer.GetKeyCMDT_DA(newMessageData.CanId_32bit, newMessageData.SoftwareChannel, !newMessageData.IsTx)];
 										session.NumberOfPacketsThatCanBeSent = newMessageData.CanData[1];
 										session.NextPacketNumberToBeSent = newMessageData.CanData[2];
 										session.LastReceivedTime = Environment.TickCount;
@@ -183,7 +184,7 @@ namespace J1939
 										if (_isTransmitting == false)
 										{
 											data.IsInternal = true;
-											NewInternalCanMessageEvent((data));
+											NewInternalCanMessageEvent?.Invoke(data);
 										}
 									}
 									break;
@@ -225,7 +226,7 @@ namespace J1939
 									if (_isTransmitting == false)
 									{
 										data.IsInternal = true;
-										NewInternalCanMessageEvent((data));
+										NewInternalCanMessageEvent?.Invoke(data);
 									}
 								}
 							}
@@ -344,6 +345,7 @@ namespace J1939
 			finally
 			{
 				// Runs even on early return or exception, reopening the gate for the next send.
+				_isTransmitting = false;
 				_sendingOnGoingMutex.Set();
 			}
 		}
@@ -353,9 +355,10 @@ namespace J1939
 		{
 			if ((this.NewInternalCanMessageEvent != null) || (this.NewExternalCanMessageEvent != null))
 			{
-				// Only non-internal frames of at most 8 bytes are queued, and only when both
-				// events have handlers.
-				if ((canMessage.IsInternal == false) && (this.NewExternalCanMessageEvent != null) && (this.NewInternalCanMessageEvent != null) && (canMessage.Dlc <= 8))
+				// Only non-internal frames of at most 8 bytes are queued, and only when frames can
+				// go out: a sending engine needs the clear-to-send frames even when nobody takes
+				// reassembled messages.
+				if ((canMessage.IsInternal == false) && (this.NewExternalCanMessageEvent != null) && (canMessage.Dlc <= 8))
 				{
 					if ((_layer.GetPF(canMessage.CanId_32bit) == 0xEC) || (_layer.GetPF(canMessage.CanId_32bit) == 0xEB))
 					{

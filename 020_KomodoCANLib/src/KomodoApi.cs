@@ -108,8 +108,8 @@ namespace KomodoCANLib
         }
 
         /// <summary>
-        /// Passes the packet struct by value. The data array is marshaled as its byte contents and
-        /// num_bytes limits how many are sent.
+        /// The packet goes to the library by reference. The data array is marshaled as its byte
+        /// contents and num_bytes limits how many are sent.
         /// </summary>
         public static int km_can_async_submit(int handle, 
                                               km_can_ch_t ch, 
@@ -117,7 +117,7 @@ namespace KomodoCANLib
                                               km_can_packet_t packet, 
                                               int num_bytes, byte[] data)
         {
-            return KomodoDllApi.km_can_async_submit(handle, (int)ch, opts, packet, num_bytes, data);
+            return KomodoDllApi.km_can_async_submit(handle, (int)ch, opts, ref packet, num_bytes, data);
         }
         /// <summary>
         /// The timeout is in milliseconds. SendCan passes 0, so collect returns at once whether or

@@ -449,9 +449,9 @@ namespace KomodoCANLib
             }
             catch (Exception)
             {
-                // Called directly, so it throws NullReferenceException if no handler is attached.
-                // That exception escapes instead of the CANHardwareException below.
-                onDeviceUnplugged(this);
+                // Subscribers hear of the unplug before the CANHardwareException below reaches the
+                // caller.
+                onDeviceUnplugged?.Invoke(this);
                 throw new CANHardwareException(
                     "Error sending message, ch: " +
                     msg.SoftwareChannel.ToString() +
@@ -607,22 +607,22 @@ namespace KomodoCANLib
                             // set, ERROR_ACTIVE is reported.
                             if ((events & ((UInt32)KmCanReadEvent.KM_EVENT_CAN_BUS_STATE_PASSIVE)) > 0)
                             {
-                                tempChipInfo.CHIPSTATE = ECHIPSTATE.CHIPSTAT_ERROR_PASSIVE;
+                                tempChipInfo.CHIPSTATE = ECHIPSTATE.PASSIVE;
                             }
 
                             if ((events & ((UInt32)KmCanReadEvent.KM_EVENT_CAN_BUS_STATE_OFF)) > 0)
                             {
-                                tempChipInfo.CHIPSTATE = ECHIPSTATE.CHIPSTAT_BUSOFF;
+                                tempChipInfo.CHIPSTATE = ECHIPSTATE.BUSOFF;
                             }
 
                             if ((events & ((UInt32)KmCanReadEvent.KM_EVENT_CAN_BUS_STATE_WARNING)) > 0)
                             {
-                                tempChipInfo.CHIPSTATE = ECHIPSTATE.CHIPSTAT_ERROR_WARNING;
+                                tempChipInfo.CHIPSTATE = ECHIPSTATE.WARNING;
                             }
 
                             if ((events & ((UInt32)KmCanReadEvent.KM_EVENT_CAN_BUS_STATE_ACTIVE)) > 0)
                             {
-                                tempChipInfo.CHIPSTATE = ECHIPSTATE.CHIPSTAT_ERROR_ACTIVE;
+                                tempChipInfo.CHIPSTATE = ECHIPSTATE.ACTIVE;
                             }
 
                             tempChipInfo.CHANNEL = this.SoftwareChannel;
@@ -740,9 +740,7 @@ namespace KomodoCANLib
             catch (Exception)
             {
                 _receiveThreadRun = false;
-                // Called without a null check, so if no handler is attached the exception escapes
-                // the catch block. The finally block still runs.
-                onDeviceUnplugged(this);
+                onDeviceUnplugged?.Invoke(this);
             }
             finally
             {

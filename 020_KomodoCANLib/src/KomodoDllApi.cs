@@ -23,6 +23,12 @@ namespace KomodoCANLib
                                                  [In, Out] ref int list_length);
 
         [DllImport(@"C:\Program Files\Komodo CAN\km_api\km_api.dll")]
+        public static extern int km_find_devices(int num_devices, [Out] UInt16[] devices);
+
+        [DllImport(@"C:\Program Files\Komodo CAN\km_api\km_api.dll")]
+        public static extern int km_find_devices_ext(int num_devices, [Out] UInt16[] devices, int num_ids, [Out] UInt32[] unique_ids);
+
+        [DllImport(@"C:\Program Files\Komodo CAN\km_api\km_api.dll")]
         public static extern int km_serial_number(int handle, out UInt64 serial_num);
 
         [DllImport(@"C:\Program Files\Komodo CAN\km_api\km_api.dll")]
@@ -67,7 +73,7 @@ namespace KomodoCANLib
         /// A and 1 for B, as defined in km_can_ch_t.
         /// </summary>
         [DllImport(@"C:\Program Files\Komodo CAN\km_api\km_api.dll")]
-        public static extern int km_can_async_submit(int handle, int ch, Int32 opts, KomodoApi.km_can_packet_t packet, int num_bytes, byte[] data);
+        public static extern int km_can_async_submit(int handle, int ch, Int32 opts, ref KomodoApi.km_can_packet_t packet, int num_bytes, byte[] data);
 
         [DllImport(@"C:\Program Files\Komodo CAN\km_api\km_api.dll")]
         public static extern int km_can_async_collect(int handle, UInt32 timeout_ms, ref UInt32 timestamp);

@@ -320,13 +320,13 @@ namespace KvaserCANLib
                             // active overrides bus warning, which overrides bus off, which
                             // overrides error passive.
                             if ((status & 1u) != 0)
-                                s1.CHIPSTATE = CANLib.ECHIPSTATE.Ecs_ERROR_PASSIVE;
+                                s1.CHIPSTATE = CANLib.ECHIPSTATE.PASSIVE;
                             if ((status & 2u) != 0)
-                                s1.CHIPSTATE = CANLib.ECHIPSTATE.Ecs_BUS_OFF;
+                                s1.CHIPSTATE = CANLib.ECHIPSTATE.BUSOFF;
                             if ((status & 4u) != 0)
-                                s1.CHIPSTATE = CANLib.ECHIPSTATE.Ecs_BUS_WARNING;
+                                s1.CHIPSTATE = CANLib.ECHIPSTATE.WARNING;
                             if ((status & 8u) != 0)
-                                s1.CHIPSTATE = CANLib.ECHIPSTATE.Ecs_ERROR_ACTIVE;
+                                s1.CHIPSTATE = CANLib.ECHIPSTATE.ACTIVE;
 
                             s1.CHANNEL = this.SoftwareChannel;
 
@@ -381,9 +381,9 @@ namespace KvaserCANLib
 			catch (KvaserHWException)
 			{
 
-				// This is raised with no null check, so a hardware error with no subscriber throws
-				// from the background thread.
-				onDeviceUnplugged(this);
+				// Raised only when someone subscribed, so a hardware error ends the thread quietly
+				// otherwise.
+				onDeviceUnplugged?.Invoke(this);
 			}
 			finally
 			{
@@ -658,6 +658,21 @@ namespace KvaserCANLib
 			{
 				return possibleBitRates;
 			}
+		}
+
+		public override Boolean SupportsCanFD
+		{
+			get { return false; }
+		}
+
+		public override String[] PossibleCanFdNominalBitrates
+		{
+			get { return new String[0]; }
+		}
+
+		public override String[] PossibleCanFdDataBitrates
+		{
+			get { return new String[0]; }
 		}
 		public override String[] GetPossibleSamplingPoints(String BitRateString)
 		{

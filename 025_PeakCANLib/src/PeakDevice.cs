@@ -291,8 +291,9 @@ namespace PeakCANLib
                 m_threadsRunning++;
 
                 // Hands the event's native handle to the driver, which then signals it when frames
-                // arrive. That lets the loop below block instead of polling.
-                UInt32 iBuffer = Convert.ToUInt32(this._receiveEvent.SafeWaitHandle.DangerousGetHandle().ToInt32());
+                // arrive. The parameter holds 32 bits, which carry a Windows handle; a runtime whose
+                // handles do not fit gets the low bits, and the wait below then times out and polls.
+                UInt32 iBuffer = unchecked((UInt32)this._receiveEvent.SafeWaitHandle.DangerousGetHandle().ToInt64());
                 TPCANStatus stsResult = PCANBasic.SetValue(this._handle, TPCANParameter.PCAN_RECEIVE_EVENT, ref iBuffer, sizeof(UInt32));
                 if (stsResult != TPCANStatus.PCAN_ERROR_OK)
                     MessageBox.Show("Error reading messages, " + stsResult);
@@ -300,7 +301,7 @@ namespace PeakCANLib
                 // While this mode is selected
                 while (this._receiveThreadRun)
                 {
-                    this._receiveEvent.WaitOne();
+                    this._receiveEvent.WaitOne(50);
                     // The flag is checked again because StopListening also sets the event only to
                     // wake this thread.
                     if (this._receiveThreadRun) ReadMessages();
@@ -312,7 +313,7 @@ namespace PeakCANLib
             {
                 // Any other exception type is not caught here and ends the thread. The finally
                 // block still clears the run flag.
-                this.onDeviceUnplugged(this);
+                this.onDeviceUnplugged?.Invoke(this);
             }
             finally
             {
@@ -352,7 +353,7 @@ namespace PeakCANLib
                     // ends the loop. Other errors keep reading until the queue-empty bit is set.
                     if ((stsResult & TPCANStatus.PCAN_ERROR_BUSOFF) == TPCANStatus.PCAN_ERROR_BUSOFF)
                     {
-                        this.onDeviceUnplugged(this); 
+                        this.onDeviceUnplugged?.Invoke(this);
                         return; //get out of Function
                     }
                     else if ((stsResult & TPCANStatus.PCAN_ERROR_INITIALIZE) == TPCANStatus.PCAN_ERROR_INITIALIZE)
@@ -594,8 +595,18 @@ namespace PeakCANLib
                 drive = drive.Substring(0, drive.Length - 2);
             }
 
-            string volumeSerial = getVolumeSerial(drive);
-            string cpuID = GetProcessorID();
+            string volumeSerial;
+            string cpuID;
+            try
+            {
+                volumeSerial = getVolumeSerial(drive);
+                cpuID = GetProcessorID();
+            }
+            catch (NotImplementedException)
+            {
+                // A runtime without WMI gives no ID.
+                return string.Empty;
+            }
 
             // cpuID needs at least 13 characters, or Substring throws. With the fallback "Virtual
             // Machine" the parts are "ne" + "irtu" + serial + "ual ".

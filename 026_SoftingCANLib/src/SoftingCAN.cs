@@ -254,16 +254,16 @@ namespace SoftingCANLib
                     switch (param.Bus_state)
                     {
                         case (int)E_CAN_STATE_BUS.CAN_BUS_STATE_ERROR_ACTIVE:
-                            _info.CHIPSTATE = ECHIPSTATE.ERROR_ACTIVE;
+                            _info.CHIPSTATE = ECHIPSTATE.ACTIVE;
                             break;
                         case (int)E_CAN_STATE_BUS.CAN_BUS_STATE_ERROR_PASSIVE:
-                            _info.CHIPSTATE = ECHIPSTATE.ERROR_PASSIVE;
+                            _info.CHIPSTATE = ECHIPSTATE.PASSIVE;
                             break;
                         case (int)E_CAN_STATE_BUS.CAN_BUS_STATE_BUS_OFF:
-                            _info.CHIPSTATE = ECHIPSTATE.BUS_OFF;
+                            _info.CHIPSTATE = ECHIPSTATE.BUSOFF;
                             break;
                         default:
-                            _info.CHIPSTATE = ECHIPSTATE.UNKNOWN;
+                            _info.CHIPSTATE = ECHIPSTATE.OTHER_ERROR;
                             break;
                     }
                     if (onCANChipStateChange != null)
@@ -432,6 +432,21 @@ namespace SoftingCANLib
         public override string[] PossibleBitrates
         {
             get { return _possibleBitRates; }
+        }
+
+        public override bool SupportsCanFD
+        {
+            get { return false; }
+        }
+
+        public override string[] PossibleCanFdNominalBitrates
+        {
+            get { return new string[0]; }
+        }
+
+        public override string[] PossibleCanFdDataBitrates
+        {
+            get { return new string[0]; }
         }
 
         /// <summary>

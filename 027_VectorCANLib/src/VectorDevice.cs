@@ -436,13 +436,13 @@ namespace VectorCANLib
                                     // states set CHIPSTATE; any other status leaves the ChipInfo
                                     // default.
                                     if (receivedEvent.tagData.chipState.busStatus == XLDefine.XL_BusStatus.XL_CHIPSTAT_BUSOFF)
-                                        info.CHIPSTATE = ECHIPSTATE.CS_OFF;
+                                        info.CHIPSTATE = ECHIPSTATE.BUSOFF;
                                     if (receivedEvent.tagData.chipState.busStatus == XLDefine.XL_BusStatus.XL_CHIPSTAT_ERROR_ACTIVE)
-                                        info.CHIPSTATE = ECHIPSTATE.CS_ON;
+                                        info.CHIPSTATE = ECHIPSTATE.ACTIVE;
                                     if (receivedEvent.tagData.chipState.busStatus == XLDefine.XL_BusStatus.XL_CHIPSTAT_ERROR_PASSIVE)
-                                        info.CHIPSTATE = ECHIPSTATE.CS_WARNING;
+                                        info.CHIPSTATE = ECHIPSTATE.PASSIVE;
                                     if (receivedEvent.tagData.chipState.busStatus == XLDefine.XL_BusStatus.XL_CHIPSTAT_ERROR_WARNING)
-                                        info.CHIPSTATE = ECHIPSTATE.CS_ERROR;
+                                        info.CHIPSTATE = ECHIPSTATE.WARNING;
                                     info.CHANNEL = this.SoftwareChannel;
                                     if (onCANChipStateChange != null)
                                     {
@@ -535,6 +535,21 @@ namespace VectorCANLib
             {
                 return possibleBitRates;
             }
+        }
+
+        public override bool SupportsCanFD
+        {
+            get { return false; }
+        }
+
+        public override string[] PossibleCanFdNominalBitrates
+        {
+            get { return new string[0]; }
+        }
+
+        public override string[] PossibleCanFdDataBitrates
+        {
+            get { return new string[0]; }
         }
         /// <summary>
         /// Sampling points are returned as display strings that use a comma as the decimal
