@@ -735,6 +735,10 @@ namespace KomodoCANLib
                             tempCanData.ClearData();
                         }//End if
                     }//End while
+
+                    // The read holds the lock while it waits, and taking it straight back would
+                    // starve a SendCan waiting for it; a read timeout gives the sender its turn.
+                    Thread.Sleep(1);
                 }//End while
             }
             catch (Exception)
