@@ -9,6 +9,7 @@ namespace JALVAVEL.Windows
 	public enum HeaderSectionSortMarks
 	{
 		Non  = 0x00,
+		None = Non,
 		/// <summary>
 		/// Up has the larger value, so Up sorts after Down.
 		/// </summary>
