@@ -293,8 +293,7 @@ namespace ViewList
                 {
                     HeaderSection section = header.Sections[first + i];
                     RectangleF cell = new RectangleF(x, printRegion.Y, section.Width, printRegion.Height);
-                    format.Alignment = section.ContentAlign == HorizontalAlignment.Center ? StringAlignment.Center
-                        : section.ContentAlign == HorizontalAlignment.Right ? StringAlignment.Far : StringAlignment.Near;
+                    format.Alignment = section.TextAlignment;
                     if (line[i] != null)
                     {
                         g.DrawString(line[i], font, Brushes.Black, cell, format);

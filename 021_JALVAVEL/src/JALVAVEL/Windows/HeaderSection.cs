@@ -81,6 +81,18 @@ namespace JALVAVEL.Windows
 			set { _width = Math.Max(value, 0); Changed(); }
 		}
 
+		/// <summary>
+		/// ContentAlign as the alignment of a StringFormat, for the caption and the cells below.
+		/// </summary>
+		internal StringAlignment TextAlignment
+		{
+			get
+			{
+				return _contentAlign == HorizontalAlignment.Center ? StringAlignment.Center
+					: _contentAlign == HorizontalAlignment.Right ? StringAlignment.Far : StringAlignment.Near;
+			}
+		}
+
 		private void Changed()
 		{
 			if (owner != null)
