@@ -69,8 +69,8 @@ namespace DBCMessageLogger
         public void LogComment(string comment, LoggingSettings _loggingSettings)
         {
             // Comments written here bypass the mutex and may interleave with frames logged from
-            // other threads.
-            LogWrapper.LogWrapper.CML_LogComment(_loggingSettings.Handle, comment.ToCharArray());
+            // other threads. The native call takes the text with its terminating NUL.
+            LogWrapper.LogWrapper.CML_LogComment(_loggingSettings.Handle, (comment + "\0").ToCharArray());
         }
         /// <summary>
         /// Builds text lines for the trace: an "Id:" line with the hex id (suffix "x" for extended
@@ -146,12 +146,12 @@ namespace DBCMessageLogger
                          {}
                     }
                 }
-                return outString.ToString().ToCharArray();
+                return (outString.ToString() + "\0").ToCharArray();
             }
             catch(KeyNotFoundException)
             {}
             // An empty comment is returned when the message lookup itself fails.
-            return string.Empty.ToCharArray();
+            return "\0".ToCharArray();
         }        
     }
 }

@@ -3,6 +3,8 @@ using System.Collections.Generic;
 using System.IO;
 using System.Threading;
 using CANLib;
+using ConfXMLFileDef;
+using DBCMessageLogger;
 using LoadLogFileCANLib;
 using Xunit;
 using CML = LogWrapper.LogWrapper;
@@ -59,21 +61,24 @@ namespace LogFiles.Tests
             return (path + "\0").ToCharArray();
         }
 
+        // Writes the frames and a comment through the program's trace logger, opened as the
+        // Logging menu opens it.
         private string WriteLog(string extension, int format)
         {
             string path = Path.Combine(_dir, "trace" + extension);
             int handle = CML.CML_OpenFile(Name(path), format, CML.CML_MODE_WRITE);
             Assert.True(handle >= 0, "open for writing: " + handle);
-            Assert.Equal(0, CML.CML_LogComment(handle, "\n// Id: 123 Msg Name: Engine\n//     Speed Value: 12 rpm\0".ToCharArray()));
+            LoggingSettings settings = new LoggingSettings(_dir);
+            settings.Handle = handle;
+            FileLogger logger = new FileLogger();
+            // 32 characters: without its terminating NUL the comment picks up trailing bytes.
+            logger.LogComment("// Id: 123 Msg Name: EngineSpeed", settings);
             foreach (CanMessageData m in Frames())
             {
-                int result = m.isErrorFrame
-                    ? CML.CML_LogErrorFrame(handle, m.Time, (short)m.SoftwareChannel, m.isFDChannel, 11011001)
-                    : CML.CML_LogCanMessage(handle, m.Time, (short)m.SoftwareChannel, (int)m.CanId_29bit, m.isExtended, m.IsTx, m.isRemoteFrame,
-                        (byte)m.Dlc, m.CanData, m.isFDChannel, m.isFDFormatIndicator, m.isBitRateSwitch, m.isFDErrorStateIndicator);
-                Assert.Equal(0, result);
+                logger.LogMessage(m, settings);
             }
             Assert.Equal(0, CML.CML_CloseFile(handle));
+            Assert.Contains("// Id: 123 Msg Name: EngineSpeed", File.ReadAllLines(path));
             return path;
         }
 
