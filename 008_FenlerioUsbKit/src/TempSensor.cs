@@ -61,7 +61,7 @@ namespace Fenlerio.UsbKit
 			get
 			{
 				return Path.Combine(System.Environment.GetFolderPath(
-					System.Environment.SpecialFolder.CommonDocuments), "Northwind", "Sensors");
+					System.Environment.SpecialFolder.CommonDocuments), "Fenlerio", "Sensors");
 			}
 		}
 
@@ -307,6 +307,7 @@ namespace Fenlerio.UsbKit
 			// only after the fit succeeds.
 			if (!ts.InvertForSHH())
 				throw new Exception("Unable to perform matrix inversion for SHH coefficients using the specified temperature pairs.");
+			ts.Bias = ibias;
 
 			return ts;
 		}
@@ -860,7 +861,7 @@ namespace Fenlerio.UsbKit
 							break;
 
 						case "description":
-							this.Description = nd.FirstChild.Value.Trim();
+							this.Description = nd.InnerText.Trim();
 							break;
 
 						// Any element other than version, name or description rejects the whole

@@ -56,7 +56,11 @@ Partial Public Class frmMain
         Text = "DQI 3 Configuration and Monitoring          Version " & Application.ProductVersion
         thisProcess = Process.GetCurrentProcess()
         ' This raises the priority class of the whole process, so it applies to every thread.
-        thisProcess.PriorityClass = ProcessPriorityClass.High
+        ' Linux allows it to privileged users only; others go on at normal priority.
+        Try
+            thisProcess.PriorityClass = ProcessPriorityClass.High
+        Catch ex As System.ComponentModel.Win32Exception
+        End Try
         databaseFilename = GetDatabaseFilename()
         ' End stops the process at once, and no closing handlers run.
         If databaseFilename = "" Then
@@ -97,9 +101,9 @@ Partial Public Class frmMain
         ' selection and rebuild the whole tree through PopulateTreeList.
         If Not cboSetups.DroppedDown Then
             ' WinForms passes HandledMouseEventArgs for wheel events; setting Handled stops the
-            ' default selection change.
-            Dim mouseArgs As HandledMouseEventArgs = DirectCast(e, HandledMouseEventArgs)
-            mouseArgs.Handled = True
+            ' default selection change. Mono passes plain MouseEventArgs, with nothing to set.
+            Dim mouseArgs As HandledMouseEventArgs = TryCast(e, HandledMouseEventArgs)
+            If mouseArgs IsNot Nothing Then mouseArgs.Handled = True
         End If
     End Sub
 
