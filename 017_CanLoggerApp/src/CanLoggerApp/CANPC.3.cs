@@ -104,9 +104,8 @@ namespace CanLoggerApp
             _onLicenseExpiredDelegate = LicenseExpired;
             _DeviceUnpluggedDelegate = DeviceUnplugged;
             _statisticConverter = new StatisticConverter();
-            // _CANDevicesList is assigned in InizialiseHWSettings, which runs further down. If no
-            // earlier initialiser sets it, the send helper is handed null here and not the later
-            // list.
+            // _CANDevicesList is assigned in InizialiseHWSettings, which runs further down; the send
+            // helper is given the list there.
             _sendHelper = new SendHardwareGlue(_CANDevicesList);
             _sendHelper.ErrorHaltRequestEvent += ErrorHalt;
             _sendHelper.ErrorOccurdEvent += showErrorMessageWithInvoke;
@@ -132,6 +131,7 @@ namespace CanLoggerApp
             // hook into _sendHelper for outgoing frames.
             DeviceManager.Instance.InitializeAllDrivers();
             InizialiseHWSettings();
+            _sendHelper.SetCanDeviceList(_CANDevicesList);
             InitializeProtocolAddins();
             BindControlWithMainWindowCallbacks(ui_TraceListView);
             BindControlWithMainWindowCallbacks(ui_sendGridView);
@@ -684,9 +684,9 @@ namespace CanLoggerApp
                         ICANDataGUIInterface peakGUI = (ICANDataGUIInterface)ctrl;
                         peakGUI.SendCANBusStatistic(info);
 
-                        // Four statistic frames are made, one per channel 0 to 3, for every
-                        // control not on the trace tab. The trace tab's controls get only the
-                        // statistic info.
+                        // The four internal statistics frames (loads, standard, extended and
+                        // error frames) of the channel go to every control not on the trace tab.
+                        // The trace tab's controls get only the statistic info.
                         for (int ch = 0; ch < 4; ch++)
                         {
                             if (page.Name != "ui_tabTrace")

@@ -4,7 +4,6 @@ using System.ComponentModel;
 using System.Diagnostics;
 using System.IO;
 using CANLib;
-using Peak.Can.Basic;
 using System.Windows.Forms;
 
 namespace CanLoggerApp
@@ -302,7 +301,7 @@ namespace CanLoggerApp
             // 
             this.ui_associateDatabaseMenuItem.Name = "ui_associateDatabaseMenuItem";
             this.ui_associateDatabaseMenuItem.Text = "Associate Databases...";
-            this.ui_associateDatabaseMenuItem.Click += new System.EventHandler(this.DataBaseMenuItem_Click);
+            this.ui_associateDatabaseMenuItem.Click += new System.EventHandler(this.onAssociateDatabase);
             // 
             // ui_editMenuSeparator1
             // 
@@ -1216,7 +1215,7 @@ namespace CanLoggerApp
             // 
             this.ui_buttonAssociateDatabase.Name = "ui_buttonAssociateDatabase";
             this.ui_buttonAssociateDatabase.ToolTipText = "Associate Database";
-            this.ui_buttonAssociateDatabase.Click += new System.EventHandler(this.AssociateDatabase_Click);
+            this.ui_buttonAssociateDatabase.Click += new System.EventHandler(this.onAssociateDatabase);
             this.ui_buttonAssociateDatabase.Text = "\uF3DC";
             this.ui_buttonAssociateDatabase.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text;
             this.ui_buttonAssociateDatabase.Font = MaterialIconFont.Create(28f);
@@ -1245,7 +1244,6 @@ namespace CanLoggerApp
             // 
             this.ui_buttonnNumberBaseHex.Name = "ui_buttonnNumberBaseHex";
             this.ui_buttonnNumberBaseHex.ToolTipText = "Number Base Hexadecimal";
-            this.ui_buttonnNumberBaseHex.Click += new System.EventHandler(this.ChangeToDec);
             this.ui_buttonnNumberBaseHex.Text = "\uF7E0";
             this.ui_buttonnNumberBaseHex.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Text;
             this.ui_buttonnNumberBaseHex.Font = MaterialIconFont.Create(28f);
@@ -1575,7 +1573,6 @@ namespace CanLoggerApp
             // CanPc
             // 
             this.AutoScaleBaseSize = new System.Drawing.Size(5, 15);
-            this.AutoSize = true;
             this.BackColor = System.Drawing.SystemColors.Window;
             this.ClientSize = new System.Drawing.Size(1075, 527);
             this.Controls.Add(this.ui_tabControl);
@@ -1593,7 +1590,6 @@ namespace CanLoggerApp
             this.Name = "CanPc";
             this.StartPosition = global::CanLoggerApp.Properties.Settings.Default.cantrace_app_set_defLocation;
             this.Text = "CANtrace by RenneRa";
-            this.Closing += new System.ComponentModel.CancelEventHandler(this.canpc_Closing);
             this.FormClosing += new System.Windows.Forms.FormClosingEventHandler(this.CanPc_FormClosing);
             this.Load += new System.EventHandler(this.CanPc_Load);
             this.KeyDown += new System.Windows.Forms.KeyEventHandler(this.CanPc_KeyDown);

@@ -159,13 +159,6 @@ namespace CanLoggerApp
                                 {
                                     if (currentDevice.isActive && currentDevice.isPluggedIn)
                                     {                                        
-                                        // During normal playback, only software channel 0 is
-                                        // stopped here; the other channels are left as they are.
-                                        if (usingNormalPlayback && currentDevice.SoftwareChannel != 0)
-                                        {
-                                            continue;
-                                        }
-                                        
                                         // The order is stop listening, leave the bus, then detach
                                         // the handlers. The -= works with a new delegate instance
                                         // because delegates compare equal by target and method.
@@ -798,6 +791,12 @@ namespace CanLoggerApp
             				MessageBoxButtons.OK, MessageBoxIcon.Information,
             				MessageBoxDefaultButton.Button1, (MessageBoxOptions) 0);
 				}
+				catch (XMLParserException PError)
+				{
+					ModernMessageBox.Show(PError.Message.ToString(), "Error Opening Project",
+            				MessageBoxButtons.OK, MessageBoxIcon.Error,
+            				MessageBoxDefaultButton.Button1, (MessageBoxOptions) 0);
+				}
 			}
 
 			return;
@@ -835,7 +834,7 @@ namespace CanLoggerApp
 			{
 			    _projectFilePath = fileName;
 			    // A registry failure is only reported; the title below is still updated.
-			    Microsoft.Win32.Registry.CurrentUser.CreateSubKey(@"SOFTWARE\JalviTor Oy\CANtrace\ProjectFileName", Microsoft.Win32.RegistryKeyPermissionCheck.ReadWriteSubTree).SetValue("ProjectFileName", _projectFilePath);
+			    Microsoft.Win32.Registry.CurrentUser.CreateSubKey(@"SOFTWARE\Example Vendor\CANtrace\ProjectFileName", Microsoft.Win32.RegistryKeyPermissionCheck.ReadWriteSubTree).SetValue("ProjectFileName", _projectFilePath);
 			}
 			catch (Exception PError)
 			{

@@ -12,23 +12,14 @@ using log4net;
 using ConfigurationXMLParser;
 
 using GraphControl;
-using GraphInterface;
 using GUILib;
 using GUILib.NSTraceListView;
 using GUILib.NSDataListView;
-using GUILib.NSSendGridView;
-using GUILib.NSCANOpenGraphView;
 
 using CANLib;
-using PCANLib;
 using KvaserCANLib;
 using SoftingCANLib;
-using CanLoggerApp.Configuration;
-using CANLogConvCSVLib;
-using CANLogConvGenericMessageLib;
-using CANLogConvTRCLib;
 using LogWrapper;
-using CASTORUSBLib;
 using CANopenLibrary;
 using CanCommon;
 using System.Security.Principal;

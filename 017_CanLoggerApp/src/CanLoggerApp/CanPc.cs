@@ -6,7 +6,7 @@ using CanCommon;
 using CANLib;
 using CastorUSBLib;
 using PeakCANLib;
-using kvaserCANLib;
+using KvaserCANLib;
 using SoftingCANLib;
 using LoadLogFileCANLib;
 using DBCMessageLogger;
@@ -205,7 +205,7 @@ namespace CanLoggerApp
         /// </summary>
         private List<IDevice> _CANDevicesList;
         private onLicenseExpiredDelegate _onLicenseExpiredDelegate;
-        private DeviceUnpluggedDelegate _DeviceUnpluggedDelegate;
+        private DeviceUnplugged _DeviceUnpluggedDelegate;
         private DBCMessageLogger.DBCMessageLogger _dbcMessageLogger;
         private FileLogger _fileLogger;
         private StatisticConverter _statisticConverter;

@@ -38,7 +38,7 @@ namespace Lormetro.Util
       }
       // Only the leading '.' is replaced, so ".\data\x.dbc" becomes the project folder followed by
       // "\data\x.dbc".
-      if (filePath.StartsWith(@".\", StringComparison.Ordinal))
+      if (filePath.StartsWith(@".\", StringComparison.Ordinal) || filePath.StartsWith("./", StringComparison.Ordinal))
       {
         string projectFolder = Path.GetDirectoryName(projectPath);
         return filePath.Remove(0, 1).Insert(0, projectFolder);
