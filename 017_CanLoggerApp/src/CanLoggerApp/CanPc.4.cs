@@ -1037,7 +1037,7 @@ namespace CanLoggerApp
 
 		private void SaveDbcLoggerSettings(cantrace_config xmlConfig)
 		{
-		    xmlConfig._DBCLogger.DESTINATIONDIRECTORY = _dbcMessageLogger.DestinationDirectory;
+		    xmlConfig._DBCLogger.DESTINATIONDIRECTORY = _dbcMessageLogger.DestinationDirectory ?? string.Empty; // none chosen yet
 		    xmlConfig._DBCLogger.ISACTIVATED = _dbcMessageLogger.IsActivated;
 		    xmlConfig._DBCLogger.ISLOGGINGALLKNOWNMESSAGES = _dbcMessageLogger.IsLoggingAllKnownMessages;
 		}

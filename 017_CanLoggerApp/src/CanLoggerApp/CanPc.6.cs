@@ -201,7 +201,8 @@ namespace CanLoggerApp
         }
 
         /// <summary>
-        /// Opens a project file; a file that can't be read is reported and the program goes on.
+        /// Opens a project file; a file that can't be read or applied is reported and the program
+        /// goes on.
         /// </summary>
         private void OpenProjectFile(string fileName)
         {
@@ -211,7 +212,7 @@ namespace CanLoggerApp
                 ui_canOpenNodeScanner.ClearData();
                 OpenXmlFile(fileName);
             }
-            catch (Exception ex) when (ex is XMLParserException || ex is IOException || ex is UnauthorizedAccessException)
+            catch (Exception ex)
             {
                 log.Error("Opening project " + fileName, ex);
                 ModernMessageBox.Show("The project file \"" + fileName + "\" could not be opened:\n" + ex.Message,
