@@ -38,6 +38,8 @@ namespace CanCommon
             ui_AssocDatabases.AutoGenerateColumns = false;
 
             //Software channel list
+            // A list instance, not the designer's type, so the names go into a list of strings.
+            softwareChannelsListBindingSource.DataSource = new SoftwareChannelsList();
             softwareChannelsListBindingSource.AllowNew = false;
             for (int i = 0; i < availableChannels.Length; i++)
             {
@@ -54,6 +56,9 @@ namespace CanCommon
             // DataSource is bound only after the channel list is filled, so existing channel
             // values match entries in the combo list.
             ui_AssocDatabases.DataSource = _dataGridList;
+            // EditOnEnter may open the first cell's editor while the rows are bound, before it has
+            // the row's value; committing that empty text later would reject the row's name.
+            ui_AssocDatabases.CancelEdit();
         }
 
         /// <summary>
