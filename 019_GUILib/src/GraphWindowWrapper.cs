@@ -214,9 +214,9 @@ namespace GUILib
                 if (this._dataPresenter is DataPresenterPhysical)
                     return CANLib.ValueFormats.Physical;
                 if (this._dataPresenter is DataPresenterRawDecimal)
-                    return CANLib.ValueFormats.Raw;
+                    return CANLib.ValueFormats.RawDecimal;
                 if (this._dataPresenter is DataPresenterRawHEX)
-                    return CANLib.ValueFormats.HEX;
+                    return CANLib.ValueFormats.RawHEX;
                 if (this._dataPresenter is DataPresenterSymbolic)
                     return CANLib.ValueFormats.Symbolic;
                 return CANLib.ValueFormats.Physical;
@@ -228,9 +228,9 @@ namespace GUILib
                 _dataPresenter = null;
                 if (value == CANLib.ValueFormats.Physical)
                     _dataPresenter = new DataPresenterPhysical();
-                else if (value == CANLib.ValueFormats.Raw)
+                else if (value == CANLib.ValueFormats.RawDecimal)
                     _dataPresenter = new DataPresenterRawDecimal();
-                else if (value == CANLib.ValueFormats.HEX)
+                else if (value == CANLib.ValueFormats.RawHEX)
                     _dataPresenter = new DataPresenterRawHEX();
                 else if (value == CANLib.ValueFormats.Symbolic)
                     _dataPresenter = new DataPresenterSymbolic();

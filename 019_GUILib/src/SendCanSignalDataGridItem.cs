@@ -12,7 +12,7 @@ namespace GUILib
     /// Grid row for one sent signal. It owns a copy of the message bytes and edits the signal
     /// through physical, hex and decimal presenters.
     /// </summary>
-    public class SendCanSignalDataGridItem : SendSignal
+    public class SendCanSignalDataGridItem : CSignalObject
     {
         public DataPresenterPhysical _dataPresenterPhysical;
         public DataPresenter _dataPresenterRawHex;

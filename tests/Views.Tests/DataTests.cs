@@ -27,7 +27,7 @@ public static class Databases
 
     public static CanMessageData Frame(uint id, int channel, double time, params byte[] data)
     {
-        CanMessageData frame = new CanMessageData { CanId_32bit = id, SoftwareChannel = channel, Dlc = 8, Time = time };
+        CanMessageData frame = new CanMessageData { CanId_32bit = id, SoftwareChannel = channel, Dlc = 8, Time = time, ArriveTime = Environment.TickCount };
         data.CopyTo(frame.CanData, 0);
         return frame;
     }

@@ -13,7 +13,6 @@ using NSDataPresenter;
 using J1939;
 using CANopenLibrary;
 using DBCReader;
-using CANLibAPI;
 using System.Xml.XPath;
 
 namespace GUILib.NSDataListView
@@ -27,7 +26,7 @@ namespace GUILib.NSDataListView
         public event EventHandler FontChangedToLarge;
         public event EventHandler FontChangedToNormal;
 
-        private CanCommon.SignalConfigurationView _signalConfigurationView = new CanCommon.SignalConfigurationView(CanCommon.SignalConfigurationView.SourceView.NSDataView);
+        private CanCommon.SignalConfigurationView _signalConfigurationView = new CanCommon.SignalConfigurationView(CanCommon.SignalConfigurationView.SourceView.DataView);
         private List<DBCSignal> _SignalArrayList = new List<DBCSignal>();
 
         private string ControlName = "data";
@@ -259,7 +258,7 @@ namespace GUILib.NSDataListView
 
         private string GetFormattedPhysicalValue(CDataSignalItem data)
         {
-            data.DisplayType = ValueFormats.FORMAT_PHYSICAL;
+            data.DisplayType = ValueFormats.Physical;
             string printableValue = data.GetPrintableValue();
             long l_ValueKey;
             string retVal = string.Empty;
@@ -283,11 +282,11 @@ namespace GUILib.NSDataListView
         {
             if (numberBase == 16)
             {
-                data.DisplayType = ValueFormats.FORMAT_HEXA;
+                data.DisplayType = ValueFormats.RawHEX;
             }
             else
             {
-                data.DisplayType = ValueFormats.FORMAT_DECIMAL;
+                data.DisplayType = ValueFormats.RawDecimal;
             }
 
             string printableValue = data.GetPrintableValue();
@@ -299,7 +298,7 @@ namespace GUILib.NSDataListView
                 // signal gives 4 digits.
                 int value_length = (data.iLength + 0x3) / 4; ;
                 // The printable value is already hex text here because DisplayType was set to
-                // FORMAT_HEXA above. It is parsed back so it can be re-padded to value_length
+                // RawHEX above. It is parsed back so it can be re-padded to value_length
                 // digits.
                 ulong dataValue = Convert.ToUInt64(printableValue, 16);
                 printableValue = String.Format("0x{0:X" + value_length + "}", dataValue);

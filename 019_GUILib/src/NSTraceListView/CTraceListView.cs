@@ -506,10 +506,8 @@ namespace GUILib.NSTraceListView
                             // first row is the first row of printing
                             if (isAscending == false)
                             {
-                                // Descending order starts at FixedViewListCount, one past the last
-                                // index. GetDataAt may return null there, and MessageProsessing
-                                // skips a null entry.
-                                for (int i = _viewListBuffer.FixedViewListCount; i >= 0; i--)
+                                // Descending order starts at the last index.
+                                for (int i = _viewListBuffer.FixedViewListCount - 1; i >= 0; i--)
                                 {
                                     can_data = (CanMessageData)_viewListBuffer.GetDataAt(i, FixedView);
                                     data = GetPrintableData(i, NumberFormat);
