@@ -626,11 +626,11 @@ Partial Public Class frmMain
         Dim HandledMouseEvent As System.Windows.Forms.HandledMouseEventArgs
 
         If cboMeasurementType.DroppedDown = False Then     'if the combo box is closed...
-            ' The cast succeeds because Windows Forms raises MouseWheel with
-            ' HandledMouseEventArgs. Setting Handled to True stops a closed combo box from
-            ' changing its selection under the wheel.
-            HandledMouseEvent = CType(e, System.Windows.Forms.HandledMouseEventArgs) 'convert to a different class that has handled available
-            HandledMouseEvent.Handled = True                'set the handled flag so the event Is no longer handled
+            ' Windows Forms raises MouseWheel with HandledMouseEventArgs; Mono passes plain
+            ' MouseEventArgs, with nothing to set. Setting Handled to True stops a closed combo
+            ' box from changing its selection under the wheel.
+            HandledMouseEvent = TryCast(e, System.Windows.Forms.HandledMouseEventArgs) 'convert to a different class that has handled available
+            If HandledMouseEvent IsNot Nothing Then HandledMouseEvent.Handled = True 'set the handled flag so the event Is no longer handled
         End If
     End Sub
 
@@ -675,7 +675,7 @@ Partial Public Class frmMain
             ' Or evaluates both sides. The fixed fallback folder is preselected even if it does
             ' not exist.
             If setupFilePath = "" Or Not Directory.Exists(setupFilePath) Then
-                fbdia.SelectedPath = "C:\DQI3_Data"
+                fbdia.SelectedPath = DQI_DATA_PATH
             Else
                 fbdia.SelectedPath = setupFilePath       ' the folder is preselected based on the setupFilePath registry key
             End If
@@ -714,7 +714,7 @@ Partial Public Class frmMain
 
                     'If the setupFileName already exits, check with the user if the file should be overwritten
                     If FileExists(setupFilename) Then
-                        If MsgBox("Setup file " & setupFilename & "already exists.  Overwrite existing file?", MsgBoxStyle.YesNo) = MsgBoxResult.No Then
+                        If MsgBox("Setup file " & setupFilename & " already exists.  Overwrite existing file?", MsgBoxStyle.YesNo) = MsgBoxResult.No Then
                             Exit Sub        'If the user does not want to overwrite the setup file, exit the sub
                         End If
                     End If
