@@ -53,7 +53,7 @@ namespace CanCommon
             SignallistView.Columns.Add("Identifier", 80, HorizontalAlignment.Left);
 
             _selectOnlyMessage = onlyMessage;
-            _showInternal = false;
+            _showInternal = showInternal;
             if (_selectOnlyMessage)
             {
                 if (MessageList == null)
