@@ -164,7 +164,7 @@ namespace CanCommon
             // 
             // softwareChannelsListBindingSource
             // 
-            this.softwareChannelsListBindingSource.DataSource = typeof(SoftwareChannelsList);
+            this.softwareChannelsListBindingSource.DataSource = new SoftwareChannelsList();
             // 
             // DataBasesForm
             // 
