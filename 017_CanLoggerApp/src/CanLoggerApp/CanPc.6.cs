@@ -265,6 +265,7 @@ namespace CanLoggerApp
                     if (ctrl is ICANDataGUIInterface)
                     {
                         ((ICANDataGUIInterface)ctrl).SetLoadedConfigurationToControl(ref xmlConfig);
+                        ((ICANDataGUIInterface)ctrl).RefreshControlData();
                     }
                     if (ctrl == ScriptTextBox)
                     {
@@ -609,6 +610,8 @@ namespace CanLoggerApp
         /// </summary>
         private void ProcessNewMessage(CanMessageData canMessage)
         {
+            // The views judge how fresh a value is from when it arrived.
+            canMessage.ArriveTime = Environment.TickCount;
             if (!canMessage.IsInternal)
             {
                 _statisticCounter.CountFrame(canMessage);
