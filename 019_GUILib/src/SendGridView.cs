@@ -1376,7 +1376,6 @@ namespace GUILib
     private bool CheckBoxPaint(Int32 columnIndex, Int32 rowIndex, DataGridViewCellPaintingEventArgs e)
     {
       // Drawing Custom Checkbox
-      var test1 = new VisualStyleRenderer(VisualStyleElement.Button.CheckBox.UncheckedDisabled);
       Rectangle buttonPos = ui_senddataGridView.GetCellDisplayRectangle(columnIndex, rowIndex, false);
 
       DataGridViewCell cell = ui_senddataGridView[columnIndex, rowIndex];
@@ -1398,7 +1397,7 @@ namespace GUILib
           e.CellStyle.BackColor = ColorTranslator.FromHtml("#F2F2F2");
           e.Paint(Rectangle.Round(e.Graphics.ClipBounds), DataGridViewPaintParts.Background);
           if (cell.GetType() == typeof(DataGridViewCheckBoxCell))
-              test1.DrawBackground(e.Graphics, buttonPos);
+              new VisualStyleRenderer(VisualStyleElement.Button.CheckBox.UncheckedDisabled).DrawBackground(e.Graphics, buttonPos);
 
 
         }
