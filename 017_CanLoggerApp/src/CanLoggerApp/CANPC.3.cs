@@ -246,6 +246,8 @@ namespace CanLoggerApp
 
             ctrl.RequireChipStateEvent += guiInterface_RequireChipStateEvent;
 
+            ctrl.SetCounter(_statisticCounter);
+
             // Every control's menu starts hidden. InitializeVisibleMenuItem then shows only those
             // of the selected tab.
             ctrl.SetMenuItemVisible(false);

@@ -173,7 +173,7 @@ namespace CanLoggerApp
             {
                 return;
             }
-            _allSections[section].TabPages.Remove(page);
+            RemovePage(_allSections[section], page);
             if (!CanUseMode(_mode))
             {
                 ChangeMode(_mode == TabGridMode.Four && CanUseMode(TabGridMode.TwoVertical) ? TabGridMode.TwoVertical : TabGridMode.Single);
@@ -295,11 +295,23 @@ namespace CanLoggerApp
             TabControl source = page.Parent as TabControl;
             if (source != null)
             {
-                source.TabPages.Remove(page);
+                RemovePage(source, page);
             }
             int orderIndex = _pageOrder.IndexOf(page);
             int index = target.TabPages.Cast<TabPage>().Count(p => _pageOrder.IndexOf(p) < orderIndex);
             target.TabPages.Insert(index, page);
+        }
+
+        /// <summary>
+        /// Keeps the selection on a page that is still there (Mono leaves it past the last one).
+        /// </summary>
+        private static void RemovePage(TabControl section, TabPage page)
+        {
+            section.TabPages.Remove(page);
+            if (section.SelectedIndex >= section.TabPages.Count)
+            {
+                section.SelectedIndex = section.TabPages.Count - 1;
+            }
         }
 
         private void OnTabsChanged()

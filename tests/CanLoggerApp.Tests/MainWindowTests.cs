@@ -1,0 +1,213 @@
+using System;
+using System.Collections.Generic;
+using System.Diagnostics;
+using System.IO;
+using System.Linq;
+using System.Reflection;
+using System.Windows.Forms;
+using CANLib;
+using CanCommon;
+using CanLoggerApp;
+using ConfXMLFileDef;
+using GraphControl;
+using LoadLogFileCANLib;
+using Xunit;
+
+/// <summary>
+/// The main window (needs DISPLAY) with the sample project: a log player on software channel 0
+/// playing sample.asc, whose frames are on channel 1, and sample.dbc bound to channel 1.
+/// </summary>
+public class MainWindowTests : IDisposable
+{
+    private const BindingFlags Any = BindingFlags.Instance | BindingFlags.Static | BindingFlags.NonPublic | BindingFlags.Public;
+    private readonly string _dir = Path.Combine(Path.GetTempPath(), "CanLoggerAppTests" + Guid.NewGuid().ToString("N"));
+    private readonly List<CanPc> _forms = new List<CanPc>();
+
+    public MainWindowTests()
+    {
+        Directory.CreateDirectory(_dir);
+        foreach (string file in Directory.GetFiles(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data")))
+        {
+            File.Copy(file, Path.Combine(_dir, Path.GetFileName(file)));
+        }
+    }
+
+    public void Dispose()
+    {
+        foreach (CanPc form in _forms)
+        {
+            // Off the bus and taken as saved, so closing asks nothing.
+            Call(form, "GoOffBus");
+            Call(form, "MakeCopyOfTheActiveProject");
+            form.Close();
+        }
+        Directory.Delete(_dir, true);
+    }
+
+    private static object Get(object target, string name)
+    {
+        return typeof(CanPc).GetField(name, Any).GetValue(target);
+    }
+
+    private static object Call(object target, string name, params object[] args)
+    {
+        return typeof(CanPc).GetMethod(name, Any).Invoke(target, args);
+    }
+
+    /// <summary>
+    /// A row as the view draws it; the view is drawn first, as values show from its next paint.
+    /// </summary>
+    private static string[] Row(object view, int row)
+    {
+        ((Control)view).Refresh();
+        MethodInfo printable = view.GetType().GetMethod("GetPrintableData", Any);
+        return (string[])printable.Invoke(view, new object[] { row, 16 });
+    }
+
+    private static void Pump(int milliseconds, Func<bool> done = null)
+    {
+        Stopwatch watch = Stopwatch.StartNew();
+        while (watch.ElapsedMilliseconds < milliseconds && (done == null || !done()))
+        {
+            Application.DoEvents();
+            System.Threading.Thread.Sleep(20);
+        }
+    }
+
+    /// <summary>
+    /// Starts the window as Main leaves it: the project and the tabs=, deftab= and onbus= values
+    /// in the static fields that CanPc_Load reads.
+    /// </summary>
+    private CanPc Start(string project, string tabs = "", string defaultTab = "", string onBus = "")
+    {
+        typeof(CanPc).GetField("_cmlProjectFileName", Any).SetValue(null, project);
+        typeof(CanPc).GetField("cmdlineTabs", Any).SetValue(null, tabs);
+        typeof(CanPc).GetField("cmdlineDeftab", Any).SetValue(null, defaultTab);
+        typeof(CanPc).GetField("cmdlineOnbus", Any).SetValue(null, onBus);
+        CanPc form = new CanPc();
+        _forms.Add(form);
+        form.Show();
+        Pump(200);
+        return form;
+    }
+
+    private static cantrace_config Settings(CanPc form)
+    {
+        cantrace_config config = new cantrace_config(Path.GetTempPath());
+        Call(form, "CopySettingsToParser", config);
+        return config;
+    }
+
+    private static TabPage Page(CanPc form, string name)
+    {
+        return (TabPage)Get(form, name);
+    }
+
+    [Fact]
+    public void ProjectSavedAsOpensAgainTheSame()
+    {
+        CanPc form = Start(Path.Combine(_dir, "sample.cantrace"));
+        var devices = (List<IDevice>)Get(form, "_CANDevicesList");
+        LoadLogFileDevice player = Assert.IsType<LoadLogFileDevice>(devices[0]);
+        Assert.True(player.isActive && player.LoopPlayback && player.RealTimeLogPlayBack);
+        Assert.True(File.Exists(player.LogFileName));
+        Assert.IsType<UnAssignedDevice>(devices[1]);
+        Assert.Equal("sample", DataBasesManager.Instance.GetDatabaseName(0x100, 1));
+
+        // Layout changed before saving: side by side, statistics hidden, pause buffer resized.
+        var grid = (TabGrid)Get(form, "_tabGrid");
+        grid.SetMode(TabGridMode.TwoVertical);
+        Call(form, "ui_tabMenuItem_Click", Get(form, "ui_statisticsTabMenuItem"), EventArgs.Empty);
+        typeof(CanPc).GetField("_pauseMaxLength", Any).SetValue(form, 1234);
+        Assert.True((bool)Call(form, "ActiveProjectWasChanged"));
+        cantrace_config saved = Settings(form);
+
+        string copy = Path.Combine(_dir, "copy.cantrace");
+        Assert.True(form.SaveXmlFile(copy));
+        Assert.False((bool)Call(form, "ActiveProjectWasChanged"));
+        Assert.Contains(@".\sample.asc", File.ReadAllText(copy).Replace("./", @".\"));
+
+        CanPc again = Start(copy);
+        cantrace_config reopened = Settings(again);
+        Assert.True(saved.isSameAs(reopened));
+        Assert.Equal(TabGridMode.TwoVertical, ((TabGrid)Get(again, "_tabGrid")).Mode);
+        Assert.DoesNotContain(Page(again, "ui_tabStatistic"), (IList<TabPage>)Call(again, "ActiveTabPages"));
+        Assert.Equal(1234, Get(again, "_pauseMaxLength"));
+        Assert.Equal(copy, Get(again, "_projectFilePath"));
+    }
+
+    [Fact]
+    public void CommandLineTabsDefaultTabAndOnBusPlayTheFile()
+    {
+        CanPc form = Start(Path.Combine(_dir, "sample.cantrace"), "Trace, data,graph", "DATA", "1");
+        var shown = (IList<TabPage>)Call(form, "ActiveTabPages");
+        Assert.Equal(new[] { "ui_tabTrace", "ui_tabData", "ui_tabGraph" }, shown.Select(p => p.Name));
+        Assert.Same(Page(form, "ui_tabData"), Call(form, "SelectedDockedTab"));
+        Assert.True((bool)Get(form, "_isOnBus"));
+
+        // The player plays sample.asc in real time: the views fill as it goes.
+        var graph = (PlotControl)Get(form, "ui_graphCtrl");
+        object trace = Get(form, "ui_TraceListView");
+        object data = Get(form, "ui_dataListView");
+        Pump(5000, () => Row(data, 1)[1].EndsWith("rpm") && graph.GetDBCSignalList().All(s => s.CurrentValue > 0));
+        Assert.Equal("1", Row(trace, 0)[1]);
+        Assert.Contains(Row(trace, 0)[8], new[] { "EngineData", "VehicleData" });
+        Assert.EndsWith("rpm", Row(data, 1)[1]);
+        Assert.All(graph.GetDBCSignalList(), s => Assert.True(s.CurrentValue > 0));
+        Assert.Equal("Playing", ((ToolStripStatusLabel)Get(form, "toolStripStatusLabelPlaybackState")).Text);
+
+        Call(form, "GoOnOffBus_Click", form, EventArgs.Empty);
+        Assert.False((bool)Get(form, "_isOnBus"));
+        Assert.False(((List<IDevice>)Get(form, "_CANDevicesList"))[0].isOnBus);
+    }
+
+    [Fact]
+    public void FrameReachesEachViewAndTheStatisticsAndWaitsWhilePaused()
+    {
+        CanPc form = Start(Path.Combine(_dir, "sample.cantrace"));
+        // On the bus as far as the window goes, with no device started.
+        typeof(CanPc).GetField("_isOnBus", Any).SetValue(form, true);
+        Call(form, "SetOnOffBusControls", true);
+        CanMessageData Frame(ushort rpmRaw, double time)
+        {
+            var frame = new CanMessageData { CanId_32bit = 0x100, Dlc = 8, SoftwareChannel = 1, Time = time, TXRX = "Rx" };
+            frame.CanData[0] = (byte)rpmRaw;
+            frame.CanData[1] = (byte)(rpmRaw >> 8);
+            frame.CanData[2] = 100;
+            return frame;
+        }
+
+        Call(form, "ProcessNewMessage", Frame(4000, 0.5));
+        Pump(300);
+        object trace = Get(form, "ui_TraceListView");
+        object data = Get(form, "ui_dataListView");
+        var graph = (PlotControl)Get(form, "ui_graphCtrl");
+        Assert.Equal(new[] { "0x100", "1" }, Row(trace, 0).Take(2));
+        Call(form, "SelectTab", Page(form, "ui_tabData"));
+        Pump(1000, () => Row(data, 1)[1] == "1000 rpm");
+        Assert.Equal("1000 rpm", Row(data, 1)[1]);
+        Assert.Equal(1000, graph.GetDBCSignalList().Single(s => s.SignalName == "EngineSpeed").CurrentValue);
+        object statistics = Get(form, "ui_statisticView");
+        Call(form, "SelectTab", Page(form, "ui_tabStatistic"));
+        // Published once a second: channel 1 with its one standard frame.
+        Pump(2500, () => Row(statistics, 0) != null);
+        Assert.Equal(new[] { "1", "1" }, Row(statistics, 0).Where((cell, i) => i == 0 || i == 7));
+
+        // Paused: the views keep the old value, the buffer keeps only the newest two frames,
+        // and resuming shows them.
+        Func<double> engineSpeed = () => graph.GetDBCSignalList().Single(s => s.SignalName == "EngineSpeed").CurrentValue;
+        typeof(CanPc).GetField("_pauseMaxLength", Any).SetValue(form, 2);
+        Call(form, "PauseTrace");
+        Call(form, "ProcessNewMessage", Frame(8000, 0.6));
+        Call(form, "ProcessNewMessage", Frame(8004, 0.7));
+        Call(form, "ProcessNewMessage", Frame(8008, 0.8));
+        Pump(300);
+        Assert.Equal(1000, engineSpeed());
+        Assert.Equal(new[] { 8004, 8008 }, ((Queue<CanMessageData>)Get(form, "_pauseBuffer")).Select(f => f.CanData[0] | f.CanData[1] << 8));
+        Call(form, "ResumeTrace");
+        Assert.Equal(2002, engineSpeed());
+        Call(form, "SelectTab", Page(form, "ui_tabData"));
+        Pump(1000, () => Row(data, 1)[1] == "2002 rpm");
+        Assert.Equal("2002 rpm", Row(data, 1)[1]);
+    }
+}
