@@ -795,7 +795,8 @@ namespace CanLoggerApp
                             // A bare argument is treated as a project path. A missing file, or one
                             // with the wrong extension, throws and is caught below, which ends
                             // start-up.
-                            _cmlProjectFileName = args[i];
+                            // Kept as a full path, since the current directory changes below.
+                            _cmlProjectFileName = Path.GetFullPath(args[i]);
                             if (File.Exists(_cmlProjectFileName))
                             {
                                 string extension = Path.GetExtension(_cmlProjectFileName).ToLower();
