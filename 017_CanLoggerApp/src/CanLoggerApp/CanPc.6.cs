@@ -485,6 +485,8 @@ namespace CanLoggerApp
                         dev.onCANChipStateChange += myDevice_onCANChipStateChange;
                         dev.forceCANtraceToGoOffBusHandle += GoOffBus;
                         dev.onDeviceUnplugged += _DeviceUnpluggedDelegate;
+                        // A device read from a project finds its hardware here.
+                        dev.CheckPluggedIn();
                         dev.OpenChannel();
                         dev.GoOnBus();
                         dev.StartListening();
@@ -610,6 +612,13 @@ namespace CanLoggerApp
         /// </summary>
         private void ProcessNewMessage(CanMessageData canMessage)
         {
+            // A frame the log player plays onto a bus channel is sent there; the views see it
+            // when the adapter echoes it.
+            if (canMessage.IsPlayback)
+            {
+                _sendHelper.OnSendCanMessage(canMessage);
+                return;
+            }
             // The views judge how fresh a value is from when it arrived.
             canMessage.ArriveTime = Environment.TickCount;
             if (!canMessage.IsInternal)
