@@ -102,6 +102,7 @@ namespace CanLoggerApp
             CreateSplitMenuIcons();
 
             _onLicenseExpiredDelegate = LicenseExpired;
+            _hardwareLicense.OnLicenseExpired = _onLicenseExpiredDelegate;
             _DeviceUnpluggedDelegate = DeviceUnplugged;
             _statisticConverter = new StatisticConverter();
             // _CANDevicesList is assigned in InizialiseHWSettings, which runs further down; the send
@@ -183,6 +184,7 @@ namespace CanLoggerApp
             InformAvailableChannelsToAllControls();
             InitializeToolbarEventsFromSubmodules();
             SetFontSizeWhenOpeningCANtrace();
+            InitializeScripting();
         }
         
         #region Event Handlers and Initializer
@@ -726,10 +728,15 @@ namespace CanLoggerApp
         {
             var enableRecording = CheckLicenseStatus();
 
-            // Recording and file logging are the features the licence gates. Both are disabled
+            // File logging is the feature the licence gates. It is disabled, and turned off,
             // without a valid licence.
-            ui_ToolStripRecord.Enabled = enableRecording;
             ui_loggingEnabledMenuItem.Enabled = enableRecording;
+            if (!enableRecording)
+            {
+                LoggingToFile = false;
+            }
+            toolStripStatusLabelLicenseState.Text = enableRecording ? "Licensed" : "No license";
+            toolStripStatusLabelLicenseState.ForeColor = enableRecording ? ModernColors.Green : ModernColors.Red;
         }
         #endregion
 

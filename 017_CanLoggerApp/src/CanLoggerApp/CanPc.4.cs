@@ -258,7 +258,8 @@ namespace CanLoggerApp
 			    }
 			    else
 			    {
-			        ui_loggingEnabledMenuItem.Enabled = true;
+			        // The Logging menu's switch stays behind the licence check.
+			        ui_loggingEnabledMenuItem.Enabled = CheckLicenseStatus();
 			        if (ui_loggingEnabledMenuItem.Checked)
 			        {
 			            toolStripStatusLabelLoggingState.Text = "Active";
@@ -603,6 +604,11 @@ namespace CanLoggerApp
 		    }
 		    set
 		    {
+    		    // Without a valid licence logging to file stays off, whoever asks for it.
+    		    if (value && !CheckLicenseStatus())
+    		    {
+    		        value = false;
+    		    }
     		    if (value)
     		    {
 					toolStripStatusLabelLoggingState.Text = "Active";

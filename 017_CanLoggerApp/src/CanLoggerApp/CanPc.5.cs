@@ -145,11 +145,13 @@ namespace CanLoggerApp
         }
         private void ui_LicenseManager_Click(object sender, EventArgs e)
         {
+            // Report Bug gathers and shows the same information under its own caption.
+            string caption = sender == ui_reportBugMenuItem ? "Report Bug" : "License Manager";
             // The settings menu item is disabled while on bus, so its state is used as the on-bus
             // test; the report needs the adapters off bus.
             if (ui_canSettingsMenuItem.Enabled == false)
             {
-                ModernMessageBox.Show(this, "Please go off bus before opening License Manager", "License Manager",
+                ModernMessageBox.Show(this, "Please go off bus before opening " + caption, caption,
                         MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1, default(MessageBoxOptions));
                 return;
             }
@@ -174,14 +176,14 @@ namespace CanLoggerApp
                 string licensesInfo = "Licenses:\n";
                 // CreateSubKey opens the key if present and creates it if not, so an empty
                 // Licenses key is normal on a first run.
-                RegistryKey rk = Registry.CurrentUser.CreateSubKey(@"SOFTWARE\JalviTor Oy\CANtrace\Licenses", RegistryKeyPermissionCheck.ReadSubTree);
+                RegistryKey rk = Registry.CurrentUser.CreateSubKey(AddLicenseKey.LicensesRegistryKey, RegistryKeyPermissionCheck.ReadSubTree);
                 if (rk == null)
                 {
                     // CreateSubKey() returns null if SubKey can't be created.
                     licensesInfo += "Licenses folder in the Registry is missing\n";
                     // Only reached when the Licenses key could not be created; the parent key is
                     // read just to show where the search happened.
-                    RegistryKey searchFolder = Registry.CurrentUser.OpenSubKey(@"SOFTWARE\JalviTor Oy", RegistryKeyPermissionCheck.ReadSubTree);
+                    RegistryKey searchFolder = Registry.CurrentUser.OpenSubKey(AddLicenseKey.VendorRegistryKey, RegistryKeyPermissionCheck.ReadSubTree);
                     licensesInfo += "Searched in: " + searchFolder.Name + "\n";
                 }
                 else
@@ -233,20 +235,20 @@ namespace CanLoggerApp
                         this, 
                         osInformation + versionInfo + gitBranch + separator + licensesInfo +  separator + pluggedInHardware + separator + "Click OK to copy information to clipboard. " +
                         "If you have problems, send this to support@canvendor.example for support. Thank you.",
-                        "License Manager",
+                        caption,
                         MessageBoxButtons.OKCancel,
                         MessageBoxIcon.Question) == DialogResult.OK)
                 {
                     // The clipboard text leaves out the separators and the closing note shown in
                     // the dialog.
-                    Clipboard.SetText("License Manager Info:\n" + osInformation + versionInfo + gitBranch + "\n" + licensesInfo + "\n" + pluggedInHardware);
+                    Clipboard.SetText(caption + " Info:\n" + osInformation + versionInfo + gitBranch + "\n" + licensesInfo + "\n" + pluggedInHardware);
                 }
             }
             catch (UnauthorizedAccessException)
             {
                 ModernMessageBox.Show(this, 
                     "You must have Administrator rights to read the registry. Please log in as administrator.",
-                    "License Manager",
+                    caption,
                     MessageBoxButtons.OK,
                     MessageBoxIcon.Information,
                     MessageBoxDefaultButton.Button1,
@@ -259,7 +261,7 @@ namespace CanLoggerApp
                         "Failed to read license status." +
                         "\nPlease send below log and your operating system information to support@canvendor.example" +
                         "\nClick Yes button to copy log to clipboard.\nThank you.\n--- log ---\n" +
-                        ex.ToString(), "License Manager", MessageBoxButtons.YesNo, MessageBoxIcon.Error)
+                        ex.ToString(), caption, MessageBoxButtons.YesNo, MessageBoxIcon.Error)
                     == DialogResult.Yes)
                 {
                     // Only the exception text is copied, not the OS and version details.

@@ -284,6 +284,9 @@ namespace CanLoggerApp
             ShowTabs(shown);
             LoadTabLayout(xmlConfig);
 
+            // A project with logging active logs only behind the licence check.
+            LoggingToFile = xmlConfig.log.LoggingActive;
+
             if (xmlConfig._generalSettings.PAUSEBUFFERSIZE > 0)
             {
                 _pauseMaxLength = xmlConfig._generalSettings.PAUSEBUFFERSIZE;
@@ -501,6 +504,7 @@ namespace CanLoggerApp
             }
             _isOnBus = true;
             SetOnOffBusControls(true);
+            StartScript();
             if (errors.Length > 0)
             {
                 ModernMessageBox.Show(this, errors, "Hardware error", MessageBoxButtons.OK, MessageBoxIcon.Error);
@@ -572,6 +576,7 @@ namespace CanLoggerApp
                 UnActivateLogging();
             }
             _dbcMessageLogger.CloseFiles();
+            StopScript();
             SetOnOffBusControls(false);
         }
 
@@ -625,6 +630,7 @@ namespace CanLoggerApp
                     engine.ProcessNewCanFrame(canMessage);
                 }
             }
+            ScriptReceive(canMessage);
             lock (_pauseBuffer)
             {
                 if (isPaused)

@@ -158,6 +158,13 @@ namespace CanLoggerApp
     }
     public class AddLicenseKey : Form
     {
+        /// <summary>
+        /// The vendor's key under HKEY_CURRENT_USER, and below it the licence keys, as values
+        /// named "1" to "n". The License Manager and the licence check read them there.
+        /// </summary>
+        public const string VendorRegistryKey = "SOFTWARE\\Example Vendor";
+        public const string LicensesRegistryKey = VendorRegistryKey + "\\CANtrace\\Licenses";
+
         private System.ComponentModel.IContainer components;
         private ModernTextBox ui_licenseKeyTextBox;
         private Label ui_descriptionLabel;
@@ -173,7 +180,7 @@ namespace CanLoggerApp
         {
             try
             {
-                Microsoft.Win32.RegistryKey regkey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("SOFTWARE\\RenneRa\\CANtrace\\Licenses",
+                Microsoft.Win32.RegistryKey regkey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(LicensesRegistryKey,
                 Microsoft.Win32.RegistryKeyPermissionCheck.ReadWriteSubTree);
                 if (regkey == null)
                 {
