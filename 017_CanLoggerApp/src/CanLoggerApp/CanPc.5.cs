@@ -416,6 +416,12 @@ namespace CanLoggerApp
                         FileName = fullPath,
                         UseShellExecute = true
                     };
+                    // Mono's shell execution opens no document, so off Windows the desktop's
+                    // opener (xdg-open) is given the page.
+                    if (Environment.OSVersion.Platform == PlatformID.Unix)
+                    {
+                        psi = new System.Diagnostics.ProcessStartInfo("xdg-open", "\"" + fullPath + "\"") { UseShellExecute = false };
+                    }
                     System.Diagnostics.Process.Start(psi);
                 }
                 catch (Exception ex)

@@ -338,6 +338,11 @@ namespace CanLoggerApp
                 try
                 {
                     dev = DeviceManager.Instance.CreateDevice(vendor, aci.SERIALNUMBER, aci.INSTANCENAME);
+                    // A device made from its name finds its hardware here, or opens as unplugged.
+                    if (dev != null)
+                    {
+                        dev.CheckPluggedIn();
+                    }
                 }
                 catch (Exception ex)
                 {
@@ -489,7 +494,6 @@ namespace CanLoggerApp
                         dev.onDeviceUnplugged += _DeviceUnpluggedDelegate;
                         dev.OpenChannel();
                         dev.GoOnBus();
-                        dev.StartListening();
                         NumberOfActiveDevices++;
                     }
                     catch (Exception ex) when (ex is CANException || ex is CANHardwareException)
@@ -501,10 +505,30 @@ namespace CanLoggerApp
                     }
                 }
                 RemoveBrokenDevices(brokenDevices);
+
+                // The script runs once every channel is on bus, so it can send, and before the
+                // first frame comes in, so its receive function gets them all.
+                StartScript();
+                brokenDevices.Clear();
+                foreach (IDevice dev in _CANDevicesList.Where(d => d.isActive).ToList())
+                {
+                    try
+                    {
+                        dev.StartListening();
+                    }
+                    catch (Exception ex) when (ex is CANException || ex is CANHardwareException)
+                    {
+                        log.Error("Going on bus", ex);
+                        UnsubscribeDevice(dev);
+                        brokenDevices.Add(dev);
+                        errors += dev.Name + ": " + ex.Message + "\n";
+                        NumberOfActiveDevices--;
+                    }
+                }
+                RemoveBrokenDevices(brokenDevices);
             }
             _isOnBus = true;
             SetOnOffBusControls(true);
-            StartScript();
             if (errors.Length > 0)
             {
                 ModernMessageBox.Show(this, errors, "Hardware error", MessageBoxButtons.OK, MessageBoxIcon.Error);

@@ -166,6 +166,8 @@ namespace CanLoggerApp
                 ""
             });
             ScriptTextBox.Text = defaultScript;
+            // Mono gives a text box its own context menu, which would hide the script's menu.
+            ScriptTextBox.ContextMenu = null;
             SetScriptingState("Stopped", ModernColors.SoftBlack);
         }
 

@@ -124,6 +124,7 @@ namespace CanLoggerApp
             MaximizeBox = false;
             MinimizeBox = false;
             Name = "DbcLogSettingsForm";
+            StartPosition = FormStartPosition.CenterParent;
             ShowIcon = false;
             ShowInTaskbar = false;
             Text = "Database Logging Settings";
