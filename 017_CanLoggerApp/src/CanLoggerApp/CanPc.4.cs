@@ -301,7 +301,7 @@ namespace CanLoggerApp
     			    // ActualWritingFileName sets correct filename
     			    LoggingHelpFunctions.IncrementLogFileName(_config.log);
     				
-					_config.log.Handle = LogWrapper.LogWrapper.CML_OpenFile(_config.log.ActualWritingFileName.ToCharArray(), 1,
+					_config.log.Handle = LogWrapper.LogWrapper.CML_OpenFile((_config.log.ActualWritingFileName + "\0").ToCharArray(), 1,
 						2);
 					// A negative handle means the open failed. It is turned into
 					// FileNotFoundException so the catch below reports it.
@@ -403,7 +403,8 @@ namespace CanLoggerApp
 				        break;
 				}
 
-				_config.log.Handle = LogWrapper.LogWrapper.CML_OpenFile(_config.log.ActualWritingFileName.ToCharArray(), LogFileType, logwritemode);
+				// The native call takes the name with its terminating NUL.
+				_config.log.Handle = LogWrapper.LogWrapper.CML_OpenFile((_config.log.ActualWritingFileName + "\0").ToCharArray(), LogFileType, logwritemode);
 				if (_config.log.Handle < 0)
 				{
 				    throw new System.IO.FileNotFoundException("Error Creating log file");
