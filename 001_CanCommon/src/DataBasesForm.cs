@@ -162,7 +162,7 @@ namespace CanCommon
                             {
                                 // The filename is quoted so that a path with spaces reaches the
                                 // editor as one argument.
-                                Process.Start(new ProcessStartInfo(path + "\\dbedit.exe ", "\"" + ui_AssocDatabases.Rows[e.RowIndex].Cells["ui_DatabaseFilename"].Value.ToString() + "\""));
+                                Process.Start(new ProcessStartInfo(path + "\\dbedit.exe", "\"" + ui_AssocDatabases.Rows[e.RowIndex].Cells["ui_DatabaseFilename"].Value.ToString() + "\""));
                             }
                         }
                         else
