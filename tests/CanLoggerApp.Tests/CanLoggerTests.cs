@@ -79,8 +79,9 @@ namespace CanLoggerApp.Tests
             }
         }
 
-        // Behind the licence check (the Logging switch already on), going on bus with the log
-        // player writes each played frame to the trace file, as ASC or CSV by its extension.
+        // Logging Settings takes the trace file but leaves logging off without a licence. Behind
+        // the licence check (the Logging switch then on), going on bus with the log player writes
+        // each played frame to that file, as ASC or CSV by its extension.
         [Theory]
         [InlineData("trace.asc", @"^\s*[\d.]+\s+\d+\s+100\s+Rx\s+d\s+8\s")]
         [InlineData("trace.csv", @"^[\d.]+,\d+,(0x)?100,")]
@@ -89,10 +90,22 @@ namespace CanLoggerApp.Tests
             using (var window = new MainWindow())
             {
                 window.UseDevices(MainWindow.Player());
+                MainWindow.Answer<FileSettingsForm>(dialog =>
+                {
+                    dialog.LoggingActive.Checked = true;
+                    MainWindow.Control<TextBox>(dialog, "ui_fileNameTextBox").Text = Path.Combine(_dir, fileName);
+                    MainWindow.Control<CheckBox>(dialog, "ui_overwriteCheckBox").Checked = true;
+                    MainWindow.Control<Button>(dialog, "ui_okButton").PerformClick();
+                });
+                window.Call("LogSettingsMenu_Click", window.Form, EventArgs.Empty);
                 LoggingSettings log = window.Get<cantrace_config>("_config").log;
-                log.UserSelectedFileName = Path.Combine(_dir, fileName);
-                log.OverwriteFile = true;
-                window.Get<ToolStripMenuItem>("ui_loggingEnabledMenuItem").Checked = true;
+                Assert.Equal(Path.Combine(_dir, fileName), log.UserSelectedFileName);
+                Assert.True(log.LoggingActive);
+                Assert.False(window.Form.LoggingToFile);
+                ToolStripMenuItem loggingSwitch = window.Get<ToolStripMenuItem>("ui_loggingEnabledMenuItem");
+                Assert.False(loggingSwitch.Enabled);
+
+                loggingSwitch.Checked = true;
 
                 window.PlayToEnd();
 

@@ -2,6 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.Diagnostics;
 using System.IO;
+using System.Linq;
 using System.Reflection;
 using System.Threading;
 using System.Windows.Forms;
@@ -88,6 +89,30 @@ namespace CanLoggerApp.Tests
                 Thread.Sleep(10);
             }
             Assert(!Get<bool>("_isOnBus"), "off bus at the end of the file");
+        }
+
+        /// <summary>
+        /// Answers the next dialog of type T that the window shows: fill sets its fields and
+        /// presses a button.
+        /// </summary>
+        public static void Answer<T>(Action<T> fill) where T : Form
+        {
+            var timer = new System.Windows.Forms.Timer { Interval = 50 };
+            timer.Tick += (sender, e) =>
+            {
+                T dialog = Application.OpenForms.OfType<T>().FirstOrDefault();
+                if (dialog != null && dialog.Visible)
+                {
+                    timer.Stop();
+                    fill(dialog);
+                }
+            };
+            timer.Start();
+        }
+
+        public static TControl Control<TControl>(Form dialog, string name)
+        {
+            return (TControl)dialog.GetType().GetField(name, BindingFlags.Instance | BindingFlags.NonPublic | BindingFlags.Public).GetValue(dialog);
         }
 
         private static void Assert(bool condition, string what)
