@@ -258,7 +258,8 @@ namespace CanLoggerApp
 			    }
 			    else
 			    {
-			        ui_loggingEnabledMenuItem.Enabled = true;
+			        // The Logging menu's switch stays behind the licence check.
+			        ui_loggingEnabledMenuItem.Enabled = CheckLicenseStatus();
 			        if (ui_loggingEnabledMenuItem.Checked)
 			        {
 			            toolStripStatusLabelLoggingState.Text = "Active";
@@ -300,7 +301,7 @@ namespace CanLoggerApp
     			    // ActualWritingFileName sets correct filename
     			    LoggingHelpFunctions.IncrementLogFileName(_config.log);
     				
-					_config.log.Handle = LogWrapper.LogWrapper.CML_OpenFile(_config.log.ActualWritingFileName.ToCharArray(), 1,
+					_config.log.Handle = LogWrapper.LogWrapper.CML_OpenFile((_config.log.ActualWritingFileName + "\0").ToCharArray(), 1,
 						2);
 					// A negative handle means the open failed. It is turned into
 					// FileNotFoundException so the catch below reports it.
@@ -402,7 +403,8 @@ namespace CanLoggerApp
 				        break;
 				}
 
-				_config.log.Handle = LogWrapper.LogWrapper.CML_OpenFile(_config.log.ActualWritingFileName.ToCharArray(), LogFileType, logwritemode);
+				// The native call takes the name with its terminating NUL.
+				_config.log.Handle = LogWrapper.LogWrapper.CML_OpenFile((_config.log.ActualWritingFileName + "\0").ToCharArray(), LogFileType, logwritemode);
 				if (_config.log.Handle < 0)
 				{
 				    throw new System.IO.FileNotFoundException("Error Creating log file");
@@ -603,6 +605,11 @@ namespace CanLoggerApp
 		    }
 		    set
 		    {
+    		    // Without a valid licence logging to file stays off, whoever asks for it.
+    		    if (value && !CheckLicenseStatus())
+    		    {
+    		        value = false;
+    		    }
     		    if (value)
     		    {
 					toolStripStatusLabelLoggingState.Text = "Active";

@@ -285,6 +285,9 @@ namespace CanLoggerApp
             ShowTabs(shown);
             LoadTabLayout(xmlConfig);
 
+            // A project with logging active logs only behind the licence check.
+            LoggingToFile = xmlConfig.log.LoggingActive;
+
             if (xmlConfig._generalSettings.PAUSEBUFFERSIZE > 0)
             {
                 _pauseMaxLength = xmlConfig._generalSettings.PAUSEBUFFERSIZE;
@@ -336,6 +339,11 @@ namespace CanLoggerApp
                 try
                 {
                     dev = DeviceManager.Instance.CreateDevice(vendor, aci.SERIALNUMBER, aci.INSTANCENAME);
+                    // A device made from its name finds its hardware here, or opens as unplugged.
+                    if (dev != null)
+                    {
+                        dev.CheckPluggedIn();
+                    }
                 }
                 catch (Exception ex)
                 {
@@ -489,7 +497,6 @@ namespace CanLoggerApp
                         dev.CheckPluggedIn();
                         dev.OpenChannel();
                         dev.GoOnBus();
-                        dev.StartListening();
                         NumberOfActiveDevices++;
                     }
                     catch (Exception ex) when (ex is CANException || ex is CANHardwareException)
@@ -498,6 +505,27 @@ namespace CanLoggerApp
                         UnsubscribeDevice(dev);
                         brokenDevices.Add(dev);
                         errors += dev.Name + ": " + ex.Message + "\n";
+                    }
+                }
+                RemoveBrokenDevices(brokenDevices);
+
+                // The script runs once every channel is on bus, so it can send, and before the
+                // first frame comes in, so its receive function gets them all.
+                StartScript();
+                brokenDevices.Clear();
+                foreach (IDevice dev in _CANDevicesList.Where(d => d.isActive).ToList())
+                {
+                    try
+                    {
+                        dev.StartListening();
+                    }
+                    catch (Exception ex) when (ex is CANException || ex is CANHardwareException)
+                    {
+                        log.Error("Going on bus", ex);
+                        UnsubscribeDevice(dev);
+                        brokenDevices.Add(dev);
+                        errors += dev.Name + ": " + ex.Message + "\n";
+                        NumberOfActiveDevices--;
                     }
                 }
                 RemoveBrokenDevices(brokenDevices);
@@ -575,6 +603,7 @@ namespace CanLoggerApp
                 UnActivateLogging();
             }
             _dbcMessageLogger.CloseFiles();
+            StopScript();
             SetOnOffBusControls(false);
         }
 
@@ -637,6 +666,7 @@ namespace CanLoggerApp
                     engine.ProcessNewCanFrame(canMessage);
                 }
             }
+            ScriptReceive(canMessage);
             lock (_pauseBuffer)
             {
                 if (isPaused)
