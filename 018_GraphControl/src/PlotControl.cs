@@ -797,7 +797,8 @@ namespace GraphControl {
             var blfDefaultLogSettings = 2;
             var blfWithCompression = blfDefaultLogSettings + (_exportGraphDataView.LogSettings.CompressLogDataBLF ? BLF_COMPRESS : 0);
 
-            _logSettings.Handle = LogWrapper.CML_OpenFile(path.ToCharArray(), logType, blfWithCompression);
+            // The native call takes the name with its terminating NUL.
+            _logSettings.Handle = LogWrapper.CML_OpenFile((path + "\0").ToCharArray(), logType, blfWithCompression);
 
             // When the ring has wrapped, the older part runs from bufferPointer to the end and is
             // written first. Indexes 0 to bufferPointer - 1 follow.
