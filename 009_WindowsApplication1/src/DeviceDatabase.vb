@@ -58,11 +58,12 @@ Public Class DeviceDatabase
 
     ''' <summary>
     ''' Builds the database file from the schema and seed data that ship beside the program
-    ''' (DQI3db.sql) when there is no file yet. Returns False if it cannot be built.
+    ''' (DQI3db.sql, found from where the assembly was loaded, also when it runs from a shadow
+    ''' copy) when there is no file yet. Returns False if it cannot be built.
     ''' </summary>
     Public Function CreateDatabaseIfNonexistent(ByVal databaseFilename As String) As Boolean
         Dim dbFile As String = databaseFilename.Replace("\"c, IO.Path.DirectorySeparatorChar)
-        Dim script As String = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(DeviceDatabase).Assembly.Location), "DQI3db.sql")
+        Dim script As String = IO.Path.Combine(IO.Path.GetDirectoryName(New Uri(GetType(DeviceDatabase).Assembly.CodeBase).LocalPath), "DQI3db.sql")
 
         Try
             If IO.File.Exists(dbFile) Then Return True
