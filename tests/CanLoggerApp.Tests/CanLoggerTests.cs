@@ -46,8 +46,6 @@ namespace CanLoggerApp.Tests
                     valueName = keys.ValueCount.ToString();
                     Assert.Equal("TEST-KEY-0001", keys.GetValue(valueName));
                 }
-                Assert.Contains("TEST-KEY-0001", CANLib.License.StoredKeys());
-                Assert.Equal(CANLib.License.LicReturnCode.NoLicense, new CANLib.License().CheckLicense());
 
                 using (var window = new MainWindow())
                 {

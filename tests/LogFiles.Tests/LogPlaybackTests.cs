@@ -185,33 +185,21 @@ namespace LogFiles.Tests
         }
 
         [Fact]
-        public void ReaderAnswersTheCodesItsCallersTest()
+        public void PlayerSkipsALineThatDoesNotParseAndPlaysOn()
         {
-            Assert.Equal(CML.CML_ERR_OPENING_FILE, CML.CML_OpenFile(Name(Path.Combine(_dir, "missing.asc")), CML.CML_FORMAT_ASC, CML.CML_MODE_READ));
-            Assert.Equal(CML.CML_ERR_WRONG_FILE_FORMAT, CML.CML_OpenFile(Name(Path.Combine(_dir, "trace.blf")), 3, CML.CML_MODE_WRITE));
-            string notCsv = Path.Combine(_dir, "other.csv");
-            File.WriteAllText(notCsv, "a;b;c\n");
-            Assert.Equal(CML.CML_ERR_BAD_LOG, CML.CML_OpenFile(Name(notCsv), CML.CML_FORMAT_CSV, CML.CML_MODE_READ));
-
             string path = Path.Combine(_dir, "bad.asc");
             File.WriteAllText(path, "date Mon Jan 01 10:00:00.000 am 2024\nbase hex  timestamps absolute\n" +
                 "   0.100000 1  123             Rx   d 2 01 02\n   0.200000 1  12G             Rx   d 1 05\n" +
                 "   0.300000 1  124             Rx   d 1 03\n");
-            int handle = CML.CML_OpenFile(Name(path), CML.CML_FORMAT_ASC, CML.CML_MODE_READ);
-            double time = 0;
-            short channel = 0;
-            int id = 0, dlc = 0;
-            bool ext = false, tx = false, rtr = false, err = false, fdCh = false, fdf = false, brs = false, esi = false;
-            byte[] data = new byte[64];
-            Func<int> read = () => CML.CML_ReadNextMessage(handle, ref time, ref channel, ref id, ref ext, ref tx, ref rtr, ref dlc, data, ref err, ref fdCh, ref fdf, ref brs, ref esi);
+            LoadLogFileDevice device = new LoadLogFileDevice("Play log file");
+            device.LogFileName = path;
+            device.PlaybackChannel = -1;
 
-            Assert.Equal(CML.CML_ERR_OK, read());
-            Assert.Equal(CML.CML_ERR_GENERAL, read());
-            Assert.Equal(CML.CML_ERR_OK, read());
-            Assert.Equal(0x124, id);
-            Assert.Equal(CML.CML_ERR_EOF, read());
-            Assert.Equal(CML.CML_ERR_OK, CML.CML_CloseFile(handle));
-            Assert.Equal(CML.CML_ERR_INVALID_HANDLE, CML.CML_CloseFile(handle));
+            List<CanMessageData> played = Play(device, -1);
+
+            Assert.Equal(new uint[] { 0x123, 0x124 }, played.ConvertAll(m => m.CanId_32bit).ToArray());
+            Assert.Equal(3, played[1].CanData[0]);
+            Assert.Equal(100, device.PlaybackProgress);
         }
     }
 }

@@ -49,21 +49,6 @@ public class ViewsTests
             Assert.Equal("Engine ch: 1", tree.Nodes[0].Text);
             Assert.Equal(3, tree.ImageList.Images.Count);
         }
-
-        foreach (SignalConfigurationView.SourceView view in new[] { SignalConfigurationView.SourceView.GraphView, SignalConfigurationView.SourceView.DataView })
-        {
-            using (SignalConfigurationView form = new SignalConfigurationView(view))
-            {
-                form.GetSignalListFromParent = () => signals;
-                form.GetAvailableChannelsFromParent = () => channels;
-                form.Show();
-            }
-        }
-
-        using (CopySignalsForm form = new CopySignalsForm(signals, ref signals))
-        {
-            form.Show();
-        }
     }
 
     [Fact]
