@@ -582,15 +582,14 @@ namespace Fenlerio.UsbKit
 				if (r0 == r1 || t0 == t1)
 					return false;
   
-				this.Slope = (t1 - t0) / (r1 - r0);
-				// Offset is cleared first so that LinearVoltToTemp(r0) gives the temperature with
+				this.Slope = (r1 - r0) / (t1 - t0);
+				// Offset is cleared first so that LinearTempToVolt(t0) gives the volts with
 				// no offset. The residual below then becomes the offset.
 				this.Offset = 0;
 
-				double v = this.LinearVoltToTemp(r0);
-				// This subtracts two Celsius values and stores the result as a volt offset, so it
-				// matches LinearTempToVolt only in special cases.
-				this.Offset = t0 - v;
+				double v = this.LinearTempToVolt(t0);
+				// Both are volts: the offset makes the first pair's temperature give its volts.
+				this.Offset = r0 - v;
 
 				return true;
 			}
@@ -686,8 +685,9 @@ namespace Fenlerio.UsbKit
 			double slpA = 0;
 			double slpB = 0;
 
-			// Two pairs with the same temperature make SortedDictionary.Add throw
-			// ArgumentException. Nothing in this method catches it.
+			// Two pairs with the same temperature don't describe a thermistor.
+			if (this.Pairs[0].Temperature == this.Pairs[1].Temperature || this.Pairs[1].Temperature == this.Pairs[2].Temperature || this.Pairs[0].Temperature == this.Pairs[2].Temperature)
+				return false;
 			dict.Add(this.Pairs[0].Temperature, this.Pairs[0].Resistance);
 			dict.Add(this.Pairs[1].Temperature, this.Pairs[1].Resistance);
 			dict.Add(this.Pairs[2].Temperature, this.Pairs[2].Resistance);
@@ -697,7 +697,7 @@ namespace Fenlerio.UsbKit
 			dict.Values.CopyTo(res_pts, 0);
 
 			// These are the slopes of resistance against temperature between neighbouring sorted
-			// points. If any are equal, the division gives infinity or NaN.
+			// points.
 			slpA = (res_pts[1] - res_pts[0]) / (temps[1] - temps[0]);
 			slpB = (res_pts[2] - res_pts[1]) / (temps[2] - temps[1]);
 

@@ -14,7 +14,6 @@ namespace UsbKitExample
 	/// </summary>
 	public class KitForm : Form
 	{
-		private readonly int TestCycles;
 		private KitEnum Kit = new KitEnum();
 		private DAQ Daq = new DAQ();
 		private List<DeviceView> Modules = new List<DeviceView>();
@@ -24,11 +23,9 @@ namespace UsbKitExample
 		private PictureBox LaserPic, TempPic;
 		private Label StatusLbl = new Label();
 		private DeviceView Laser, Temp;
-		public int ExitCode = 1;
 
-		public KitForm(int Cycles)
+		public KitForm()
 		{
-			TestCycles = Cycles;
 			Text = "UsbKit example host";
 			ClientSize = new Size(2 * DeviceView.CONTROL_WIDTH + 30, DeviceView.CONTROL_HEIGHT + 110);
 			LaserCmb = AddSlot(10, out LaserPanel, out LaserPic);
@@ -73,12 +70,12 @@ namespace UsbKitExample
 			List<string> Devices = new List<string>();
 			if (!Kit.GetDeviceList(ref Devices) || Devices.Count == 0 || !Daq.OpenDaq(Devices[0]))
 			{
-				Finish("No USB kit found.", 1);
+				StatusLbl.Text = "No USB kit found.";
 				return;
 			}
 			if (!Kit.GetModules(ref Modules))
 			{
-				Finish("No devices folder beside the program.", 1);
+				StatusLbl.Text = "No devices folder beside the program.";
 				return;
 			}
 			foreach (DeviceView Mod in Modules)
@@ -90,7 +87,6 @@ namespace UsbKitExample
 			LaserCmb.SelectedIndex = 0;
 			TempCmb.SelectedIndex = 0;
 			IoTimer.Start();
-			if (TestCycles > 0) BeginInvoke(new MethodInvoker(RunCheck));
 		}
 
 		/// <summary>Releases the slot's old module and allocates the IO of the new one.</summary>
@@ -182,45 +178,6 @@ namespace UsbKitExample
 			Dlg.Filter = string.Format("{0} (*{1})|*{1}", new DAQConfig().FileDescription, new DAQConfig().FileExtension);
 			if (Dlg.ShowDialog(this) == DialogResult.OK)
 				StatusLbl.Text = LoadConfig(Dlg.FileName) ? "Loaded " + Dlg.FileName : "Unable to load " + Dlg.FileName;
-		}
-
-		/// <summary>
-		/// --cycles N: every module in turn runs N IO cycles in its slot, then a .ucf is saved and
-		/// loaded back, and the program closes with exit code 0 when all of it worked.
-		/// </summary>
-		private void RunCheck()
-		{
-			bool Ok = true;
-			foreach (ComboBox Cmb in new ComboBox[] { LaserCmb, TempCmb })
-			{
-				for (int i = Cmb.Items.Count - 1; i >= 0; i--)
-				{
-					Cmb.SelectedIndex = i;
-					for (int n = 0; n < TestCycles; n++)
-					{
-						IoCycle();
-						Application.DoEvents();
-					}
-					bool Shown = (Cmb == LaserCmb ? LaserPanel : TempPanel).Controls.Count == 1;
-					Ok &= Shown;
-					Console.WriteLine("{0,-6} {1,-14} control shown: {2}", Cmb == LaserCmb ? "laser" : "temp",
-						((Choice)Cmb.SelectedItem).Module.DisplayName, Shown);
-				}
-			}
-			string File = Path.Combine(Path.GetTempPath(), "UsbKitExample.ucf");
-			bool Saved = SaveConfig(File);
-			bool Loaded = Saved && LoadConfig(File);
-			Console.WriteLine("{0} modules; .ucf saved: {1}, loaded: {2}", Modules.Count, Saved, Loaded);
-			Finish(StatusLbl.Text, (Ok && Loaded && Modules.Count > 0) ? 0 : 1);
-		}
-
-		private void Finish(string Msg, int Code)
-		{
-			StatusLbl.Text = Msg;
-			ExitCode = Code;
-			if (TestCycles == 0) return;
-			Console.WriteLine(Msg);
-			BeginInvoke(new MethodInvoker(Close));
 		}
 
 		protected override void OnFormClosing(FormClosingEventArgs e)

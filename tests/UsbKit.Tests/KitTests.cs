@@ -3,6 +3,7 @@ using System.Collections.Generic;
 using System.Drawing;
 using System.IO;
 using System.Linq;
+using System.Windows.Forms;
 using System.Xml;
 using Fenlerio.UsbKit;
 using NationalInstruments.DAQmx;
@@ -234,6 +235,12 @@ namespace UsbKit.Tests
 			TempSensor Therm = TempSensor.CreateSensor(Pairs, 10e-6, "T10K", "thermistor");
 			TempSensor Rtd = TempSensor.CreateSensor(100.0, 3.9083e-3, -5.775e-7, 1e-3, "PT100", "rtd");
 			TempSensor Lin = TempSensor.CreateSensor(0.01, -2.7315, "LM", "linear");
+			// The editor's Linear tab fits the line through two (volts, °C) pairs.
+			TempSensor Fit = new TempSensor();
+			Fit.SensorType = SensorTypeEnum.Linear;
+			Fit.Pairs[0] = new RTPair(2.7315, 0);
+			Fit.Pairs[1] = new RTPair(3.7315, 100);
+			Assert.True(Fit.InvertForLinear());
 			TempSensor Std = TempSensor.StandardThermistorList[4];
 
 			// Thermistor: resistance times bias at the fitted points, and back.
@@ -247,7 +254,9 @@ namespace UsbKit.Tests
 			// Linear: 10 mV/K with the offset at 0 °C.
 			Assert.Equal(0.25, Lin.TempToSourceUnits(25), 6);
 			Assert.Equal(25.0, Lin.SourceUnitsToTemp(0.25), 6);
-			foreach (TempSensor S in new[] { Therm, Rtd, Lin })
+			Assert.Equal(100.0, Fit.SourceUnitsToTemp(3.7315), 6);
+			Assert.Equal(2.7315, Fit.TempToSourceUnits(0), 6);
+			foreach (TempSensor S in new[] { Therm, Rtd, Lin, Fit })
 				Assert.True(S.IsSensorValid());
 		}
 
@@ -257,10 +266,23 @@ namespace UsbKit.Tests
 			TempSensor[] Sensors = {
 				TempSensor.CreateSensor(new[] { new RTPair(32650, 0), new RTPair(10000, 25), new RTPair(3602, 50) }, 10e-6, "T10K", "thermistor"),
 				TempSensor.CreateSensor(1000.0, 3.9083e-3, -5.775e-7, 1e-3, "PT1000", "rtd"),
-				TempSensor.CreateSensor(0.01, -2.7315, "LM", "") };
+				TempSensor.CreateSensor(0.01, -2.7315, "LM", ""),
+				TempSensor.CreateSensor(new[] { new RTPair(32650, 0), new RTPair(10000, 25), new RTPair(3602, 50) }, 10e-6, "SAME", "") };
+			// A file whose pairs share a temperature is shown as invalid, not listed.
+			Sensors[3].Pairs[2].Temperature = 25;
+			List<string> Errors = new List<string>();
+			Timer Answer = new Timer { Interval = 50 };
+			Answer.Tick += delegate
+			{
+				foreach (Form F in Application.OpenForms.Cast<Form>().Where(F => F.Visible && F.Text == "Sensor Error").ToList())
+				{
+					Errors.Add(F.Text);
+					F.Close();
+				}
+			};
 			try
 			{
-				foreach (TempSensor S in Sensors)
+				foreach (TempSensor S in Sensors.Take(3))
 				{
 					string FileName = Path.Combine(TempSensor.DefaultSensorFolder, S.Name + TempSensor.DefaultExtension);
 					Assert.True(S.SaveFile(FileName));
@@ -270,12 +292,16 @@ namespace UsbKit.Tests
 					Assert.Equal(S.Name, Back.Name);
 					Assert.Equal(S.TempToSourceUnits(30), Back.TempToSourceUnits(30), 6);
 				}
+				Assert.True(Sensors[3].SaveFile(Path.Combine(TempSensor.DefaultSensorFolder, "SAME" + TempSensor.DefaultExtension)));
 				List<TempSensor> Listed = new List<TempSensor>();
+				Answer.Start();
 				Assert.True(Kit.GetSensorList(ref Listed));
 				Assert.Equal(new[] { "LM", "PT1000", "T10K" }, Listed.Select(S => S.Name).OrderBy(N => N, StringComparer.Ordinal));
+				Assert.Single(Errors);
 			}
 			finally
 			{
+				Answer.Dispose();
 				foreach (TempSensor S in Sensors)
 					File.Delete(Path.Combine(TempSensor.DefaultSensorFolder, S.Name + TempSensor.DefaultExtension));
 			}
