@@ -210,4 +210,36 @@ public class MainWindowTests : IDisposable
         Pump(1000, () => Row(data, 1)[1] == "2002 rpm");
         Assert.Equal("2002 rpm", Row(data, 1)[1]);
     }
+
+    // Two channels' receive threads hand in frames at the same time while the graph has
+    // signals: each frame reaches the views, none throws.
+    [Fact]
+    public void FramesOfTwoChannelsReachTheGraphAtOnce()
+    {
+        CanPc form = Start(Path.Combine(_dir, "sample.cantrace"));
+        typeof(CanPc).GetField("_isOnBus", Any).SetValue(form, true);
+        Call(form, "SetOnOffBusControls", true);
+        var errors = new System.Collections.Concurrent.ConcurrentQueue<Exception>();
+        var channels = new[] { 1, 2 }.Select(channel => new System.Threading.Thread(() =>
+        {
+            try
+            {
+                // The odd frames' ids are new to the graph's cache; 0x100 carries EngineSpeed.
+                for (int i = 1; i <= 2000; i++)
+                {
+                    var frame = new CanMessageData { CanId_32bit = (uint)(i % 2 == 0 ? 0x100 : 0x400 + i), Dlc = 8, SoftwareChannel = channel, Time = i * 0.001, TXRX = "Rx" };
+                    frame.CanData[0] = (byte)i;
+                    Call(form, "ProcessNewMessage", frame);
+                }
+            }
+            catch (Exception ex)
+            {
+                errors.Enqueue(ex);
+            }
+        }) { IsBackground = true }).ToList();
+        channels.ForEach(t => t.Start());
+        Assert.All(channels, t => Assert.True(t.Join(TimeSpan.FromSeconds(30))));
+        Assert.Empty(errors);
+        Assert.Equal(2000 % 256 / 4.0, ((PlotControl)Get(form, "ui_graphCtrl")).GetDBCSignalList().Single(s => s.SignalName == "EngineSpeed").CurrentValue);
+    }
 }

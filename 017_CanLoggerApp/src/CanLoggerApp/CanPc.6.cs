@@ -679,10 +679,11 @@ namespace CanLoggerApp
                     _pauseBuffer.Enqueue(canMessage);
                     return;
                 }
-            }
-            foreach (ICANDataGUIInterface view in _activeViews)
-            {
-                view.SendCANFrame(canMessage);
+                // One frame at a time reaches the views, whichever channel's thread brings it.
+                foreach (ICANDataGUIInterface view in _activeViews)
+                {
+                    view.SendCANFrame(canMessage);
+                }
             }
         }
 
