@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using System.IO;
 using System.Linq;
 using System.Reflection;
@@ -8,6 +9,7 @@ using CANLib;
 using ConfXMLFileDef;
 using KvaserCANLib;
 using Microsoft.Win32;
+using ViewList;
 using Xunit;
 
 namespace CanLoggerApp.Tests
@@ -150,6 +152,75 @@ namespace CanLoggerApp.Tests
                 script.Text = "x = 1" + Environment.NewLine + "y = (";
                 window.Call("StartScript");
                 Assert.StartsWith("Error: line 2:", window.Get<ToolStripStatusLabel>("toolStripStatusLabelScriptingState").Text);
+            }
+        }
+
+        // Frames an adapter brings in while paused wait whole in the pause buffer, though the
+        // Kvaser driver clears its frame object after each one, and reach the trace on resume.
+        [Fact]
+        public void AdaptersFramesWaitWholeWhilePaused()
+        {
+            using (var window = new MainWindow())
+            {
+                List<IDevice> adapters = OnBus(window, KvaserDriver.Instance.getDeviceList());
+                window.Call("PauseTrace");
+                var frame = new CanMessageData { CanId_32bit = 0x123, Dlc = 2, SoftwareChannel = 1 };
+                frame.CanData[1] = 0x45;
+                adapters[0].SendCan(frame);
+                Queue<CanMessageData> paused = window.Get<Queue<CanMessageData>>("_pauseBuffer");
+                Pump(() => paused.Count == 2);
+                Assert.Equal(new[] { "1 123 Tx 0045", "2 123 Rx 0045" }, Lines(paused));
+                window.Call("ResumeTrace");
+                Assert.Equal(new[] { "1 123 Tx 0045", "2 123 Rx 0045" }, TraceLines(window));
+                window.Call("GoOffBus");
+            }
+        }
+
+        /// <summary>
+        /// Puts an adapter's first two channels on software channels 1 and 2 and goes on bus as
+        /// Start does.
+        /// </summary>
+        private static List<IDevice> OnBus(MainWindow window, List<IDevice> found)
+        {
+            List<IDevice> adapters = found.Take(2).ToList();
+            for (int i = 0; i < adapters.Count; i++)
+            {
+                adapters[i].isActive = true;
+                adapters[i].SoftwareChannel = i + 1;
+            }
+            window.UseDevices(new UnAssignedDevice(), adapters[0], adapters[1]);
+            // The views of the tabs shown take the frames, as once the window has loaded.
+            window.Call("SwitchTab");
+            window.Call("GoOnOffBus_Click", window.Form, EventArgs.Empty);
+            return adapters;
+        }
+
+        private static void Pump(Func<bool> done)
+        {
+            var watch = System.Diagnostics.Stopwatch.StartNew();
+            while (!done() && watch.Elapsed < TimeSpan.FromSeconds(10))
+            {
+                Application.DoEvents();
+                System.Threading.Thread.Sleep(20);
+            }
+        }
+
+        /// <summary>
+        /// Frames as "channel id direction data", sorted.
+        /// </summary>
+        private static List<string> Lines(IEnumerable<CanMessageData> frames)
+        {
+            return frames.Select(f => f.SoftwareChannel + " " + f.CanId_32bit.ToString("X") + " " + f.TXRX + " "
+                + string.Concat(f.CanData.Take((int)f.Dlc).Select(b => b.ToString("X2")))).OrderBy(l => l).ToList();
+        }
+
+        private static List<string> TraceLines(MainWindow window)
+        {
+            object trace = window.Get<object>("ui_TraceListView");
+            var buffer = (ViewListBuffer)typeof(ViewListControl).GetField("_viewListBuffer", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(trace);
+            lock (buffer)
+            {
+                return Lines(Enumerable.Range(0, buffer.RowCount).Select(i => (CanMessageData)buffer.GetDataAt(i, false)));
             }
         }
 

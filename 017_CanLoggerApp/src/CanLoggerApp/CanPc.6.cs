@@ -676,7 +676,8 @@ namespace CanLoggerApp
                     {
                         _pauseBuffer.Dequeue();
                     }
-                    _pauseBuffer.Enqueue(canMessage);
+                    // A copy: a driver may reuse and clear its frame object after the event.
+                    _pauseBuffer.Enqueue(new CanMessageData(canMessage));
                     return;
                 }
                 // One frame at a time reaches the views, whichever channel's thread brings it.
