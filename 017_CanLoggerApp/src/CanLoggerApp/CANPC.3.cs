@@ -859,16 +859,19 @@ namespace CanLoggerApp
             }
             catch (FileNotFoundException FNFex)
             {
+                CloseSplash();
                 ModernMessageBox.Show(FNFex.Message, "File Not Found", MessageBoxButtons.OK, MessageBoxIcon.Error);
                 Application.Exit();
             }
             catch (InvalidDataException Ex)
             {
+                CloseSplash();
                 ModernMessageBox.Show(Ex.Message, "Invalid File", MessageBoxButtons.OK, MessageBoxIcon.Warning);
                 Application.Exit();
             }
             catch (Exception ex)
             {
+                CloseSplash();
                 log.Error("New exception", ex);
                 // Showing the dialog can itself throw. The inner handler then tries once more with
                 // a plainer message that also holds the second exception.
