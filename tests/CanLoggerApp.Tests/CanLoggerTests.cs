@@ -9,6 +9,8 @@ using CANLib;
 using ConfXMLFileDef;
 using KvaserCANLib;
 using Microsoft.Win32;
+using PeakCANLib;
+using SoftingCANLib;
 using ViewList;
 using Xunit;
 
@@ -172,6 +174,39 @@ namespace CanLoggerApp.Tests
                 Assert.Equal(new[] { "1 123 Tx 0045", "2 123 Rx 0045" }, Lines(paused));
                 window.Call("ResumeTrace");
                 Assert.Equal(new[] { "1 123 Tx 0045", "2 123 Rx 0045" }, TraceLines(window));
+                window.Call("GoOffBus");
+            }
+        }
+
+        // Frames a script sends at its top level are seen on the channel they are sent on: on
+        // Softing, which drops what comes in before a channel listens, and on Peak, whose echo
+        // comes back from the send itself. Frames received before the script has run wait for
+        // its receive function.
+        [Theory]
+        [InlineData("Softing")]
+        [InlineData("Peak")]
+        public void ScriptsFirstFramesAreSeenOnTheirChannel(string vendor)
+        {
+            using (var window = new MainWindow())
+            {
+                window.Get<TextBox>("ScriptTextBox").Text = string.Join(Environment.NewLine,
+                    "for i in range(2):",
+                    "    m = CanMsg()",
+                    "    m.Id = 0x300 + i",
+                    "    m.Dlc = 1",
+                    "    CANtraceAPI.Send(2, m)",
+                    "from System.Threading import Thread",
+                    "Thread.Sleep(300)",
+                    "received = []",
+                    "def receive(msg):",
+                    "    if not msg.IsTxAck:",
+                    "        received.append(msg.Id)");
+                OnBus(window, vendor == "Softing" ? SoftingDriver.Instance.getDeviceList() : PeakDriver.Instance.getDeviceList());
+                Pump(() => TraceLines(window).Count == 4);
+                Assert.Equal(new[] { "1 300 Rx 00", "1 301 Rx 00", "2 300 Tx 00", "2 301 Tx 00" }, TraceLines(window));
+                var received = ((System.Collections.IEnumerable)window.Get<Microsoft.Scripting.Hosting.ScriptScope>("_scriptScope")
+                    .GetVariable("received")).Cast<object>().Select(Convert.ToInt32);
+                Assert.Equal(new[] { 0x300, 0x301 }, received);
                 window.Call("GoOffBus");
             }
         }

@@ -18,8 +18,9 @@ namespace CanLoggerApp
 
         public void Send(int channel, CanMsg canMsg)
         {
-            // An out-of-range channel throws ArgumentOutOfRangeException, and the message's own
-            // Channel property is not used here.
+            // An out-of-range channel throws ArgumentOutOfRangeException. The message takes the
+            // channel it is sent on.
+            canMsg.Channel = channel;
             _deviceList[channel].SendCan(canMsg.getData());
         }
     }

@@ -477,6 +477,9 @@ namespace CanLoggerApp
             var brokenDevices = new List<IDevice>();
             string errors = "";
             NumberOfActiveDevices = 0;
+            // Frames that come in before the script has run wait for it in ScriptReceive, so its
+            // receive function gets them all.
+            lock (_scriptLock)
             lock (_CANDevicesList)
             {
                 foreach (IDevice dev in _CANDevicesList)
@@ -509,9 +512,6 @@ namespace CanLoggerApp
                 }
                 RemoveBrokenDevices(brokenDevices);
 
-                // The script runs once every channel is on bus, so it can send, and before the
-                // first frame comes in, so its receive function gets them all.
-                StartScript();
                 brokenDevices.Clear();
                 foreach (IDevice dev in _CANDevicesList.Where(d => d.isActive).ToList())
                 {
@@ -529,9 +529,12 @@ namespace CanLoggerApp
                     }
                 }
                 RemoveBrokenDevices(brokenDevices);
+                _isOnBus = true;
+                SetOnOffBusControls(true);
+                // The script runs once every channel is on bus and listening and the views are
+                // set for the run, so the frames it sends are seen.
+                StartScript();
             }
-            _isOnBus = true;
-            SetOnOffBusControls(true);
             if (errors.Length > 0)
             {
                 ModernMessageBox.Show(this, errors, "Hardware error", MessageBoxButtons.OK, MessageBoxIcon.Error);

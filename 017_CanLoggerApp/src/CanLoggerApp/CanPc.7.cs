@@ -227,12 +227,12 @@ namespace CanLoggerApp
 
         /// <summary>
         /// Hands a received frame, as a copy, to the script's receive function. The first error
-        /// it raises is shown and ends the calls until the next start. Runs on the device's
-        /// thread.
+        /// it raises is shown and ends the calls until the next start. A frame that comes in
+        /// while the script starts waits for it. Runs on the device's thread.
         /// </summary>
         private void ScriptReceive(CanMessageData canMessage)
         {
-            if (canMessage.IsInternal || !pythonOnBus || !pythonRecvFuncExists || funcError)
+            if (canMessage.IsInternal)
             {
                 return;
             }
