@@ -136,6 +136,37 @@ public class MainWindowTests : IDisposable
         Assert.Equal(copy, Get(again, "_projectFilePath"));
     }
 
+    // Floating the selected tab shows its page in its own window and the next tab's page in the
+    // main window; docking it back, then hiding and showing it from the View menu, shows the
+    // selected page, and only that one.
+    [Fact]
+    public void FloatedDockedHiddenAndShownTabShowsItsPage()
+    {
+        CanPc form = Start(Path.Combine(_dir, "sample.cantrace"), "", "trace");
+        var grid = (TabGrid)Get(form, "_tabGrid");
+        TabPage trace = Page(form, "ui_tabTrace");
+        Func<bool> selectedAloneShows = () => grid.ActiveSection.TabPages.Cast<TabPage>().All(p => p.Visible == (p == grid.SelectedTab));
+        Assert.Same(trace, grid.SelectedTab);
+
+        Call(form, "ui_buttonFloatCurrentTab_Click", form, EventArgs.Empty);
+        Pump(200);
+        Form floating = trace.FindForm();
+        Assert.NotSame(form, floating);
+        Assert.True(floating.Bounds.Contains(trace.PointToScreen(System.Drawing.Point.Empty)));
+        Assert.True(selectedAloneShows());
+
+        Call(form, "ui_buttonDockAllTabs_Click", form, EventArgs.Empty);
+        Assert.Same(trace, grid.SelectedTab);
+        Assert.True(selectedAloneShows());
+        foreach (bool shown in new[] { false, true })
+        {
+            Call(form, "ui_tabMenuItem_Popup", form, EventArgs.Empty);
+            Call(form, "ui_tabMenuItem_Click", Get(form, "ui_traceTabMenuItem"), EventArgs.Empty);
+            Assert.Equal(shown, grid.SelectedTab == trace);
+            Assert.True(selectedAloneShows());
+        }
+    }
+
     [Fact]
     public void CommandLineTabsDefaultTabAndOnBusPlayTheFile()
     {

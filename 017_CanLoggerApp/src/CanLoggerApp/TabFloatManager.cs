@@ -39,6 +39,8 @@ namespace CanLoggerApp
             Page = page;
             _host = new TabControl { Dock = DockStyle.Fill };
             _host.TabPages.Add(page);
+            // Mono hides a page as it is added to a tab control and shows it only when selected anew.
+            page.Show();
             Controls.Add(_host);
             Text = page.Text.Trim();
             KeyPreview = true;

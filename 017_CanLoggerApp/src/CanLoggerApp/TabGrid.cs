@@ -299,11 +299,18 @@ namespace CanLoggerApp
             }
             int orderIndex = _pageOrder.IndexOf(page);
             int index = target.TabPages.Cast<TabPage>().Count(p => _pageOrder.IndexOf(p) < orderIndex);
+            TabPage selected = target.SelectedTab;
             target.TabPages.Insert(index, page);
+            // Mono keeps the selected index, not the selected page, when a page is inserted before it.
+            if (selected != null)
+            {
+                target.SelectedTab = selected;
+            }
         }
 
         /// <summary>
-        /// Keeps the selection on a page that is still there (Mono leaves it past the last one).
+        /// Keeps the selection on a page that is still there (Mono leaves it past the last one) and
+        /// shows it (Mono leaves the page after a removed selected one hidden).
         /// </summary>
         private static void RemovePage(TabControl section, TabPage page)
         {
@@ -311,6 +318,10 @@ namespace CanLoggerApp
             if (section.SelectedIndex >= section.TabPages.Count)
             {
                 section.SelectedIndex = section.TabPages.Count - 1;
+            }
+            if (section.SelectedTab != null)
+            {
+                section.SelectedTab.Show();
             }
         }
 
