@@ -8,10 +8,10 @@ namespace Iocomp.Types
     public enum PlotClippingStyle { Inside }
 
     /// <summary>
-    /// 018 casts its cursor-style menu index to this: XY, X, Y, then the two-pointer styles from
-    /// Period on. Vertical is its plain one-pointer cursor.
+    /// 018 casts its cursor-style menu index to this and back: XY, X, Y, then the two-pointer
+    /// styles from Period on. Vertical, its plain one-pointer cursor, is the Y entry.
     /// </summary>
-    public enum PlotDataCursorMultipleStyle { ValuesXY, ValuesX, ValuesY, Period, PeakPeak, Frequency, InverseDeltaY, Vertical }
+    public enum PlotDataCursorMultipleStyle { ValuesXY, ValuesX, ValuesY, Period, PeakPeak, Frequency, InverseDeltaY, Vertical = ValuesY }
 
     public enum PlotTrackingStyle { MinSpan, TextValueMinimum }
 

@@ -93,6 +93,28 @@ namespace Graph.Tests
             Assert.Equal(new[] { "2,350.5", "3,20" }, lines.Skip(1).Select(l => string.Join(",", l.Split(',').Skip(column).Take(2))));
         }
 
+        // The legend's menu checks the cursor style of the selected signal: the cursor's own
+        // style at first, then the one chosen from the menu.
+        [Fact]
+        public void LegendMenuChecksTheCursorStyleOfTheSelectedSignal()
+        {
+            cantrace_config project = Project();
+            _plot.SetLoadedConfigurationToControl(ref project);
+            T Field<T>(string name) => (T)typeof(PlotControl).GetField(name, BindingFlags.Instance | BindingFlags.NonPublic).GetValue(_plot);
+            void Call(string name, object sender) => typeof(PlotControl).GetMethod(name, BindingFlags.Instance | BindingFlags.NonPublic).Invoke(_plot, new[] { sender, EventArgs.Empty });
+            ContextMenu menu = Field<ContextMenu>("ui_legendContextMenuStrip");
+            Func<MenuItem[]> checkedStyles = () => {
+                Call("ui_legendContextMenuStrip_Popup", menu);
+                return menu.MenuItems[1].MenuItems.Cast<MenuItem>().Where(item => item.Checked).ToArray();
+            };
+            DataGridView legend = Field<DataGridView>("ui_legendGridView");
+            legend.ClearSelection();
+            legend.Rows.Cast<DataGridViewRow>().Single(row => (string)row.Tag == "1:Engine:EngineData:CoolantTemp").Selected = true;
+            Assert.Single(checkedStyles());
+            Call("ui_menuItemCursorStyleSubitem_Click", Field<MenuItem>("ui_menuItemCursorStylePeriod"));
+            Assert.Equal("Period", Assert.Single(checkedStyles()).Text);
+        }
+
         [Fact]
         public void ProjectSettingsComeBackFromASavedProject()
         {
