@@ -115,6 +115,42 @@ namespace CanLoggerApp.Tests
             }
         }
 
+        // Logging Settings with no file name answers OK with its own warning and keeps the
+        // settings; the dialog is disposed once closed.
+        [Fact]
+        public void LoggingSettingsWarnOfAnEmptyFileNameAndAreDisposed()
+        {
+            using (var window = new MainWindow())
+            {
+                LoggingSettings log = window.Get<cantrace_config>("_config").log;
+                string fileName = log.UserSelectedFileName;
+                FileSettingsForm shown = null;
+                Form warning = null;
+                var timer = new System.Windows.Forms.Timer { Interval = 50 };
+                timer.Tick += (sender, e) =>
+                {
+                    warning = Application.OpenForms.Cast<Form>().FirstOrDefault(f => f.Visible && f.Text == "Logging Settings" && !(f is FileSettingsForm));
+                    if (warning != null)
+                    {
+                        timer.Stop();
+                        warning.Close();
+                    }
+                };
+                MainWindow.Answer<FileSettingsForm>(dialog =>
+                {
+                    shown = dialog;
+                    MainWindow.Control<TextBox>(dialog, "ui_fileNameTextBox").Text = "";
+                    timer.Start();
+                    MainWindow.Control<Button>(dialog, "ui_okButton").PerformClick();
+                    MainWindow.Control<Button>(dialog, "ui_cancelButton").PerformClick();
+                });
+                window.Call("LogSettingsMenu_Click", window.Form, EventArgs.Empty);
+                Assert.NotNull(warning);
+                Assert.Equal(fileName, log.UserSelectedFileName);
+                Assert.True(shown.IsDisposed);
+            }
+        }
+
         // The tab's script runs on bus with CANtraceAPI and CanMsg in its scope: its receive
         // function gets each played frame and answers each 0x100 on an adapter channel, whose
         // echo reaches receive as well. A faulty script shows its error with the tab's line.

@@ -272,6 +272,7 @@ namespace CanLoggerApp
 			        }
 			    }
 			}
+			fileSettingsForm.Dispose();
 		}
 
 		/// <summary>

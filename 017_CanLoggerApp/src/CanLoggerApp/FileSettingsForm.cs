@@ -64,7 +64,7 @@ namespace CanLoggerApp
         private void ui_okButton_Click(object sender, EventArgs e)
         {
             string fileName = ui_fileNameTextBox.Text.Trim();
-            string folder = Path.GetDirectoryName(fileName);
+            string folder = fileName.Length == 0 ? null : Path.GetDirectoryName(fileName);
             if (Path.GetFileName(fileName).Length == 0 || string.IsNullOrEmpty(folder) || !Directory.Exists(folder))
             {
                 ModernMessageBox.Show(this, "Choose a log file in an existing folder.", "Logging Settings",
