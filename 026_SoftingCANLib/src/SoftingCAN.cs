@@ -395,8 +395,8 @@ namespace SoftingCANLib
 
         public override void GoOffBus()
         {
-            // The channel is reinitialized only when it is on the bus; if the driver returns an
-            // error, isOnBus stays true.
+            // The channel is reinitialized and closed only when it is on the bus, so the next
+            // OpenChannel initializes it again; if the driver returns an error, isOnBus stays true.
             if (!isOnBus)
                 return;
 
@@ -405,6 +405,7 @@ namespace SoftingCANLib
             if (retVal != 0)
                 throw new CANHardwareException("Softing going off bus trouble. Error msg: " + retVal);
 
+            _hChannel.INIL2_close_channel();
             isOnBus = false;
         }
 

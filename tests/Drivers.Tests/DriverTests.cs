@@ -69,6 +69,22 @@ namespace Drivers.Tests
         [Fact]
         public void Softing() { RoundTrip(SoftingDriver.Instance, SoftingDriver.Instance.getDeviceList); }
 
+        // Start, Stop and Start again as the program drives a channel: it goes on bus again.
+        [Fact]
+        public void SoftingGoesOnBusAgainAfterGoingOff()
+        {
+            Assert.True(SoftingDriver.Instance.InitializeBool());
+            using (Channel a = new Channel(SoftingDriver.Instance.getDeviceList()[0], 1))
+            {
+                a.Device.StopListening();
+                a.Device.GoOffBus();
+                a.Device.OpenChannel();
+                a.Device.GoOnBus();
+                a.Device.StartListening();
+                Assert.True(a.Device.isOnBus);
+            }
+        }
+
         [Fact]
         public void Vector() { RoundTrip(VectorDriver.Instance, VectorDriver.Instance.getDeviceList, reportsState: true); }
     }
