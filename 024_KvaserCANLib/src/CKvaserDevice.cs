@@ -418,6 +418,10 @@ namespace KvaserCANLib
 
 			lock (staticLockObj)
 			{
+				// Going off bus keeps the handle, so the one of the last time on bus is closed
+				// before a new one is opened.
+				if (this._kvaserHandle >= 0)
+					MyImportedKvaserDll.canClose(this._kvaserHandle);
 				// The first attempt uses the flags chosen by NoInitAccess; a negative handle is a
 				// canStatus error code.
 				this._kvaserHandle = MyImportedKvaserDll.canOpenChannel(_kvaserChannel, iflags);

@@ -69,19 +69,27 @@ namespace Drivers.Tests
         [Fact]
         public void Softing() { RoundTrip(SoftingDriver.Instance, SoftingDriver.Instance.getDeviceList); }
 
-        // Start, Stop and Start again as the program drives a channel: it goes on bus again.
-        [Fact]
-        public void SoftingGoesOnBusAgainAfterGoingOff()
+        // Start and Stop again and again as the program drives a channel: it goes on bus each
+        // time (Softing's channel was initialized twice, Kvaser ran out of handles).
+        [Theory]
+        [InlineData("Softing")]
+        [InlineData("Kvaser")]
+        public void GoesOnBusAgainAfterGoingOff(string name)
         {
-            Assert.True(SoftingDriver.Instance.InitializeBool());
-            using (Channel a = new Channel(SoftingDriver.Instance.getDeviceList()[0], 1))
+            IDriver driver = name == "Softing" ? (IDriver)SoftingDriver.Instance : KvaserDriver.Instance;
+            Assert.True(driver.InitializeBool());
+            IDevice device = name == "Softing" ? SoftingDriver.Instance.getDeviceList()[0] : KvaserDriver.Instance.getDeviceList()[0];
+            using (Channel a = new Channel(device, 1))
             {
-                a.Device.StopListening();
-                a.Device.GoOffBus();
-                a.Device.OpenChannel();
-                a.Device.GoOnBus();
-                a.Device.StartListening();
-                Assert.True(a.Device.isOnBus);
+                for (int i = 0; i < 20; i++)
+                {
+                    a.Device.StopListening();
+                    a.Device.GoOffBus();
+                    a.Device.OpenChannel();
+                    a.Device.GoOnBus();
+                    a.Device.StartListening();
+                    Assert.True(a.Device.isOnBus);
+                }
             }
         }
 
