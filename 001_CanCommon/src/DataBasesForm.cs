@@ -108,12 +108,12 @@ namespace CanCommon
                     {
                         int x = 0;
                         string name = openFileDialog.FileName;
-                        // Finds the last backslash to strip the folder. Example:
+                        // Finds the last backslash or slash (Mono's paths) to strip the folder. Example:
                         // "C:\dbc\engine.dbc" has its last '\' at index 6, so Remove(0, 7) gives
                         // "engine.dbc" and the Replace gives "engine".
                         for (int i = 0; i < openFileDialog.FileName.Length; i++)
                         {
-                            if (openFileDialog.FileName[i] == '\\')
+                            if (openFileDialog.FileName[i] == '\\' || openFileDialog.FileName[i] == '/')
                             {
                                 x = i;
                             }
