@@ -112,6 +112,7 @@ namespace CanCommon
             this.ui_AssocDatabases.DataError += new System.Windows.Forms.DataGridViewDataErrorEventHandler(this.ui_AssocDatabases_DataError);
             this.ui_AssocDatabases.DefaultValuesNeeded += new System.Windows.Forms.DataGridViewRowEventHandler(this.ui_AssocDatabases_DefaultValuesNeeded);
             this.ui_AssocDatabases.SelectionChanged += new System.EventHandler(this.ui_AssocDatabases_SelectionChanged);
+            this.ui_AssocDatabases.MouseDown += new System.Windows.Forms.MouseEventHandler(this.ui_AssocDatabases_MouseDown);
             // 
             // ui_DatabaseName
             // 

@@ -254,6 +254,21 @@ namespace CanCommon
             }
         }
 
+        /// <summary>
+        /// A click on the new row first adds an item to the list, so that it lands on that item's
+        /// row. Mono's grid entering its new row adds two items and loses its rows when it is left.
+        /// </summary>
+        private void ui_AssocDatabases_MouseDown(object sender, MouseEventArgs e)
+        {
+            if (ui_AssocDatabases.HitTest(e.X, e.Y).RowIndex == ui_AssocDatabases.NewRowIndex)
+            {
+                // Unbound, as Mono's grid moves into its new row when a bound list gets its first item.
+                ui_AssocDatabases.DataSource = null;
+                _dataGridList.Add(new DatabaseGridObj());
+                ui_AssocDatabases.DataSource = _dataGridList;
+            }
+        }
+
         private void DataBasesForm_FormClosing(object sender, FormClosingEventArgs e)
         {
             log.Debug("Form closing");
