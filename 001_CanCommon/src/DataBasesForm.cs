@@ -57,7 +57,8 @@ namespace CanCommon
             // values match entries in the combo list.
             ui_AssocDatabases.DataSource = _dataGridList;
             // EditOnEnter may open the first cell's editor while the rows are bound, before it has
-            // the row's value; committing that empty text later would reject the row's name.
+            // the row's value; committing that empty text later would reject the row's name. The
+            // grid binds again after a removal, followed by this.
             ui_AssocDatabases.CancelEdit();
         }
 
@@ -250,7 +251,13 @@ namespace CanCommon
             // row is selected.
             if (selected.Count > 0 && !selected[0].IsNewRow)
             {
-                ui_AssocDatabases.Rows.RemoveAt(ui_AssocDatabases.SelectedRows[0].Index);
+                // The item leaves the list the dialog returns, while the grid is unbound; binding
+                // again rebuilds the rows.
+                int index = selected[0].Index;
+                ui_AssocDatabases.DataSource = null;
+                _dataGridList.RemoveAt(index);
+                ui_AssocDatabases.DataSource = _dataGridList;
+                ui_AssocDatabases.CancelEdit();
             }
         }
 
