@@ -193,6 +193,7 @@ namespace CanCommon
             this.Text = global::CanCommon.Properties.Settings.Default.associateDatabaseText;
             this.FormClosing += new System.Windows.Forms.FormClosingEventHandler(this.DataBasesForm_FormClosing);
             this.KeyDown += new System.Windows.Forms.KeyEventHandler(this.DataBasesForm_KeyDown);
+            this.Shown += new System.EventHandler(this.DataBasesForm_Shown);
             ((System.ComponentModel.ISupportInitialize)(this.ui_AssocDatabases)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.softwareChannelsListBindingSource)).EndInit();
             this.ResumeLayout(false);

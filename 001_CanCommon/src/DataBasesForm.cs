@@ -58,7 +58,7 @@ namespace CanCommon
             ui_AssocDatabases.DataSource = _dataGridList;
             // EditOnEnter may open the first cell's editor while the rows are bound, before it has
             // the row's value; committing that empty text later would reject the row's name. The
-            // grid binds again after a removal, followed by this.
+            // grid binds again when it is shown and after a removal, each followed by this.
             ui_AssocDatabases.CancelEdit();
         }
 
@@ -274,6 +274,11 @@ namespace CanCommon
                 _dataGridList.Add(new DatabaseGridObj());
                 ui_AssocDatabases.DataSource = _dataGridList;
             }
+        }
+
+        private void DataBasesForm_Shown(object sender, EventArgs e)
+        {
+            ui_AssocDatabases.CancelEdit();
         }
 
         private void DataBasesForm_FormClosing(object sender, FormClosingEventArgs e)
