@@ -11,6 +11,7 @@ using CanLoggerApp;
 using ConfXMLFileDef;
 using GraphControl;
 using LoadLogFileCANLib;
+using Microsoft.Win32;
 using Xunit;
 
 /// <summary>
@@ -134,6 +135,97 @@ public class MainWindowTests : IDisposable
         Assert.DoesNotContain(Page(again, "ui_tabStatistic"), (IList<TabPage>)Call(again, "ActiveTabPages"));
         Assert.Equal(1234, Get(again, "_pauseMaxLength"));
         Assert.Equal(copy, Get(again, "_projectFilePath"));
+    }
+
+    /// <summary>
+    /// A mouse click on a grid cell (column -1: the row header) as the grid gets it.
+    /// </summary>
+    private static void Click(DataGridView grid, int column, int row)
+    {
+        System.Drawing.Rectangle cell = grid.GetCellDisplayRectangle(column, row, false);
+        var click = new MouseEventArgs(MouseButtons.Left, 1, cell.X + cell.Width / 2, cell.Y + cell.Height / 2, 0);
+        foreach (string name in new[] { "OnMouseDown", "OnMouseClick", "OnMouseUp" })
+        {
+            typeof(DataGridView).GetMethod(name, Any, null, new[] { typeof(MouseEventArgs) }, null).Invoke(grid, new object[] { click });
+        }
+    }
+
+    // Tools > Associate Databases on the sample project, which has one database: a click keeps
+    // its name. A DBC browsed to on the new row comes in as one row, named after its file, on
+    // channel 0, whose cells take clicks; of two such, the one not current is removed. OK loads
+    // the rows, and the project saved and opened again has them under their names.
+    [Fact]
+    public void DatabasesAddedAndRemovedInTheDialogComeBackWithTheProject()
+    {
+        CanPc form = Start(Path.Combine(_dir, "sample.cantrace"));
+        File.Copy(Path.Combine(_dir, "sample.dbc"), Path.Combine(_dir, "powertrain.dbc"));
+        File.Copy(Path.Combine(_dir, "sample.dbc"), Path.Combine(_dir, "body.dbc"));
+        // The reminder on closing was answered "don't inform me again" before.
+        using (RegistryKey key = Registry.CurrentUser.CreateSubKey("SOFTWARE\\CanCommon\\dbcassigninfo"))
+        {
+            key.SetValue("DontShowAgain", (int)DialogResult.OK);
+        }
+        // The file dialog gets the next file; an error box is noted and closed.
+        var files = new Queue<string>(new[] { "powertrain.dbc", "body.dbc" });
+        var errors = new List<string>();
+        var answer = new Timer { Interval = 50 };
+        answer.Tick += (sender, e) =>
+        {
+            foreach (Form shown in Application.OpenForms.Cast<Form>().Where(f => f.Visible).ToList())
+            {
+                var controls = new List<Control> { shown };
+                for (int i = 0; i < controls.Count; i++)
+                {
+                    controls.AddRange(controls[i].Controls.Cast<Control>());
+                }
+                if (shown.Text == "Open Database File")
+                {
+                    controls.OfType<ComboBox>().First(c => c.DropDownStyle == ComboBoxStyle.DropDown).Text = Path.Combine(_dir, files.Dequeue());
+                    controls.OfType<Button>().First(b => b.Text == "Open").PerformClick();
+                }
+                else if (shown.Text.StartsWith("Error"))
+                {
+                    errors.Add(shown.Text);
+                    shown.Close();
+                }
+            }
+        };
+        answer.Start();
+        DataBasesForm dialog = null;
+        CanLoggerApp.Tests.MainWindow.Answer<DataBasesForm>(shown =>
+        {
+            dialog = shown;
+            var grid = (DataGridView)dialog.Controls["ui_AssocDatabases"];
+            try
+            {
+                Click(grid, 1, 0);
+                Click(grid, 2, 1);
+                Click(grid, 4, 1);
+                Click(grid, 2, 2);
+                Click(grid, 0, 1);
+                Click(grid, -1, 2);
+                dialog.ContextMenu.MenuItems[0].PerformClick();
+                Click(grid, 1, 0);
+                ((Button)dialog.Controls["Okbutton"]).PerformClick();
+            }
+            catch (Exception ex)
+            {
+                errors.Add(ex.ToString());
+                dialog.Close();
+            }
+        });
+        Call(form, "AssociateDatabaseForm");
+        answer.Stop();
+
+        Assert.Empty(errors);
+        Assert.Equal(new[] { "sample", "powertrain" }, dialog.GetDBCList().Select(d => d.DatabaseName));
+        Func<IEnumerable<string>> loaded = () => DataBasesManager.Instance.GetDatabaseGridObjList().Select(d => d.DatabaseName + " " + d.SoftwareChannel);
+        Assert.Equal(new[] { "sample 1", "powertrain 0" }, loaded());
+        string copy = Path.Combine(_dir, "copy.cantrace");
+        Assert.True(form.SaveXmlFile(copy));
+        Assert.Contains("<NAME>powertrain</NAME>", File.ReadAllText(copy));
+        Start(copy);
+        Assert.Equal(new[] { "sample 1", "powertrain 0" }, loaded());
     }
 
     [Fact]
