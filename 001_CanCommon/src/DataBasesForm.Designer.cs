@@ -112,6 +112,7 @@ namespace CanCommon
             this.ui_AssocDatabases.DataError += new System.Windows.Forms.DataGridViewDataErrorEventHandler(this.ui_AssocDatabases_DataError);
             this.ui_AssocDatabases.DefaultValuesNeeded += new System.Windows.Forms.DataGridViewRowEventHandler(this.ui_AssocDatabases_DefaultValuesNeeded);
             this.ui_AssocDatabases.SelectionChanged += new System.EventHandler(this.ui_AssocDatabases_SelectionChanged);
+            this.ui_AssocDatabases.MouseDown += new System.Windows.Forms.MouseEventHandler(this.ui_AssocDatabases_MouseDown);
             // 
             // ui_DatabaseName
             // 
@@ -192,6 +193,7 @@ namespace CanCommon
             this.Text = global::CanCommon.Properties.Settings.Default.associateDatabaseText;
             this.FormClosing += new System.Windows.Forms.FormClosingEventHandler(this.DataBasesForm_FormClosing);
             this.KeyDown += new System.Windows.Forms.KeyEventHandler(this.DataBasesForm_KeyDown);
+            this.Shown += new System.EventHandler(this.DataBasesForm_Shown);
             ((System.ComponentModel.ISupportInitialize)(this.ui_AssocDatabases)).EndInit();
             ((System.ComponentModel.ISupportInitialize)(this.softwareChannelsListBindingSource)).EndInit();
             this.ResumeLayout(false);

@@ -57,7 +57,8 @@ namespace CanCommon
             // values match entries in the combo list.
             ui_AssocDatabases.DataSource = _dataGridList;
             // EditOnEnter may open the first cell's editor while the rows are bound, before it has
-            // the row's value; committing that empty text later would reject the row's name.
+            // the row's value; committing that empty text later would reject the row's name. The
+            // grid binds again when it is shown and after a removal, each followed by this.
             ui_AssocDatabases.CancelEdit();
         }
 
@@ -108,12 +109,12 @@ namespace CanCommon
                     {
                         int x = 0;
                         string name = openFileDialog.FileName;
-                        // Finds the last backslash to strip the folder. Example:
+                        // Finds the last backslash or slash (Mono's paths) to strip the folder. Example:
                         // "C:\dbc\engine.dbc" has its last '\' at index 6, so Remove(0, 7) gives
                         // "engine.dbc" and the Replace gives "engine".
                         for (int i = 0; i < openFileDialog.FileName.Length; i++)
                         {
-                            if (openFileDialog.FileName[i] == '\\')
+                            if (openFileDialog.FileName[i] == '\\' || openFileDialog.FileName[i] == '/')
                             {
                                 x = i;
                             }
@@ -250,8 +251,34 @@ namespace CanCommon
             // row is selected.
             if (selected.Count > 0 && !selected[0].IsNewRow)
             {
-                ui_AssocDatabases.Rows.RemoveAt(ui_AssocDatabases.SelectedRows[0].Index);
+                // The item leaves the list the dialog returns, while the grid is unbound; binding
+                // again rebuilds the rows.
+                int index = selected[0].Index;
+                ui_AssocDatabases.DataSource = null;
+                _dataGridList.RemoveAt(index);
+                ui_AssocDatabases.DataSource = _dataGridList;
+                ui_AssocDatabases.CancelEdit();
             }
+        }
+
+        /// <summary>
+        /// A click on the new row first adds an item to the list, so that it lands on that item's
+        /// row. Mono's grid entering its new row adds two items and loses its rows when it is left.
+        /// </summary>
+        private void ui_AssocDatabases_MouseDown(object sender, MouseEventArgs e)
+        {
+            if (ui_AssocDatabases.HitTest(e.X, e.Y).RowIndex == ui_AssocDatabases.NewRowIndex)
+            {
+                // Unbound, as Mono's grid moves into its new row when a bound list gets its first item.
+                ui_AssocDatabases.DataSource = null;
+                _dataGridList.Add(new DatabaseGridObj());
+                ui_AssocDatabases.DataSource = _dataGridList;
+            }
+        }
+
+        private void DataBasesForm_Shown(object sender, EventArgs e)
+        {
+            ui_AssocDatabases.CancelEdit();
         }
 
         private void DataBasesForm_FormClosing(object sender, FormClosingEventArgs e)
