@@ -378,18 +378,21 @@ namespace CanLoggerApp
         #region Channels, databases and pause buffer
 
         /// <summary>
-        /// Tells the views and the database manager the software channels, "0" to the last one.
+        /// Tells the views and the database manager the software channels, "0" to the last one,
+        /// and the views which of them are active and CAN FD.
         /// </summary>
         private void InformAvailableChannelsToAllControls()
         {
             string[] channels = Enumerable.Range(0, _CANDevicesList.Count).Select(i => i.ToString()).ToArray();
             DataBasesManager.Instance.SetAvailableChannels(channels);
+            ui_sendGridView.SetActiveDevices(_CANDevicesList.Select(d => d.isActive).ToArray());
             foreach (TabPage tp in _tabPageOrder)
             {
                 foreach (Control ctrl in tp.Controls)
                 {
                     if (ctrl is ICANDataGUIInterface)
                     {
+                        ((ICANDataGUIInterface)ctrl).SetFDFormatindicator(_CANDevicesList.Select(d => d.isCanFd).ToArray());
                         ((ICANDataGUIInterface)ctrl).SetAvailableChannels(channels);
                     }
                 }
@@ -609,6 +612,19 @@ namespace CanLoggerApp
 
         private void SetOnOffBusControls(bool onBus)
         {
+            ui_sendGridView.SetActiveDevices(_CANDevicesList.Select(d => d.isActive).ToArray());
+            // The protocol engines reassemble the transport sessions they are handed while on bus.
+            foreach (IProtocolEngine engine in _protocolEngineList)
+            {
+                if (onBus)
+                {
+                    engine.Activate("main window");
+                }
+                else
+                {
+                    engine.DeActivate();
+                }
+            }
             foreach (ICANDataGUIInterface view in _activeViews)
             {
                 view.SetCtrlOnOffBusState(onBus);
