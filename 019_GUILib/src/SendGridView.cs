@@ -405,6 +405,9 @@ namespace GUILib
       catch (System.IndexOutOfRangeException)
       { }
 
+      // The rows are added while the grid is unbound, as in AddMessage; a bound grid moves its
+      // current cell with each one.
+      ui_senddataGridView.DataSource = null;
       foreach(ConfXMLFileDef.can_send_frame msg in conf._sendtabframe.cansendframeList)
       {       
           SendCanMessageDataGridItem item = new SendCanMessageDataGridItem(new J1939ProtocolEngine());
@@ -447,6 +450,7 @@ namespace GUILib
           
           _sendCanMessageList.Add(item);
       }
+      ui_senddataGridView.DataSource = _sendCanMessageList;
 
       MultiplexorIndicator(ui_senddataGridView.RowCount);
       CheckFDFandRTR();
@@ -1719,7 +1723,7 @@ namespace GUILib
       // 
       // ui_dlcColumn
       // 
-      this.ui_dlcColumn.DataPropertyName = "DlcUint";
+      this.ui_dlcColumn.DataPropertyName = "Dlc";
       this.ui_dlcColumn.DataSource = this.dlcListBindingSource;
       this.ui_dlcColumn.HeaderText = "DLC";
       this.ui_dlcColumn.MaxDropDownItems = 9;
