@@ -62,6 +62,11 @@ namespace GUILib
       // Only the designer columns are shown, each bound to an item property through its
       // DataPropertyName.
       ui_senddataGridView.AutoGenerateColumns = false;
+      // The number columns of both grids parse their edits through CellParsing.
+      foreach (DataGridViewTextBoxColumn column in new[] { ui_IdentifierColumn, ui_CycleTimeColumn, ui_burstColmun,
+        ui_data00Column, ui_data01Column, ui_data02Column, ui_data3Column, ui_data4Column, ui_data05Column,
+        ui_data06Column, ui_data07Column, ui_RawValueColumn })
+        column.CellTemplate = new ParsingTextBoxCell { MaxInputLength = column.MaxInputLength };
       ui_senddataGridView.DataSource = _sendCanMessageList;
 
       ui_senddataGridView.AllowUserToAddRows = true;
@@ -90,6 +95,21 @@ namespace GUILib
 
       DlcInitialize();
       dlcListBindingSource.AllowNew = true;
+    }
+
+    /// <summary>
+    /// A text cell that raises its grid's CellParsing before its edit is parsed. Mono's DataGridView
+    /// never raises that event, so the grids' number base and parsing rules would not apply.
+    /// </summary>
+    private class ParsingTextBoxCell : DataGridViewTextBoxCell
+    {
+      public override object ParseFormattedValue(object formattedValue, DataGridViewCellStyle cellStyle,
+        TypeConverter formattedValueTypeConverter, TypeConverter valueTypeConverter)
+      {
+        DataGridViewCellParsingEventArgs e = new DataGridViewCellParsingEventArgs(RowIndex, ColumnIndex, formattedValue, ValueType, cellStyle);
+        typeof(DataGridView).GetMethod("OnCellParsing", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(DataGridView, new object[] { e });
+        return e.ParsingApplied ? e.Value : base.ParseFormattedValue(e.Value, cellStyle, formattedValueTypeConverter, valueTypeConverter);
+      }
     }
 
     private void DlcInitialize()
@@ -1095,7 +1115,10 @@ namespace GUILib
             ui_dlcColumn.DataSource = dlcListBindingSource;
 
           }
-          ui_senddataGridView["ui_ExtendedIdentifierColumn", rowIndex].Value = msgBase.IsExtendedId;
+          // Written only when it changes: its CellValueChanged runs this method again, and Mono
+          // raises that also for an equal value.
+          if (!msgBase.IsExtendedId.Equals(ui_senddataGridView["ui_ExtendedIdentifierColumn", rowIndex].Value))
+            ui_senddataGridView["ui_ExtendedIdentifierColumn", rowIndex].Value = msgBase.IsExtendedId;
           ui_senddataGridView["ui_MessageNameColumn", rowIndex].Value = msgBase.STRMESSAGE;  // Change MessageName
           ui_senddataGridView["ui_CommentsColumn", rowIndex].Value = msgBase.STRCOMMENT;
           // Setting the DLC raises CellValueChanged, which locks the data bytes beyond the new
@@ -1220,8 +1243,10 @@ namespace GUILib
       else
       {
         // The value is cleared before the cell is locked, so a flag that no longer applies is
-        // never kept set. The same holds for RTR and BRS below.
-        ui_senddataGridView.Rows[row].Cells["ui_FDFormatIndicator"].Value = false;
+        // never kept set. The same holds for RTR and BRS below. A cleared flag is not written
+        // again: Mono raises CellValueChanged also for an equal value.
+        if (!false.Equals(ui_senddataGridView.Rows[row].Cells["ui_FDFormatIndicator"].Value))
+          ui_senddataGridView.Rows[row].Cells["ui_FDFormatIndicator"].Value = false;
         ui_senddataGridView.Rows[row].Cells["ui_FDFormatIndicator"].ReadOnly = true;
       }
     }
@@ -1234,7 +1259,8 @@ namespace GUILib
       }
       else
       {
-        ui_senddataGridView.Rows[row].Cells["ui_remoteFrame"].Value = false;
+        if (!false.Equals(ui_senddataGridView.Rows[row].Cells["ui_remoteFrame"].Value))
+          ui_senddataGridView.Rows[row].Cells["ui_remoteFrame"].Value = false;
         ui_senddataGridView.Rows[row].Cells["ui_remoteFrame"].ReadOnly = true;
       }
     }
@@ -1247,7 +1273,8 @@ namespace GUILib
       }
       else
       {
-        ui_senddataGridView.Rows[row].Cells["ui_BitRateSwitch"].Value = false;
+        if (!false.Equals(ui_senddataGridView.Rows[row].Cells["ui_BitRateSwitch"].Value))
+          ui_senddataGridView.Rows[row].Cells["ui_BitRateSwitch"].Value = false;
         ui_senddataGridView.Rows[row].Cells["ui_BitRateSwitch"].ReadOnly = true;
       }
     }
@@ -1475,6 +1502,36 @@ namespace GUILib
       setSendButtonStates();
     }
 
+    private void ui_senddataGridView_CellEnter(object sender, DataGridViewCellEventArgs e)
+    {
+      // Mono's grid adds a bound row twice when its new row is entered and loses one again, with an
+      // exception, when it is left. So entering the new row adds the row here, unbound, as
+      // AddMessage does, and moves on into it.
+      if (e.RowIndex != ui_senddataGridView.NewRowIndex || ui_senddataGridView.Rows[e.RowIndex].DataBoundItem != null)
+        return;
+      ui_senddataGridView.DataSource = null;
+      _sendCanMessageList.Add(new SendCanMessageDataGridItem(new J1939ProtocolEngine()));
+      ui_senddataGridView.DataSource = _sendCanMessageList;
+      CheckFDFandRTR();
+      TextBoxGreyOut();
+      setSendButtonStates();
+      ui_senddataGridView.CurrentCell = ui_senddataGridView[e.ColumnIndex, e.RowIndex];
+    }
+
+    private void ui_senddataGridView_EditingControlShowing(object sender, DataGridViewEditingControlShowingEventArgs e)
+    {
+      // Mono leaves the drop-down of a combo cell with a data source on the list's first item,
+      // which leaving the cell then writes. It is set to the cell's value once the grid is done:
+      // while the grid binds, the last row reads as the new row, with no value.
+      ComboBox comboBox = e.Control as ComboBox;
+      if (comboBox != null)
+        BeginInvoke(new MethodInvoker(delegate
+        {
+          if (ui_senddataGridView.CurrentCell != null)
+            comboBox.SelectedItem = ui_senddataGridView.CurrentCell.Value;
+        }));
+    }
+
     private void ui_senddataGridView_UserAddedRow(object sender, DataGridViewRowEventArgs e)
     {
       // A row the user adds has no channel yet, so its send button starts locked.
@@ -1626,12 +1683,14 @@ namespace GUILib
       this.ui_senddataGridView.Size = new System.Drawing.Size(978, 286);
       this.ui_senddataGridView.TabIndex = 1;
       this.ui_senddataGridView.CellContentClick += new System.Windows.Forms.DataGridViewCellEventHandler(this.ui_senddataGridView_CellContentClick);
+      this.ui_senddataGridView.CellEnter += new System.Windows.Forms.DataGridViewCellEventHandler(this.ui_senddataGridView_CellEnter);
       this.ui_senddataGridView.CellMouseDoubleClick += new System.Windows.Forms.DataGridViewCellMouseEventHandler(this.ui_senddataGridView_CellMouseDoubleClick);
       this.ui_senddataGridView.CellPainting += new System.Windows.Forms.DataGridViewCellPaintingEventHandler(this.ui_senddataGridView_CellPainting);
       this.ui_senddataGridView.CellParsing += new System.Windows.Forms.DataGridViewCellParsingEventHandler(this.ui_senddataGridView_CellParsing);
       this.ui_senddataGridView.CellValueChanged += new System.Windows.Forms.DataGridViewCellEventHandler(this.ui_senddataGridView_CellValueChanged);
       this.ui_senddataGridView.CurrentCellDirtyStateChanged += new System.EventHandler(this.ui_senddataGridView_CurrentCellDirtyStateChanged);
       this.ui_senddataGridView.DataError += new System.Windows.Forms.DataGridViewDataErrorEventHandler(this.ui_senddataGridView_DataError);
+      this.ui_senddataGridView.EditingControlShowing += new System.Windows.Forms.DataGridViewEditingControlShowingEventHandler(this.ui_senddataGridView_EditingControlShowing);
       this.ui_senddataGridView.SelectionChanged += new System.EventHandler(this.ui_senddataGridView_SelectionChanged);
       this.ui_senddataGridView.UserAddedRow += new System.Windows.Forms.DataGridViewRowEventHandler(this.ui_senddataGridView_UserAddedRow);
       this.ui_senddataGridView.UserDeletingRow += new System.Windows.Forms.DataGridViewRowCancelEventHandler(this.ui_senddataGridView_UserDeletingRow);
