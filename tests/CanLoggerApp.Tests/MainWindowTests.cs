@@ -1,6 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.Diagnostics;
+using System.Drawing;
 using System.IO;
 using System.Linq;
 using System.Reflection;
@@ -10,6 +11,7 @@ using CanCommon;
 using CanLoggerApp;
 using ConfXMLFileDef;
 using GraphControl;
+using GUILib;
 using LoadLogFileCANLib;
 using Xunit;
 
@@ -101,6 +103,42 @@ public class MainWindowTests : IDisposable
     private static TabPage Page(CanPc form, string name)
     {
         return (TabPage)Get(form, name);
+    }
+
+    private static DataGridView SendGrid(CanPc form, string name = "ui_senddataGridView")
+    {
+        return (DataGridView)typeof(SendGridView).GetField(name, Any).GetValue(Get(form, "ui_sendGridView"));
+    }
+
+    /// <summary>
+    /// A click on a cell as the mouse gives it, then the window runs on.
+    /// </summary>
+    private static void Click(DataGridView grid, string column, int row)
+    {
+        Rectangle cell = grid.GetCellDisplayRectangle(grid.Columns[column].Index, row, false);
+        var click = new MouseEventArgs(MouseButtons.Left, 1, cell.X + cell.Width / 2, cell.Y + cell.Height / 2, 0);
+        typeof(Control).GetMethod("OnMouseDown", Any).Invoke(grid, new object[] { click });
+        typeof(Control).GetMethod("OnMouseUp", Any).Invoke(grid, new object[] { click });
+        typeof(Control).GetMethod("OnMouseClick", Any).Invoke(grid, new object[] { click });
+        Pump(50);
+    }
+
+    /// <summary>
+    /// The trace's lines as it shows them: ID, channel, flags, DLC, data, ...
+    /// </summary>
+    private static List<string[]> Trace(CanPc form)
+    {
+        var lines = new List<string[]>();
+        for (string[] line; (line = Row(Get(form, "ui_TraceListView"), lines.Count)) != null; )
+        {
+            lines.Add(line);
+        }
+        return lines;
+    }
+
+    private static bool Traced(CanPc form, string id, string channel, string data = null)
+    {
+        return Trace(form).Any(l => l[0] == id && l[1] == channel && (data == null || l[4].Trim() == data));
     }
 
     [Fact]
@@ -209,5 +247,98 @@ public class MainWindowTests : IDisposable
         Call(form, "SelectTab", Page(form, "ui_tabData"));
         Pump(1000, () => Row(data, 1)[1] == "2002 rpm");
         Assert.Equal("2002 rpm", Row(data, 1)[1]);
+    }
+
+    /// <summary>
+    /// send.cantrace: the loopback adapter's three channels on software channels 1 to 3 and rows
+    /// in the Send tab. The rows come back with the project, their Send buttons open on bus, and
+    /// a row sent once and a cyclic one reach the trace on the receiving channel 2.
+    /// </summary>
+    [Fact]
+    public void SendTabRowsOfTheProjectGoOutOnceAndCyclically()
+    {
+        CanPc form = Start(Path.Combine(_dir, "send.cantrace"));
+        Call(form, "SelectTab", Page(form, "ui_tabSend"));
+        DataGridView grid = SendGrid(form);
+        Assert.Equal(new[] { "once", "cyclic", "BAM", "RTS/CTS to 0x20", "CTS from 0x20", "end of message ack from 0x20", null },
+            grid.Rows.Cast<DataGridViewRow>().Select(r => (string)r.Cells["ui_CommentsColumn"].Value));
+        Assert.True(grid["ui_sendButtonColumn", 0].ReadOnly);
+
+        Call(form, "GoOnOffBus_Click", form, EventArgs.Empty);
+        Assert.False(grid["ui_sendButtonColumn", 0].ReadOnly);
+        Click(grid, "ui_sendButtonColumn", 0);
+        Click(grid, "ui_sendButtonColumn", 1);
+        Pump(3000, () => Trace(form).Count(l => l[0] == "0x124" && l[1] == "2") >= 5);
+        Click(grid, "ui_sendButtonColumn", 1);
+        Assert.Equal("Send", grid["ui_sendButtonColumn", 1].Value);
+        Assert.True(Traced(form, "0x123", "2", "11 22 33 44"));
+        Assert.True(Trace(form).Count(l => l[0] == "0x124" && l[1] == "2" && l[4].Trim() == "AA BB") >= 5);
+    }
+
+    /// <summary>
+    /// A frame typed in the new row, in the hex number base: the row is added once, the channel
+    /// and DLC drop-downs keep what they show, and the frame reaches channel 2. An identifier too
+    /// large for its number format and an empty data byte are read as 0, as the grid parses them.
+    /// </summary>
+    [Fact]
+    public void FrameTypedInTheNewRowReachesTheReceivingChannel()
+    {
+        CanPc form = Start(Path.Combine(_dir, "send.cantrace"));
+        Call(form, "SelectTab", Page(form, "ui_tabSend"));
+        Call(form, "GoOnOffBus_Click", form, EventArgs.Empty);
+        DataGridView grid = SendGrid(form);
+        Action<string, string> type = (column, text) =>
+        {
+            Click(grid, column, 6);
+            grid.EditingControl.Text = text;
+        };
+        Click(grid, "ui_SoftwareChannelColmun", 6);
+        Assert.Equal(8, grid.Rows.Count);
+        ((ComboBox)grid.EditingControl).SelectedItem = "1";
+        type("ui_dlcColumn", "3");
+        type("ui_IdentifierColumn", "FFFFFFFFFF");
+        type("ui_data00Column", "12");
+        Click(grid, "ui_IdentifierColumn", 6);
+        Assert.Equal("0", grid["ui_IdentifierColumn", 6].FormattedValue);
+        grid.EditingControl.Text = "7FE";
+        type("ui_data01Column", "");
+        type("ui_data02Column", "AB");
+        Click(grid, "ui_SoftwareChannelColmun", 6);
+        Click(grid, "ui_dlcColumn", 6);
+        Click(grid, "ui_sendButtonColumn", 6);
+
+        Pump(2000, () => Traced(form, "0x7FE", "2"));
+        Assert.True(Traced(form, "0x7FE", "2", "12 00 AB"));
+        Assert.Equal(8, grid.Rows.Count);
+    }
+
+    /// <summary>
+    /// J1939 rows of 20 bytes from send.dbc: the broadcast one carries its signals' values, the
+    /// one to address 0x20 waits for the clear-to-send frames the CTS row sends from channel 3.
+    /// Both come out whole on the receiving channel 2, the second after the acknowledgement.
+    /// </summary>
+    [Fact]
+    public void J1939RowsLongerThanEightBytesGoOutAsBamAndRtsCts()
+    {
+        CanPc form = Start(Path.Combine(_dir, "send.cantrace"));
+        Call(form, "SelectTab", Page(form, "ui_tabSend"));
+        Call(form, "GoOnOffBus_Click", form, EventArgs.Empty);
+        DataGridView grid = SendGrid(form);
+        Click(grid, "ui_MessageNameColumn", 2);
+        DataGridView signals = SendGrid(form, "ui_dgSignalsGridView");
+        signals["ui_physValueColumn", 0].Value = "171";
+        signals["ui_physValueColumn", 1].Value = "205";
+        Click(grid, "ui_sendButtonColumn", 2);
+        Pump(3000, () => Traced(form, "0x18FECA10x", "2"));
+        Assert.True(Traced(form, "0x18FECA10x", "2", "AB" + string.Concat(Enumerable.Repeat(" 00", 18)) + " CD"));
+
+        Click(grid, "ui_sendButtonColumn", 4);
+        Click(grid, "ui_sendButtonColumn", 3);
+        Pump(3000, () => Traced(form, "0x18EB2010x", "2", "03 00 00 00 00 00 00 00"));
+        Click(grid, "ui_sendButtonColumn", 5);
+        Click(grid, "ui_sendButtonColumn", 4);
+        Pump(3000, () => Traced(form, "0x18EF2010x", "2"));
+        Assert.True(Traced(form, "0x18EF2010x", "2", string.Join(" ", Enumerable.Repeat("00", 20))));
+        Assert.False(Traced(form, "0x18EF2010x", "1"));
     }
 }

@@ -9,7 +9,7 @@ using GUILib.NSTraceListView;
 using Xunit;
 
 /// <summary>
-/// The trace, data, send and statistics views on a form (needs DISPLAY), fed as the main window
+/// The trace, data and statistics views on a form (needs DISPLAY), fed as the main window
 /// feeds them.
 /// </summary>
 public class GUILibTests
@@ -88,12 +88,8 @@ public class GUILibTests
     }
 
     [Fact]
-    public void SendAndStatisticViewsOpen()
+    public void StatisticViewShowsEachChannelsCounters()
     {
-        using (Host(new SendGridView()))
-        {
-        }
-
         ShownStatisticView statistics = new ShownStatisticView();
         using (Host(statistics))
         {
