@@ -108,6 +108,7 @@ namespace CanCommon
             this.ui_AssocDatabases.Name = "ui_AssocDatabases";
             this.ui_AssocDatabases.Size = new System.Drawing.Size(753, 260);
             this.ui_AssocDatabases.TabIndex = 2;
+            this.ui_AssocDatabases.CellBeginEdit += new System.Windows.Forms.DataGridViewCellCancelEventHandler(this.ui_AssocDatabases_CellBeginEdit);
             this.ui_AssocDatabases.CellContentClick += new System.Windows.Forms.DataGridViewCellEventHandler(this.ui_AssocDatabases_CellContentClick);
             this.ui_AssocDatabases.DataError += new System.Windows.Forms.DataGridViewDataErrorEventHandler(this.ui_AssocDatabases_DataError);
             this.ui_AssocDatabases.DefaultValuesNeeded += new System.Windows.Forms.DataGridViewRowEventHandler(this.ui_AssocDatabases_DefaultValuesNeeded);

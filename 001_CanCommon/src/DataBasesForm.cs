@@ -276,6 +276,18 @@ namespace CanCommon
             }
         }
 
+        /// <summary>
+        /// Mono's channel cell editor shows the shared channel list at its current item, and leaving
+        /// the cell writes that item into the row, so the list is put on the row's channel first.
+        /// </summary>
+        private void ui_AssocDatabases_CellBeginEdit(object sender, DataGridViewCellCancelEventArgs e)
+        {
+            if (ui_AssocDatabases.Columns[e.ColumnIndex].Name == "ui_ChannelAssigned")
+            {
+                softwareChannelsListBindingSource.Position = softwareChannelsListBindingSource.IndexOf(ui_AssocDatabases[e.ColumnIndex, e.RowIndex].Value);
+            }
+        }
+
         private void DataBasesForm_Shown(object sender, EventArgs e)
         {
             ui_AssocDatabases.CancelEdit();
