@@ -273,6 +273,8 @@ namespace CanCommon
                 ui_AssocDatabases.DataSource = null;
                 _dataGridList.Add(new DatabaseGridObj());
                 ui_AssocDatabases.DataSource = _dataGridList;
+                // Mono's grid raises no DefaultValuesNeeded, so the row gets its default channel here.
+                ui_AssocDatabases_DefaultValuesNeeded(ui_AssocDatabases, new DataGridViewRowEventArgs(ui_AssocDatabases.Rows[_dataGridList.Count - 1]));
             }
         }
 
