@@ -182,9 +182,10 @@ public class MainWindowTests : IDisposable
     }
 
     // Tools > Associate Databases on the sample project, which has one database: a click keeps
-    // its name. A DBC browsed to on the new row comes in as one row, named after its file, on
-    // channel 0, whose cells take clicks; of two such, the one not current is removed. OK loads
-    // the rows, and the project saved and opened again has them under their names.
+    // its name, and opening and leaving its channel cell its channel. A DBC browsed to on the new
+    // row comes in as one row, named after its file, on the default channel 1, whose cells take
+    // clicks; of two such, the one not current is removed. OK loads the rows, and the project
+    // saved and opened again has them under their names and channels.
     [Fact]
     public void DatabasesAddedAndRemovedInTheDialogComeBackWithTheProject()
     {
@@ -230,6 +231,7 @@ public class MainWindowTests : IDisposable
             try
             {
                 Click(grid, 1, 0);
+                Click(grid, 4, 0);
                 Click(grid, 2, 1);
                 Click(grid, 4, 1);
                 Click(grid, 2, 2);
@@ -251,12 +253,12 @@ public class MainWindowTests : IDisposable
         Assert.Empty(errors);
         Assert.Equal(new[] { "sample", "powertrain" }, dialog.GetDBCList().Select(d => d.DatabaseName));
         Func<IEnumerable<string>> loaded = () => DataBasesManager.Instance.GetDatabaseGridObjList().Select(d => d.DatabaseName + " " + d.SoftwareChannel);
-        Assert.Equal(new[] { "sample 1", "powertrain 0" }, loaded());
+        Assert.Equal(new[] { "sample 1", "powertrain 1" }, loaded());
         string copy = Path.Combine(_dir, "copy.cantrace");
         Assert.True(form.SaveXmlFile(copy));
         Assert.Contains("<NAME>powertrain</NAME>", File.ReadAllText(copy));
         Start(copy);
-        Assert.Equal(new[] { "sample 1", "powertrain 0" }, loaded());
+        Assert.Equal(new[] { "sample 1", "powertrain 1" }, loaded());
     }
 
     [Fact]
