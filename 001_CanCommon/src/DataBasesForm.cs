@@ -273,6 +273,20 @@ namespace CanCommon
                 ui_AssocDatabases.DataSource = null;
                 _dataGridList.Add(new DatabaseGridObj());
                 ui_AssocDatabases.DataSource = _dataGridList;
+                // Mono's grid raises no DefaultValuesNeeded, so the row gets its default channel here.
+                ui_AssocDatabases_DefaultValuesNeeded(ui_AssocDatabases, new DataGridViewRowEventArgs(ui_AssocDatabases.Rows[_dataGridList.Count - 1]));
+            }
+        }
+
+        /// <summary>
+        /// Mono's channel cell editor shows the shared channel list at its current item, and leaving
+        /// the cell writes that item into the row, so the list is put on the row's channel first.
+        /// </summary>
+        private void ui_AssocDatabases_CellBeginEdit(object sender, DataGridViewCellCancelEventArgs e)
+        {
+            if (ui_AssocDatabases.Columns[e.ColumnIndex].Name == "ui_ChannelAssigned")
+            {
+                softwareChannelsListBindingSource.Position = softwareChannelsListBindingSource.IndexOf(ui_AssocDatabases[e.ColumnIndex, e.RowIndex].Value);
             }
         }
 
