@@ -265,6 +265,9 @@ public class MainWindowTests : IDisposable
         CanLoggerApp.Tests.MainWindow.Answer<DataBasesForm>(shown =>
         {
             dialog = shown;
+            // The file dialog opens in the test's folder, not in the last folder Mono remembers,
+            // which another test may have deleted.
+            ((OpenFileDialog)typeof(DataBasesForm).GetField("openFileDialog", Any).GetValue(dialog)).InitialDirectory = _dir;
             var grid = (DataGridView)dialog.Controls["ui_AssocDatabases"];
             try
             {
