@@ -429,6 +429,12 @@ namespace CastorUSBLib
 				throw new CastorUSBHWException("Error opening channel because " + Name + " Serial No." + SerialNumber + " is not plugged in");
 			}
 			
+			// Going off bus keeps the handle, so the one of the last time on bus is closed before
+			// a new one is opened.
+			if(_handle >= 0)
+			{
+				MyImportedCastorUSBDll.canClose(_handle);
+			}
 			status = MyImportedCastorUSBDll.canOpenChannel(_driverChannel, ref _handle);
 
 			if(status != canStatus.castorOK)

@@ -70,15 +70,21 @@ namespace Drivers.Tests
         public void Softing() { RoundTrip(SoftingDriver.Instance, SoftingDriver.Instance.getDeviceList); }
 
         // Start and Stop again and again as the program drives a channel: it goes on bus each
-        // time (Softing's channel was initialized twice, Kvaser ran out of handles).
+        // time (Softing's channel was initialized twice, Kvaser and Castor ran out of handles).
         [Theory]
         [InlineData("Softing")]
         [InlineData("Kvaser")]
+        [InlineData("Castor")]
         public void GoesOnBusAgainAfterGoingOff(string name)
         {
-            IDriver driver = name == "Softing" ? (IDriver)SoftingDriver.Instance : KvaserDriver.Instance;
-            Assert.True(driver.InitializeBool());
-            IDevice device = name == "Softing" ? SoftingDriver.Instance.getDeviceList()[0] : KvaserDriver.Instance.getDeviceList()[0];
+            Func<List<IDevice>> list = name switch
+            {
+                "Softing" => SoftingDriver.Instance.getDeviceList,
+                "Kvaser" => KvaserDriver.Instance.getDeviceList,
+                _ => CastorUSBDriver.Instance.getDeviceList,
+            };
+            Assert.True(((IDriver)list.Target).InitializeBool());
+            IDevice device = list()[0];
             using (Channel a = new Channel(device, 1))
             {
                 for (int i = 0; i < 20; i++)
