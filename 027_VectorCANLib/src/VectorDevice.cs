@@ -179,8 +179,8 @@ namespace VectorCANLib
         }
         public override void GoOffBus()
         {
-            // Does nothing when already off the bus. The port itself stays open; only Close
-            // releases it.
+            // Does nothing when already off the bus. The port itself stays open; the next
+            // OpenChannel or Close releases it.
             if (isOnBus == false)
                 return;
 
@@ -270,6 +270,10 @@ namespace VectorCANLib
 
             lock (staticLockObj)
             {
+                // Going off bus keeps the port, which holds the channel's init access, so the one
+                // of the last time on bus is closed before a new one is opened.
+                if (_vectorPortHandle >= 0)
+                    _vectorDriver.XL_ClosePort(_vectorPortHandle);
                 // The driver may narrow channelMask to the channels it actually granted, so the
                 // mask is passed by ref and updated.
                 VectorDriver.Instance.OpenChannel(ref _vectorPortHandle, (uint)_vectorAppChannel,  ref  _vectorChannelConfig.channelMask);

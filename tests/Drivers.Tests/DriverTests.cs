@@ -70,18 +70,21 @@ namespace Drivers.Tests
         public void Softing() { RoundTrip(SoftingDriver.Instance, SoftingDriver.Instance.getDeviceList); }
 
         // Start and Stop again and again as the program drives a channel: it goes on bus each
-        // time (Softing's channel was initialized twice, Kvaser and Castor ran out of handles).
+        // time (Softing's channel was initialized twice, Kvaser and Castor ran out of handles,
+        // Vector's new port had no init access).
         [Theory]
         [InlineData("Softing")]
         [InlineData("Kvaser")]
         [InlineData("Castor")]
+        [InlineData("Vector")]
         public void GoesOnBusAgainAfterGoingOff(string name)
         {
             Func<List<IDevice>> list = name switch
             {
                 "Softing" => SoftingDriver.Instance.getDeviceList,
                 "Kvaser" => KvaserDriver.Instance.getDeviceList,
-                _ => CastorUSBDriver.Instance.getDeviceList,
+                "Castor" => CastorUSBDriver.Instance.getDeviceList,
+                _ => VectorDriver.Instance.getDeviceList,
             };
             Assert.True(((IDriver)list.Target).InitializeBool());
             IDevice device = list()[0];
