@@ -116,14 +116,13 @@ int km_serial_number(int h, uint64_t *serial)
     return KM_OK;
 }
 
-/* Returns the features now held; a feature held by the port is given only once. */
+/* Returns the features now held, also those the port held already. */
 int km_acquire(int h, uint32_t features)
 {
     port_t *p = get(h);
     if (!p) return KM_INVALID_HANDLE;
-    uint32_t granted = features & (FEATURES_A | FEATURES_B) & ~p->features;
-    p->features |= granted;
-    return (int)granted;
+    p->features |= features & (FEATURES_A | FEATURES_B);
+    return (int)p->features;
 }
 
 /* Releases the given features and returns those still held. */

@@ -71,11 +71,12 @@ namespace Drivers.Tests
 
         // Start and Stop again and again as the program drives a channel: it goes on bus each
         // time (Softing's channel was initialized twice, Kvaser and Castor ran out of handles,
-        // Vector's new port had no init access).
+        // Vector's new port had no init access, the Komodo stand-in refused the features held).
         [Theory]
         [InlineData("Softing")]
         [InlineData("Kvaser")]
         [InlineData("Castor")]
+        [InlineData("Komodo")]
         [InlineData("Vector")]
         public void GoesOnBusAgainAfterGoingOff(string name)
         {
@@ -84,6 +85,7 @@ namespace Drivers.Tests
                 "Softing" => SoftingDriver.Instance.getDeviceList,
                 "Kvaser" => KvaserDriver.Instance.getDeviceList,
                 "Castor" => CastorUSBDriver.Instance.getDeviceList,
+                "Komodo" => KomodoDriver.Instance.getDeviceList,
                 _ => VectorDriver.Instance.getDeviceList,
             };
             Assert.True(((IDriver)list.Target).InitializeBool());
