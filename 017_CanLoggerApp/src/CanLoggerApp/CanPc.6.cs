@@ -384,6 +384,7 @@ namespace CanLoggerApp
         private void InformAvailableChannelsToAllControls()
         {
             string[] channels = Enumerable.Range(0, _CANDevicesList.Count).Select(i => i.ToString()).ToArray();
+            bool[] canFd = _CANDevicesList.Select(d => d.isCanFd).ToArray();
             DataBasesManager.Instance.SetAvailableChannels(channels);
             ui_sendGridView.SetActiveDevices(_CANDevicesList.Select(d => d.isActive).ToArray());
             foreach (TabPage tp in _tabPageOrder)
@@ -392,7 +393,7 @@ namespace CanLoggerApp
                 {
                     if (ctrl is ICANDataGUIInterface)
                     {
-                        ((ICANDataGUIInterface)ctrl).SetFDFormatindicator(_CANDevicesList.Select(d => d.isCanFd).ToArray());
+                        ((ICANDataGUIInterface)ctrl).SetFDFormatindicator(canFd);
                         ((ICANDataGUIInterface)ctrl).SetAvailableChannels(channels);
                     }
                 }
