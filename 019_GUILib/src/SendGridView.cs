@@ -266,9 +266,9 @@ namespace GUILib
           if (item != null)
           {
             // The row's sender is stopped before the row is removed, so nothing keeps sending for
-            // a row that is gone.
+            // a row that is gone. The item leaves the bound list, which takes its row with it.
             item.StopSend();
-            ui_senddataGridView.Rows.Remove(myEnumerator.Current as DataGridViewRow);
+            _sendCanMessageList.Remove(item);
           }
         } while (myEnumerator.MoveNext());
       }
@@ -471,6 +471,9 @@ namespace GUILib
           _sendCanMessageList.Add(item);
       }
       ui_senddataGridView.DataSource = _sendCanMessageList;
+      // Binding opens the current cell's editor; Mono's channel drop-down shows the list's first
+      // item there and would write it when the grid binds again, so that editor is closed unused.
+      ui_senddataGridView.CancelEdit();
 
       MultiplexorIndicator(ui_senddataGridView.RowCount);
       CheckFDFandRTR();

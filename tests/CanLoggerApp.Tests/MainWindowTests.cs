@@ -436,6 +436,55 @@ public class MainWindowTests : IDisposable
     }
 
     /// <summary>
+    /// Remove takes the selected row out of the grid and out of the saved project; the other rows
+    /// keep their values.
+    /// </summary>
+    [Fact]
+    public void RemovedSendRowLeavesTheGridAndTheProject()
+    {
+        CanPc form = Start(Path.Combine(_dir, "send.cantrace"));
+        Call(form, "SelectTab", Page(form, "ui_tabSend"));
+        DataGridView grid = SendGrid(form);
+        Rectangle header = grid.GetCellDisplayRectangle(-1, 1, false);
+        var click = new MouseEventArgs(MouseButtons.Left, 1, header.X + header.Width / 2, header.Y + header.Height / 2, 0);
+        typeof(Control).GetMethod("OnMouseDown", Any).Invoke(grid, new object[] { click });
+        typeof(Control).GetMethod("OnMouseUp", Any).Invoke(grid, new object[] { click });
+        ((SendGridView)Get(form, "ui_sendGridView")).ToolBarRemoveMessage();
+        Pump(100);
+
+        var comments = new[] { "once", "BAM", "RTS/CTS to 0x20", "CTS from 0x20", "end of message ack from 0x20" };
+        Assert.Equal(comments.Concat(new string[] { null }), grid.Rows.Cast<DataGridViewRow>().Select(r => (string)r.Cells["ui_CommentsColumn"].Value));
+        Assert.Equal(comments, Settings(form)._sendtabframe.cansendframeList.Select(f => f.Comment));
+    }
+
+    /// <summary>
+    /// The Send tab selected at start-up (deftab=send): the first row keeps its project's
+    /// channel, also once another cell is clicked, and its Send button opens on bus.
+    /// </summary>
+    [Fact]
+    public void SendTabShownAtStartUpKeepsTheRowsChannel()
+    {
+        typeof(CanPc).GetField("_cmlProjectFileName", Any).SetValue(null, Path.Combine(_dir, "send.cantrace"));
+        typeof(CanPc).GetField("cmdlineDeftab", Any).SetValue(null, "send");
+        typeof(CanPc).GetField("cmdlineTabs", Any).SetValue(null, "");
+        typeof(CanPc).GetField("cmdlineOnbus", Any).SetValue(null, "");
+        // Run as Main runs it, in the message loop, for a second.
+        CanPc form = new CanPc();
+        _forms.Add(form);
+        var context = new ApplicationContext(form);
+        var timer = new Timer { Interval = 1000 };
+        timer.Tick += (s, e) => { timer.Stop(); context.MainForm = null; context.ExitThread(); };
+        timer.Start();
+        Application.Run(context);
+        Call(form, "GoOnOffBus_Click", form, EventArgs.Empty);
+        DataGridView grid = SendGrid(form);
+        Assert.False(grid["ui_sendButtonColumn", 0].ReadOnly);
+        Click(grid, "ui_CommentsColumn", 1);
+        Assert.Equal("1", grid["ui_SoftwareChannelColmun", 0].Value);
+        Assert.Equal(1, Settings(form)._sendtabframe.cansendframeList[0].Channel);
+    }
+
+    /// <summary>
     /// A frame typed in the new row, in the hex number base: the row is added once, the channel
     /// and DLC drop-downs keep what they show, and the frame reaches channel 2. An identifier too
     /// large for its number format and an empty data byte are read as 0, as the grid parses them.
