@@ -45,15 +45,16 @@ namespace CanCommon
 
         /// <summary>
         /// The signal of message in the database databaseName bound to softwareChannel. A signal
-        /// the database no longer holds (null) gives an empty definition under the same keys.
+        /// the database no longer holds (null) gives an empty definition under the names and
+        /// identifier the project saved for it, so its key stays its own.
         /// </summary>
-        public DBCSignal(string databaseName, int softwareChannel, CCanMessageObject message, CSignalObject signal)
-            : base(signal ?? new CSignalObject())
+        public DBCSignal(string databaseName, int softwareChannel, CCanMessageObject message, CSignalObject signal, ConfXMLFileDef.ConfiguredSignalXml saved = null)
+            : base(signal ?? new CSignalObject { SignalName = saved.SignalName })
         {
             DatabaseName = databaseName;
             SoftwareChannel = softwareChannel;
-            MessageName = message.STRMESSAGE;
-            MessageCanIdentifier = message.ICANID_32bit;
+            MessageName = signal != null ? message.STRMESSAGE : saved.MessageName;
+            MessageCanIdentifier = signal != null ? message.ICANID_32bit : saved.MessageCanIdentifier;
             SignalShortName = SignalName;
             SignalFullName = MessageName + "." + SignalName;
             YAxisMinimumValue = dMinimum;

@@ -1881,7 +1881,7 @@ namespace GraphControl {
                 CCanMessageObject canMessage = CanCommon.DataBasesManager.Instance.GetMessageFromMessageList(Convert.ToUInt32(configuredSignal.MessageCanIdentifier), Convert.ToInt32(configuredSignal.DatabaseAssignedChannel), configuredSignal.DatabaseName);
                 CSignalObject signal = CanCommon.DataBasesManager.Instance.GetSignal(configuredSignal.DatabaseName, canMessage.STRMESSAGE, Convert.ToUInt32(configuredSignal.MessageCanIdentifier), Convert.ToInt32(configuredSignal.DatabaseAssignedChannel), configuredSignal.SignalName);
 
-                DBCSignal importedSignal = new DBCSignal(configuredSignal.DatabaseName, Convert.ToInt32(configuredSignal.DatabaseAssignedChannel), canMessage, signal);
+                DBCSignal importedSignal = new DBCSignal(configuredSignal.DatabaseName, Convert.ToInt32(configuredSignal.DatabaseAssignedChannel), canMessage, signal, configuredSignal);
 
                 importedSignal.SignalShortName = configuredSignal.SignalShortName;
                 importedSignal.SignalColor = Color.FromArgb(configuredSignal.SignalColorA, configuredSignal.SignalColorR, configuredSignal.SignalColorG, configuredSignal.SignalColorB);

@@ -327,6 +327,24 @@ public class MainWindowTests : IDisposable
         Assert.False(((List<IDevice>)Get(form, "_CANDevicesList"))[0].isOnBus);
     }
 
+    // A project whose database file is missing opens without it: its graph signals keep the
+    // names the project saved, and the file plays into the trace.
+    [Fact]
+    public void ProjectWithMissingDatabaseOpensAndPlays()
+    {
+        string project = Path.Combine(_dir, "sample.cantrace");
+        File.WriteAllText(project, File.ReadAllText(project).Replace(@".\sample.dbc", @".\missing.dbc"));
+        using (var window = new CanLoggerApp.Tests.MainWindow())
+        {
+            window.Form.OpenXmlFile(project);
+            var graph = window.Get<PlotControl>("ui_graphCtrl");
+            Assert.Equal(new[] { "EngineData.EngineSpeed", "VehicleData.VehicleSpeed" }, graph.GetDBCSignalList().Select(s => s.SignalFullName));
+            window.UseDevices(CanLoggerApp.Tests.MainWindow.Player());
+            window.PlayToEnd();
+            Assert.True(Traced(window.Form, "0x100", "1"));
+        }
+    }
+
     [Fact]
     public void FrameReachesEachViewAndTheStatisticsAndWaitsWhilePaused()
     {

@@ -669,11 +669,11 @@ namespace GUILib.NSDataListView
 
                 // Message and signal definitions are looked up again in the loaded databases by
                 // identifier, channel and database name. Only the short name and validity time
-                // come from the saved configuration.
+                // come from the saved configuration; a signal they no longer hold keeps its saved names.
                 CCanMessageObject msgInfo = DataBasesManager.Instance.GetMessageFromMessageList(Convert.ToUInt32(tmpConfiguredSignalXml.MessageCanIdentifier), Convert.ToInt32(tmpConfiguredSignalXml.DatabaseAssignedChannel), tmpConfiguredSignalXml.DatabaseName);
 
                 CSignalObject signalInfo = DataBasesManager.Instance.GetSignal(tmpConfiguredSignalXml.DatabaseName, msgInfo.STRMESSAGE, Convert.ToUInt32(tmpConfiguredSignalXml.MessageCanIdentifier), Convert.ToInt32(tmpConfiguredSignalXml.DatabaseAssignedChannel), tmpConfiguredSignalXml.SignalName);
-                _msgSignal = new DBCSignal(tmpConfiguredSignalXml.DatabaseName, tmpConfiguredSignalXml.DatabaseAssignedChannel, msgInfo, signalInfo);
+                _msgSignal = new DBCSignal(tmpConfiguredSignalXml.DatabaseName, tmpConfiguredSignalXml.DatabaseAssignedChannel, msgInfo, signalInfo, tmpConfiguredSignalXml);
                 _msgSignal.SignalShortName = tmpConfiguredSignalXml.SignalShortName;
                 _msgSignal.DataValidityTime = tmpConfiguredSignalXml.DataValidityTime;
 
