@@ -345,7 +345,9 @@ namespace GraphControl {
         /// The scrollbar appears only when more signals are visible than fit on one page. Its
         /// Maximum is the visible count minus 1. With LargeChange at size + 1, the user can reach
         /// count - size - 1. For example, 12 visible signals with size 4 give Maximum 11,
-        /// LargeChange 5 and a last start of 7, which shows signals 7 to 11.
+        /// LargeChange 5 and a last start of 7, which shows signals 7 to 11. The plot's width is
+        /// taken from the panel's bounds, which Mono keeps while the panel is hidden (its Width
+        /// reads 0 then, as on a tab page not shown, and left the plot 0 wide).
         /// </summary>
         private void SetScrollbarVisible() {
             if(_currentViewState == ViewState.Multi) {
@@ -353,18 +355,18 @@ namespace GraphControl {
                     ui_MultiViewScrollBar.Maximum = 0;
                     ui_MultiViewScrollBar.Visible = false;
 
-                    ui_graphViewPlotComponent.Width = (ui_plotSplitContainer.Panel1.Width) - 7;
+                    ui_graphViewPlotComponent.Width = (ui_plotSplitContainer.Panel1.Bounds.Width) - 7;
                 } else {
                     ui_MultiViewScrollBar.Visible = false;
                     ui_MultiViewScrollBar.Visible = true;
 
-                    ui_graphViewPlotComponent.Width = (ui_plotSplitContainer.Panel1.Width - ui_MultiViewScrollBar.Width) - 7;
+                    ui_graphViewPlotComponent.Width = (ui_plotSplitContainer.Panel1.Bounds.Width - ui_MultiViewScrollBar.Width) - 7;
 
                     ui_MultiViewScrollBar.Maximum = _graphComponent.CountVisibleInMultiview(_configuredSignalList) - 1;
                 }
             } else {
                 ui_MultiViewScrollBar.Visible = false;
-                ui_graphViewPlotComponent.Width = (ui_plotSplitContainer.Panel1.Width) - 7;
+                ui_graphViewPlotComponent.Width = (ui_plotSplitContainer.Panel1.Bounds.Width) - 7;
             }
         }
 

@@ -206,6 +206,21 @@ public class MainWindowTests : IDisposable
         }
     }
 
+    // The graph tab floated and docked back shows its plot as wide as before (the tab control
+    // lays the page out while it is hidden, where Mono's splitter panel reads 0 wide).
+    [Fact]
+    public void FloatedAndDockedGraphKeepsItsPlotWidth()
+    {
+        CanPc form = Start(Path.Combine(_dir, "sample.cantrace"), "", "graph");
+        var plot = (Control)typeof(PlotControl).GetField("ui_graphViewPlotComponent", Any).GetValue(Get(form, "ui_graphCtrl"));
+        int width = plot.Width;
+        Call(form, "ui_buttonFloatCurrentTab_Click", form, EventArgs.Empty);
+        Pump(200);
+        Call(form, "ui_buttonDockAllTabs_Click", form, EventArgs.Empty);
+        Pump(200);
+        Assert.Equal(width, plot.Width);
+    }
+
     /// <summary>
     /// A mouse click on a grid cell (column -1: the row header) as the grid gets it.
     /// </summary>
