@@ -497,18 +497,10 @@ public class MainWindowTests : IDisposable
     [Fact]
     public void SendTabShownAtStartUpKeepsTheRowsChannel()
     {
-        typeof(CanPc).GetField("_cmlProjectFileName", Any).SetValue(null, Path.Combine(_dir, "send.cantrace"));
-        typeof(CanPc).GetField("cmdlineDeftab", Any).SetValue(null, "send");
-        typeof(CanPc).GetField("cmdlineTabs", Any).SetValue(null, "");
-        typeof(CanPc).GetField("cmdlineOnbus", Any).SetValue(null, "");
-        // Run as Main runs it, in the message loop, for a second.
-        CanPc form = new CanPc();
-        _forms.Add(form);
-        var context = new ApplicationContext(form);
-        var timer = new Timer { Interval = 1000 };
-        timer.Tick += (s, e) => { timer.Stop(); context.MainForm = null; context.ExitThread(); };
-        timer.Start();
-        Application.Run(context);
+        // The tab the user left selected is the Trace tab, so the Send tab comes up in Load.
+        var settings = (System.Configuration.ApplicationSettingsBase)typeof(CanPc).Assembly.GetType("CanLoggerApp.Properties.Settings").GetProperty("Default").GetValue(null);
+        settings["cantrace_tab_view_selected_index"] = 0;
+        CanPc form = Start(Path.Combine(_dir, "send.cantrace"), defaultTab: "send");
         Call(form, "GoOnOffBus_Click", form, EventArgs.Empty);
         DataGridView grid = SendGrid(form);
         Assert.False(grid["ui_sendButtonColumn", 0].ReadOnly);
