@@ -223,11 +223,11 @@ namespace CanCommon
 
         private void ui_AssocDatabases_DataError(object sender, DataGridViewDataErrorEventArgs e)
         {
-            // A channel value missing from the combo list ends up here. The cell is reset without
-            // showing a message.
+            // A channel value missing from the combo list ends up here. The cell is reset to the
+            // first available channel without showing a message.
             if (ui_AssocDatabases.Columns[e.ColumnIndex].Name == "ui_ChannelAssigned")
             {
-                ui_AssocDatabases[e.ColumnIndex, e.RowIndex].Value = (int)0;
+                ui_AssocDatabases[e.ColumnIndex, e.RowIndex].Value = softwareChannelsListBindingSource.Count > 0 ? softwareChannelsListBindingSource[0] : null;
                 return;
             }
             log.Error("Assoc databases " + e.Context);
