@@ -60,7 +60,7 @@ namespace CanCommon
             this.DatabaseName = original.DatabaseName;
             this.DatabaseFilename = original.DatabaseFilename;
             this._softwareChannel = Convert.ToInt32(original.SoftwareChannel);
-            this._protocol = original.CanProtocol;
+            this.CanProtocol = original.CanProtocol;
             // A definition built from a grid row is never marked as built in.
             this._internal = false;
         }
@@ -71,7 +71,7 @@ namespace CanCommon
             _sFileName = FileName;
             _softwareChannel = softwareChannel;
             _internal = false;
-            _protocol = CANProtocol;
+            CanProtocol = CANProtocol;
 
         }
         public int getMessageCount()
