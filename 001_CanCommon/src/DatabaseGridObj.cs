@@ -41,10 +41,10 @@ namespace CanCommon
             }
         }
         /// <summary>
-        /// Fields start null here, so the name check sees a non-empty filename. A null or empty
-        /// name therefore throws, even before the filename is copied.
+        /// Fields start empty here, so the name check sees an empty filename. A null or empty
+        /// name is therefore accepted before the filename is copied.
         /// </summary>
-        public DatabaseGridObj(DatabaseGridObj original)
+        public DatabaseGridObj(DatabaseGridObj original) : this()
         {
             DatabaseName = original.DatabaseName;
             DatabaseFilename = original.DatabaseFilename;
