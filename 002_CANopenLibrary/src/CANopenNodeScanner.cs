@@ -174,6 +174,13 @@ namespace CANopenLibrary
 
         private void CheckForExpiredSignals()
         {
+            // The list is bound to the grid, so it is only read and changed on the UI thread.
+            if (InvokeRequired)
+            {
+                BeginInvoke(new MethodInvoker(() => CheckForExpiredSignals()));
+                return;
+            }
+
             for (int i = 0; i < _nodeScannerList.Count; i++)
             {
                 CANopenNodeScannerGridViewItem item = _nodeScannerList[i];
