@@ -32,11 +32,14 @@ namespace DBCMessageLogger
         {
             // Closes every open file and forgets the writers, so frames logged afterwards open new
             // files with the next free number.
-            foreach (DBCMsgSignalWriter writer in _logginMessages.Values)
+            lock (_logginMessages)
             {
-                writer.CloseFile();
+                foreach (DBCMsgSignalWriter writer in _logginMessages.Values)
+                {
+                    writer.CloseFile();
+                }
+                _logginMessages.Clear();
             }
-            _logginMessages.Clear();
         }
 
         public void LogMessage(CanMessageData inValue)
