@@ -30,6 +30,8 @@ namespace DBCMessageLogger
         {
             int LoggerHandle = _loggingSettings.Handle;
             mutex.WaitOne();
+            try
+            {
             if(_loggingSettings.UseDatabase)
             {
                 // The clear-text comment is written before the frame itself, so it precedes the
@@ -62,9 +64,12 @@ namespace DBCMessageLogger
                     inData.isBitRateSwitch,
                     inData.isFDErrorStateIndicator);
             }
-            // Released only on the normal path; an exception from the native calls would leave the
-            // mutex held by this thread.
-            mutex.ReleaseMutex();
+            }
+            finally
+            {
+                // Released on every path, including when the native calls throw.
+                mutex.ReleaseMutex();
+            }
         }
         public void LogComment(string comment, LoggingSettings _loggingSettings)
         {
