@@ -299,7 +299,7 @@ namespace DBCReader
                     // only undeclared keys are ignored.
                     if (!param[4].EndsWith("_")&&m_slAttributes.ContainsKey(param[2]))
                     {
-                        m_slAttributes[param[2]] = param[5];
+                        m_slAttributes[param[2]] = param[4] != "" ? param[4] : param[5];
                     }
                 }
             }
@@ -317,7 +317,7 @@ namespace DBCReader
             {
                 if (m_slAttributes.ContainsKey(param[3]))
                 {
-                    m_slAttributes[param[3]] =param[6];
+                    m_slAttributes[param[3]] = param[5] != "" ? param[5] : param[6];
                 }
             }
             catch(Exception)
@@ -453,8 +453,11 @@ namespace DBCReader
                     string[] signalValueAndDescription = paramLine.Split(cSignalSperater);
                     string objectDescription = signalValueAndDescription[1];
 
-                    // An unknown identifier makes IndexOfKey return -1, and the resulting
-                    // ArgumentOutOfRangeException is not caught here, so ReadFile stops.
+                    // An unknown identifier makes IndexOfKey return -1, and the line is skipped.
+                    if (_canMessagesList.IndexOfKey(CanId) < 0)
+                    {
+                        return;
+                    }
                     _canMessagesList.Values[_canMessagesList.IndexOfKey(CanId)].addSignalObjectValues(signalValue, objectDescription,paramArray[2]);
 
                     int i2 = 2;
@@ -798,12 +801,13 @@ namespace DBCReader
         }
 
         /// <summary>
-        /// Only messages are cleared; attributes, nodes and environment variables remain, so
-        /// reading the same file again fails on duplicate keys there.
+        /// Messages, nodes and environment variables are cleared; attributes remain.
         /// </summary>
         public void clearAll()
         {
             _canMessagesList.Clear();
+            _canNetWorkList.Clear();
+            _envVariablesList.Clear();
         }
 
         /// <summary>

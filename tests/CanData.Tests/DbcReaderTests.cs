@@ -53,6 +53,19 @@ namespace CanData.Tests
         }
 
         [Fact]
+        public void ValueTableOfAnUndefinedMessageIsSkipped()
+        {
+            string file = Path.Combine(Path.GetTempPath(), "undefined_value_table.dbc");
+            File.WriteAllText(file, File.ReadAllText(Path.Combine("Data", "sample.dbc")) +
+                              "VAL_ 999 Lost 0 \"Off\" 1 \"On\" ;\n");
+            var reader = new CDBCReader();
+
+            Assert.True(reader.ReadFile(file));
+            Assert.Equal(3, reader.getMessageCount());
+            Assert.Equal("Drive", reader.getMessageWithId(256).getSignalObject("GearState").SignalValueDesc[3]);
+        }
+
+        [Fact]
         public void ReadsExtendedMultiplexedMessage()
         {
             CCanMessageObject mux = ReadSample().getMessageWithId(0x98FF0010);
