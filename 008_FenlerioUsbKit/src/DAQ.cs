@@ -61,8 +61,9 @@ namespace Fenlerio.UsbKit
 				}
 				else
 				{
-					// Another process holds the lock. Dropping the reference leaves IoLock null so
-					// a later attempt is still allowed.
+					// Another process holds the lock. Closing the handle and dropping the reference
+					// leaves IoLock null so a later attempt is still allowed.
+					IoLock.Close();
 					IoLock = null;
 				}
 			}
@@ -316,8 +317,8 @@ namespace Fenlerio.UsbKit
 			// Put successful resources in the active list
 			try
 			{
-				// If a function is already active, Add throws partway through. Earlier entries
-				// stay added, the message is shown, and the method still returns true.
+				// If a function is already active, Add throws partway through. The message is
+				// shown, the entries of this list are released, and the method returns false.
 				foreach (KeyValuePair<string, LResource> Entry in Clothes)
 				{
 					IoResources.Add(Entry.Value.IoFunction, Entry.Value);
@@ -326,6 +327,8 @@ namespace Fenlerio.UsbKit
 			catch (ArgumentException /*ex*/)
 			{
 				System.Windows.Forms.MessageBox.Show("Unable to add item to IoResources.");
+				ReleaseIoResourceList(ref Clothes);
+				return false;
 			}
 
 			// Allocated successfully
@@ -375,7 +378,11 @@ namespace Fenlerio.UsbKit
 					ThisOne.IoNode = null;
 
 					// Remove it from our dictionary
-					IoResources.Remove(ThisOne.IoFunction);
+					LResource Active;
+					if (IoResources.TryGetValue(ThisOne.IoFunction, out Active) && ReferenceEquals(Active, ThisOne))
+					{
+						IoResources.Remove(ThisOne.IoFunction);
+					}
 				}
 			}
 			catch
@@ -449,9 +456,8 @@ namespace Fenlerio.UsbKit
 
 					if (PresType == TypeAO || PresType == TypeDO)
 					{
-						// The write result is ignored, so a failed asynchronous write still
-						// returns true.
-						Pres.PerformIO();
+						// Do the write
+						if (false == Pres.PerformIO()) return false;
 					}
 				}
 			}
