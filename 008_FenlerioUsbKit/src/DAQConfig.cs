@@ -143,6 +143,14 @@ namespace Fenlerio.UsbKit
 			{
 				return false;
 			}
+			catch (DirectoryNotFoundException)
+			{
+				return false;
+			}
+			catch (XmlException)
+			{
+				return false;
+			}
 			catch (XmlSchemaException )
 			{
 				return false;
@@ -305,7 +313,7 @@ namespace Fenlerio.UsbKit
 			Doc.AppendChild(Doc.CreateXmlDeclaration("1.0", "utf-8", "yes"));
 
 			// Create root element
-			XmlElement Root = Doc.CreateElement("config");
+			XmlElement Root = Doc.CreateElement("config", FILE_SCHEMA_PATH);
 
 			// Add namespace to it
 			Root.Attributes.Append(Doc.CreateAttribute("xmlns")).Value = FILE_SCHEMA_PATH;
@@ -331,7 +339,7 @@ namespace Fenlerio.UsbKit
 		public bool SaveHead(XmlDocument Doc)
 		{
 			// Create the settings element
-			XmlElement Settings = Doc.CreateElement("head");
+			XmlElement Settings = Doc.CreateElement("head", FILE_SCHEMA_PATH);
 
 			// Put in constants
 			if (!AddNode(Doc, Settings, "version", FILE_VERSION)) return false;
@@ -347,7 +355,7 @@ namespace Fenlerio.UsbKit
 		protected bool SaveModules(XmlDocument Doc)
 		{
 			// Create the settings element
-			XmlElement Mods = Doc.CreateElement("mods");
+			XmlElement Mods = Doc.CreateElement("mods", FILE_SCHEMA_PATH);
 
 			// Add all the known XML module nodes
 			foreach (KeyValuePair<string, XmlNode> KVP in Modules)
@@ -366,7 +374,7 @@ namespace Fenlerio.UsbKit
 		protected bool SaveGraph(XmlDocument Doc)
 		{
 			// Create the settings element
-			XmlElement Graph = Doc.CreateElement("graph");
+			XmlElement Graph = Doc.CreateElement("graph", FILE_SCHEMA_PATH);
 
 			// Map aux enums
 			Dictionary<AuxInputModeEnum, string> AuxMap = new Dictionary<AuxInputModeEnum,string>();
@@ -388,7 +396,7 @@ namespace Fenlerio.UsbKit
 			AddNode(Doc, Graph, "aux2desc", Aux2Desc);
 
 			// Create the fields
-			XmlElement Fields = Doc.CreateElement("fields");
+			XmlElement Fields = Doc.CreateElement("fields", FILE_SCHEMA_PATH);
 
 			// Each field
 			foreach (string Str in GraphParams)
@@ -417,7 +425,7 @@ namespace Fenlerio.UsbKit
 			try
 			{
 				// Create the child
-				XmlElement Child = Doc.CreateElement(Name);
+				XmlElement Child = Doc.CreateElement(Name, FILE_SCHEMA_PATH);
 
 				// Put in value data
 				Child.AppendChild(Doc.CreateTextNode(Value));
