@@ -81,7 +81,7 @@ namespace Fenlerio.UsbKit
 			XmlDocument retDoc = CreateXmlDocument();
 
 			// Root element
-			retDoc.AppendChild(retDoc.CreateElement("device"));
+			retDoc.AppendChild(retDoc.CreateElement("device", ns));
 
 			// Add namespace attr
 			retDoc.DocumentElement.Attributes.Append(retDoc.CreateAttribute("xmlns")).Value = ns;
@@ -102,7 +102,7 @@ namespace Fenlerio.UsbKit
 		protected XmlElement AddXmlNode(XmlDocument Doc, string EltName, string EltValue)
 		{
 			// Create the element
-			XmlElement retElt = Doc.CreateElement(EltName);
+			XmlElement retElt = Doc.CreateElement(EltName, Doc.DocumentElement.NamespaceURI);
 
 			// Set the value
 			retElt.InnerText = EltValue;
