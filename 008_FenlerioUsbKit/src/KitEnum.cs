@@ -160,8 +160,7 @@ namespace Fenlerio.UsbKit
 
 		/// <summary>
 		/// Every public DeviceView subclass in each DLL is instantiated. A subclass with no public
-		/// parameterless constructor, or an abstract one, throws, and the catch skips the rest of
-		/// that DLL's types.
+		/// parameterless constructor, or an abstract one, throws, and only that type is skipped.
 		/// </summary>
 		public bool GetModules(ref List<DeviceView> Modules)
 		{
@@ -196,7 +195,14 @@ namespace Fenlerio.UsbKit
 						if (thisType.IsSubclassOf(typeof(DeviceView)))
 						{
 							// create an instance of the object
-							thisDeviceView = (DeviceView)thisAssembly.CreateInstance(thisType.FullName);
+							try
+							{
+								thisDeviceView = (DeviceView)thisAssembly.CreateInstance(thisType.FullName);
+							}
+							catch
+							{
+								continue;
+							}
 
 							Modules.Add(thisDeviceView);
 						}
