@@ -72,7 +72,7 @@ namespace Fenlerio.UsbKit
 			try
 			{
 				// Write current value
-				Writer.BeginWriteSingleSample(true, Convert.ToDouble(PhysicalValue), null, null);
+				Writer.WriteSingleSample(true, Convert.ToDouble(PhysicalValue));
 				return true;
 			}
 			catch (DaqException /*ex*/)

@@ -1,7 +1,6 @@
 // Stands in for NI-DAQmx's single-channel, single-sample readers and writers: they read and write
 // the simulated kit's channel values through a task's stream.
 using System;
-using System.Threading;
 
 namespace NationalInstruments.DAQmx
 {
@@ -22,25 +21,12 @@ namespace NationalInstruments.DAQmx
 		private readonly DaqStream Stream;
 		public AnalogSingleChannelWriter(DaqStream stream) { Stream = stream; }
 
-		/// <summary>The sample is written at once; the returned result is already complete.</summary>
-		public IAsyncResult BeginWriteSingleSample(bool autoStart, double data, AsyncCallback callback, object state)
+		public void WriteSingleSample(bool autoStart, double data)
 		{
 			Channel ch = Stream.SingleChannel(true);
 			if (double.IsNaN(data) || data < ch.Min || data > ch.Max)
 				throw new DaqException(string.Format("{0} V is outside the range of {1}.", data, ch.Path));
 			SimulatedKit.SetAnalog(ch.Path, data);
-			IAsyncResult result = new CompletedWrite(state);
-			if (callback != null) callback(result);
-			return result;
-		}
-
-		private class CompletedWrite : IAsyncResult
-		{
-			public CompletedWrite(object state) { AsyncState = state; }
-			public object AsyncState { get; private set; }
-			public WaitHandle AsyncWaitHandle { get { return new ManualResetEvent(true); } }
-			public bool CompletedSynchronously { get { return true; } }
-			public bool IsCompleted { get { return true; } }
 		}
 	}
 
