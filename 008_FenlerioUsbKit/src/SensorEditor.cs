@@ -310,12 +310,18 @@ namespace Fenlerio.UsbKit
 						break;
 				}
 
+				// The helpers have already told the user why the data was refused.
+				if(!Valid)
+				{
+					return false;
+				}
+
 				// Make sure we are left with a valid sensor after operating
 				// on the user input.
 				if(!SensorData.IsSensorValid())
 				{
-					// The Validate helper has already written type and values into SensorData at
-					// this point. Returning false leaves those values in the caller's sensor.
+					// The RTD and Linear helpers have already written type and values into SensorData
+					// at this point. Returning false leaves those values in the caller's sensor.
 					MessageBox.Show(this, "The sensor configuration data specified is not valid.  Please review the specified data and try again.",
 						"Sensor Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
 					return false;
@@ -398,14 +404,40 @@ namespace Fenlerio.UsbKit
 
 			// Otherwise, store the pairs and bias current in the caller's structure
 			// and compute the Steinhart-Hart coefficients from the pairs.
+			SensorTypeEnum OldType = SensorData.SensorType;
+			RTPair[] OldPairs = SensorData.Pairs;
+			double OldBias = SensorData.Bias;
+			double OldA = SensorData.ShhA, OldB = SensorData.ShhB, OldC = SensorData.ShhC;
 			SensorData.SensorType = SensorTypeEnum.Thermistor;
 			// Replaces the caller's array reference with the local one rather than copying into
 			// it.
 			SensorData.Pairs = LP;
 			SensorData.Bias = Bias;
-			// Type, pairs and bias are already stored, so they stay set even when InvertForSHH
-			// returns false.
-			return SensorData.InvertForSHH();
+			// Type, pairs, bias and coefficients are put back when the fit or the validity check
+			// fails.
+			bool Fitted = false;
+			try
+			{
+				Fitted = SensorData.InvertForSHH() && SensorData.IsSensorValid();
+			}
+			finally
+			{
+				if(!Fitted)
+				{
+					SensorData.SensorType = OldType;
+					SensorData.Pairs = OldPairs;
+					SensorData.Bias = OldBias;
+					SensorData.ShhA = OldA;
+					SensorData.ShhB = OldB;
+					SensorData.ShhC = OldC;
+				}
+			}
+			if(!Fitted)
+			{
+				MessageBox.Show(this, "The sensor configuration data specified is not valid.  Please review the specified data and try again.",
+					"Sensor Error", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+			}
+			return Fitted;
 		}
 
 		/// <summary>
