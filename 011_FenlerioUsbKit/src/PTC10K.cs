@@ -692,7 +692,16 @@ namespace Fenlerio.UsbKit
 		{
 			get
 			{
-				double Act = this.Actual;
+				double Act;
+				try
+				{
+					Act = this.Actual;
+				}
+				catch
+				{
+					// no usable reading, so the temperature cannot be shown to lie within the band
+					return true;
+				}
 				// Min and Max let the limits be given in either order: high 20 and low 30 give a
 				// band of 20 to 30.
 				double Lo = Math.Min(this.TempLimitHigh, this.TempLimitLow);
