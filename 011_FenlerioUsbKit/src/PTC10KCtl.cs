@@ -95,7 +95,7 @@ namespace Fenlerio.UsbKit {
             }
 
             // Setpoint
-            if (Config.UseCalibration) {
+            if (UseCal) {
                 this.SetpointInp.Temperature = Config.Setpoint;
             } else {
                 this.SetpointInp.Voltage = Config.Setpoint;
@@ -114,13 +114,13 @@ namespace Fenlerio.UsbKit {
             this.EnableChk.Checked = Config.Enabled;
 
             // Output limits
-            if (Config.UseCalibration) {
+            if (UseCal) {
                 this.TLimHighInp.Temperature = Config.TempLimitHigh;
             } else {
                 this.TLimHighInp.Voltage = Config.TempLimitHigh;
             }
             this.Module.TempLimitHigh = Config.TempLimitHigh;
-            if (Config.UseCalibration) {
+            if (UseCal) {
                 this.TLimLowInp.Temperature = Config.TempLimitLow;
             } else {
                 this.TLimLowInp.Voltage = Config.TempLimitLow;
