@@ -200,8 +200,8 @@ namespace Fenlerio.UsbKit {
                         double barRange = SetBar.Maximum - SetBar.Minimum;
                         // For example, trimpot 0.02, MaxSetpoint 0.1 and value 0.06 give rat =
                         // 0.04 / 0.08 = 0.5, so the bar sits at 50 of 0..100.
-                        double rat = (value - UITrimpot) / (this.ParentModule.MaxSetpoint - UITrimpot);
-                        SetBar.Value = (int)Math.Round(SetBar.Minimum + rat * barRange);
+                        double rat = (stored - UITrimpot) / (this.ParentModule.MaxSetpoint - UITrimpot);
+                        SetBar.Value = Math.Min(SetBar.Maximum, Math.Max(SetBar.Minimum, (int)Math.Round(SetBar.Minimum + rat * barRange)));
                     }
                 }
             }
@@ -448,7 +448,7 @@ namespace Fenlerio.UsbKit {
         }
 
         private void SetTrimpotTxt_KeyPress(object sender, KeyPressEventArgs e) {
-            double x = 0;
+            double x = UIDisplayFromSet(UITrimpot);
 
             // Bounds are in display units (mA or µA by mode): the trimpot may go from 0 up to
             // MaxSetpoint.
@@ -478,7 +478,7 @@ namespace Fenlerio.UsbKit {
         }
 
         private void PDXferTxt_KeyPress(object sender, KeyPressEventArgs e) {
-            double x = 0;
+            double x = UIPDXfer;
             // The transfer function is limited to 0..1 A/W inclusive.
             bool ok = this.DoWeAccept((TextBox)sender, e, this.keaPDXfer, 0, 1, ref x);
 
@@ -504,7 +504,7 @@ namespace Fenlerio.UsbKit {
         }
         
         private void SetTxt_KeyPress(object sender, KeyPressEventArgs e) {
-            double x = 0;
+            double x = UIDisplayFromSet(UISetpoint);
 
             // The setpoint may not go below the trimpot or above MaxSetpoint, both given in
             // display units.
