@@ -269,10 +269,10 @@ namespace Fenlerio.UsbKit
 					{
 						double dRange = this.SetBar.Maximum - this.SetBar.Minimum;
 						// For example, trimpot 20, max 100 and value 60 give 0.5, which puts the
-						// bar at 0 + 0.5 * 100 = 50. The value must stay within trimpot..max, or
-						// TrackBar.Value throws.
-						double dScalingFactor = (value - this.UITrimpot)/(this.ParentModule.MaxSetpoint - this.UITrimpot);
-						this.SetBar.Value = (int) Math.Round(this.SetBar.Minimum + (dScalingFactor)*dRange);
+						// bar at 0 + 0.5 * 100 = 50. A value outside trimpot..max is clamped to the
+						// track, since TrackBar.Value throws.
+						double dScalingFactor = (dOut - this.UITrimpot)/(this.ParentModule.MaxSetpoint - this.UITrimpot);
+						this.SetBar.Value = Math.Max(this.SetBar.Minimum, Math.Min(this.SetBar.Maximum, (int) Math.Round(this.SetBar.Minimum + (dScalingFactor)*dRange)));
 					}
 				}
 			}
@@ -458,6 +458,8 @@ namespace Fenlerio.UsbKit
                 // fractions, the same way as in a mode change.
                 double dSetpointPrev = (this.UISetpoint - this.UITrimpot)/(this.ParentModule.MaxSetpoint - this.UITrimpot);
 				
+                if (double.IsNaN(dSetpointPrev))
+                    dSetpointPrev = 0;
                 //switch PD range presets
                 this.ParentModule.Range = LDTC_LDConfig.PDRangeEnum.RangeHigh;
                 // Set the Trimpot and Setpoint to maintain the previous percentages
@@ -476,6 +478,8 @@ namespace Fenlerio.UsbKit
 				double dTrimpotPrev  = this.UITrimpot/this.ParentModule.MaxSetpoint;
                 double dSetpointPrev = (this.UISetpoint - this.UITrimpot)/(this.ParentModule.MaxSetpoint - this.UITrimpot);
 
+                if (double.IsNaN(dSetpointPrev))
+                    dSetpointPrev = 0;
                 this.ParentModule.Range = LDTC_LDConfig.PDRangeEnum.RangeLow;
 				this.UITrimpot  = dTrimpotPrev*this.ParentModule.MaxSetpoint;
 				this.UISetpoint = this.UITrimpot + dSetpointPrev*(this.ParentModule.MaxSetpoint - this.UITrimpot);

@@ -99,6 +99,13 @@ namespace UsbKit.Tests
 			Laser.Enable = true;
 			Cycle(null, Laser, 1);
 			Assert.False(SimulatedKit.GetLine("Dev1/port0/line0"));
+
+			// The photodiode range switched with the trimpot at the maximum keeps a setpoint the
+			// output can be written with.
+			Control View = Laser.GetControl();
+			Laser.Trimpot = Laser.MaxSetpoint;
+			((RadioButton)View.Controls.Find("PDRngHighRad", true)[0]).Checked = true;
+			Cycle(null, Laser, 1);
 		}
 
 		[Fact]
