@@ -353,6 +353,7 @@ public class PLD12K5CHCtl:System.Windows.Forms.UserControl{
 					string msg=string.Format("The trimpot input must be between 0 and {0}.",ParentModule.MaxSetpoint);
 					MessageBox.Show(this,msg,"Trimpot Error", MessageBoxButtons.OK, MessageBoxIcon.Error);
 					SetTrimpotTxt.Text=SetTrimpotStr;
+					return;
 				}
 				UIUpdateTrimpot(NewVal,InputUpdateSource.UpdateFromMode);
 				UIUpdateSetpoint(Setpoint,InputUpdateSource.UpdateFromConfig);
