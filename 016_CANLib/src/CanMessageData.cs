@@ -470,6 +470,7 @@ namespace CANLib
             _uiDlc = inValue.Dlc;
             _upper = inValue.Upper;
             TXRX = inValue._txrx;
+            _isTx = inValue._isTx;
             _isInternal = inValue._isInternal;
             // The callback is shared, so StopSend on the copy calls the same delegate as on the
             // source.
