@@ -282,6 +282,8 @@ namespace CANLib
                             _sendTimerBackup.AutoReset = true;
                             _sendTimerBackup.Interval = _intervall;
                         }
+
+                        _sendTimerBackup.Start();
                     }
                 }
             }
