@@ -173,6 +173,15 @@ public class MainWindowTests : IDisposable
         Assert.DoesNotContain(Page(again, "ui_tabStatistic"), (IList<TabPage>)Call(again, "ActiveTabPages"));
         Assert.Equal(1234, Get(again, "_pauseMaxLength"));
         Assert.Equal(copy, Get(again, "_projectFilePath"));
+
+        // Saved in a folder beside it whose name the files' folder name begins with, the files
+        // keep their whole paths.
+        string sibling = _dir.Substring(0, _dir.Length - 1);
+        Directory.CreateDirectory(sibling);
+        Assert.True(again.SaveXmlFile(Path.Combine(sibling, "copy.cantrace")));
+        string text = File.ReadAllText(Path.Combine(sibling, "copy.cantrace"));
+        Directory.Delete(sibling, true);
+        Assert.Contains("<LOGFILENAME>" + _dir, text);
     }
 
     // Floating the selected tab shows its page in its own window and the next tab's page in the

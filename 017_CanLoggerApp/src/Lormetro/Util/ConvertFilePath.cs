@@ -61,11 +61,11 @@ namespace Lormetro.Util
 
       // CANtrace project relative path
       string projectFolder = Path.GetDirectoryName(projectPath);
-      // The project folder is matched anywhere in the path, with every match replaced by "."; it
-      // is checked before the environment variables, so the project-relative form wins.
-      if (filePath.Contains(projectFolder))
+      // The project folder is matched only as the leading folder of the path, which is replaced
+      // by "."; it is checked before the environment variables, so the project-relative form wins.
+      if (filePath == projectFolder || filePath.StartsWith(projectFolder + @"\", StringComparison.Ordinal) || filePath.StartsWith(projectFolder + "/", StringComparison.Ordinal))
       {
-        return filePath.Replace(projectFolder, ".");
+        return "." + filePath.Substring(projectFolder.Length);
       }
 
       // Relative path to windows environment variables
