@@ -25,8 +25,8 @@ namespace Lormetro.Util
     {
       get
       {
-        // Exact match, so a tag like "debug123" stored in _debug does not count as debug.
-        return _debug == "debug";
+        // Any tag starting with "debug", such as "debug123", stored in _debug counts as debug.
+        return _debug.StartsWith("debug");
       }
     }
     #endregion properties
