@@ -155,7 +155,8 @@ namespace GraphControl
                 int secs = match.Groups[4].Success && match.Groups[4].Value != string.Empty ? int.Parse(match.Groups[4].Value) : 0;
                 // Group 5 only succeeds for the bare-digits alternative, so it replaces whatever
                 // group 4 gave.
-                secs = match.Groups[5].Success ? int.Parse(match.Groups[5].Value) : secs;
+                int parsedSecs;
+                secs = match.Groups[5].Success ? (int.TryParse(match.Groups[5].Value, out parsedSecs) ? parsedSecs : int.MaxValue) : secs;
                 int totalTime = days * 24 * 60 * 60 + hrs * 60 * 60 + mins * 60 + secs;
                 // Clamp before assigning, because TrackBar.Value throws outside Minimum..Maximum.
                 totalTime = totalTime >= trackbar.Maximum ? trackbar.Maximum : totalTime;
