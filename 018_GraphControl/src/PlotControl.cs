@@ -727,7 +727,7 @@ namespace GraphControl {
             if(tempBuffer.First() != null) {
                 // pointer - 1 is the newest frame. Without a wrap the oldest frame is at index 0.
                 // After a wrap it is at the pointer.
-                upperBound = Math.Ceiling(tempBuffer[tempBufferPointer - 1].Time);
+                upperBound = Math.Ceiling(tempBuffer[(tempBufferPointer + tempBuffer.Length - 1) % tempBuffer.Length].Time);
 
                 if(isTempBufferFull) {
                     lowerBound = Math.Floor(tempBuffer[tempBufferPointer].Time);
@@ -1959,6 +1959,7 @@ namespace GraphControl {
             // id 291 on channel 1 gives "2911". A cached list holds only the signals that were
             // configured when it was built, so the cache is cleared whenever the signal list is
             // replaced.
+            lock(this) {
             if(!_databaseSignalCache.TryGetValue(CanMessage.CanId_32bit.ToString() + CanMessage.SoftwareChannel.ToString(), out extendedSignalList)) {
                 CCanMessageObject canMessage = CanCommon.DataBasesManager.Instance.GetMessageFromMessageList(CanMessage.CanId_32bit, CanMessage.SoftwareChannel);
                 extendedSignalList = new List<ExtendedSignalObject>();
@@ -1988,6 +1989,7 @@ namespace GraphControl {
                 }
 
                 _databaseSignalCache.Add(CanMessage.CanId_32bit.ToString() + CanMessage.SoftwareChannel.ToString(), extendedSignalList);
+            }
             }
 
             // Only frames that feed at least one configured signal go into the export buffer.
@@ -2175,7 +2177,11 @@ namespace GraphControl {
         /// <param name="signalList">The list to be passed</param>
         public void SetDBCSignalList(List<DBCSignal> signalList) {
             // Keeps the caller's list object itself. GetDBCSignalList also returns the live list.
-            _configuredSignalList = signalList;
+            lock(this) {
+                _databaseSignalCache.Clear();
+                _configuredSignalList = signalList;
+            }
+            UpdateGraphComponents();
             UpdateUi();
         }
 
