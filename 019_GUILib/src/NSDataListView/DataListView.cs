@@ -595,12 +595,12 @@ namespace GUILib.NSDataListView
         /// </summary>
         private void _UpdateSignalView()
         {
-            lock (this)
+            lock (_viewListBuffer)
             {
                 ClearDataValues();
                 FixedView = true;
             }
-            lock (this)
+            lock (_viewListBuffer)
             {
                 signalCount = 0;
                 foreach (DBCSignal newSignal in _SignalArrayList)
@@ -731,14 +731,17 @@ namespace GUILib.NSDataListView
 
         private void CheckForExpiredSignals()
         {
-            // This loop runs on the watcher thread and does not take the buffer lock.
-            for (int ViewItemIndex = 0; ViewItemIndex < _viewListBuffer.FixedViewListCount; ViewItemIndex++)
+            // This loop runs on the watcher thread and takes the buffer lock.
+            lock (_viewListBuffer)
             {
-                CDataSignalItem signalItem = (CDataSignalItem)_viewListBuffer.GetFixedViewListItemAt(ViewItemIndex);
-                if (IsSignalValueExpired(signalItem.ArriveTime, signalItem.TimeToLive) == true)
+                for (int ViewItemIndex = 0; ViewItemIndex < _viewListBuffer.FixedViewListCount; ViewItemIndex++)
                 {
-                    signalItem.ClearData();
-                    signalItem.isUndefined = true;
+                    CDataSignalItem signalItem = (CDataSignalItem)_viewListBuffer.GetFixedViewListItemAt(ViewItemIndex);
+                    if (IsSignalValueExpired(signalItem.ArriveTime, signalItem.TimeToLive) == true)
+                    {
+                        signalItem.ClearData();
+                        signalItem.isUndefined = true;
+                    }
                 }
             }
             _viewListBuffer.NewMessage = true;
@@ -880,8 +883,11 @@ namespace GUILib.NSDataListView
         public void ClearData()
         {
             _SignalArrayList.Clear();
-            _viewListBuffer.ClearFixedViewList();
-            _viewListBuffer.ClearBuffer();
+            lock (_viewListBuffer)
+            {
+                _viewListBuffer.ClearFixedViewList();
+                _viewListBuffer.ClearBuffer();
+            }
             Invalidate();
         }
 
