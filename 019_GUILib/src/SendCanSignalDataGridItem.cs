@@ -87,7 +87,7 @@ namespace GUILib
                     // FormatException skips the notification and surfaces as
                     // SendGridViewException.
                     _dataPresenterPhysical.GetCanData(ref _data, value, CultureInfo.CurrentCulture);
-                    SignalDataValueChanged();
+                    if (null != SignalDataValueChanged) SignalDataValueChanged();
                 }
                 catch (FormatException ex)
                 {
@@ -117,7 +117,7 @@ namespace GUILib
             set
             {
                 _dataPresenterRawDec.GetCanData(ref _data, Convert.ToString(value), CultureInfo.InvariantCulture);
-                SignalDataValueChanged();
+                if (null != SignalDataValueChanged) SignalDataValueChanged();
             }
         }
 
