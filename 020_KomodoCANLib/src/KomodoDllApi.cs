@@ -18,9 +18,16 @@ namespace KomodoCANLib
         
         public static extern int km_disable(int handle);
 
-        [DllImport(@"C:\Program Files\Komodo CAN\km_api\km_api.dll")]
-        public static extern int km_find_devices([Out] int[] device_list, 
-                                                 [In, Out] ref int list_length);
+        public static int km_find_devices([Out] int[] device_list, 
+                                                 [In, Out] ref int list_length)
+        {
+            ushort[] devices = new ushort[list_length];
+            int count = km_find_devices(list_length, devices);
+            for (int i = 0; i < count && i < list_length && device_list != null && i < device_list.Length; i++)
+                device_list[i] = devices[i];
+            list_length = count;
+            return count;
+        }
 
         [DllImport(@"C:\Program Files\Komodo CAN\km_api\km_api.dll")]
         public static extern int km_find_devices(int num_devices, [Out] UInt16[] devices);
