@@ -53,6 +53,11 @@ namespace KomodoCANLib
             return KomodoDllApi.km_open(port_no);
         }
 
+        public static int km_close(int handle)
+        {
+            return KomodoDllApi.km_close(handle);
+        }
+
         public static int km_enable(int handle)
         {
             return KomodoDllApi.km_enable(handle);

@@ -42,6 +42,9 @@ namespace KomodoCANLib
         public static extern int km_open(int port_no);
 
         [DllImport(@"C:\Program Files\Komodo CAN\km_api\km_api.dll")]
+        public static extern int km_close(int handle);
+
+        [DllImport(@"C:\Program Files\Komodo CAN\km_api\km_api.dll")]
         public static extern int km_enable(int handle);
 
         [DllImport(@"C:\Program Files\Komodo CAN\km_api\km_api.dll")]

@@ -61,6 +61,16 @@ namespace KomodoCANLib
         /// <inheritdoc />
         public void UnInitialize()
         {
+            if (_handles != null)
+            {
+                for (int i = 0; i < _handles.Length; i++)
+                {
+                    if (_handles[i] > 0)
+                    {
+                        KomodoApi.km_close(_handles[i]);
+                    }
+                }
+            }
             _handles = null;
         }
 

@@ -74,7 +74,7 @@ static uint64_t ticks_now(void)
 
 static port_t *get(int h)
 {
-    return (h >= 0 && h < PORTS && ports[h].open) ? &ports[h] : 0;
+    return (h >= 1 && h <= PORTS && ports[h - 1].open) ? &ports[h - 1] : 0;
 }
 
 int km_find_devices(int num_devices, uint16_t *devices)
@@ -91,7 +91,8 @@ int km_find_devices_ext(int num_devices, uint16_t *devices, int num_ids, uint32_
     return km_find_devices(num_devices, devices);
 }
 
-/* A handle is the port number. The library opens each port once and shares the handle. */
+/* A handle is the port number plus one, so it is above zero. The library opens each port once
+ * and shares the handle. */
 int km_open(int port)
 {
     if (port < 0 || port >= PORTS)
@@ -106,13 +107,21 @@ int km_open(int port)
         p->bitrate[0] = p->bitrate[1] = 125000;
     }
     pthread_mutex_unlock(&lock);
-    return port;
+    return port + 1;
+}
+
+int km_close(int h)
+{
+    port_t *p = get(h);
+    if (!p) return KM_INVALID_HANDLE;
+    p->open = 0;
+    return KM_OK;
 }
 
 int km_serial_number(int h, uint64_t *serial)
 {
     if (!get(h)) return KM_INVALID_HANDLE;
-    *serial = unique_ids[h];
+    *serial = unique_ids[h - 1];
     return KM_OK;
 }
 
