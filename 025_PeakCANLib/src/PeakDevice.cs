@@ -350,7 +350,7 @@ namespace PeakCANLib
                 else
                 {
                     // Bus-off is reported as an unplug and reading stops. An initialize error also
-                    // ends the loop. Other errors keep reading until the queue-empty bit is set.
+                    // ends the loop. Any other error also ends the loop.
                     if ((stsResult & TPCANStatus.PCAN_ERROR_BUSOFF) == TPCANStatus.PCAN_ERROR_BUSOFF)
                     {
                         this.onDeviceUnplugged?.Invoke(this);
@@ -361,7 +361,7 @@ namespace PeakCANLib
 
 
                 }
-            } while (!Convert.ToBoolean(stsResult & TPCANStatus.PCAN_ERROR_QRCVEMPTY));
+            } while (stsResult == TPCANStatus.PCAN_ERROR_OK);
         }
 
         private void ProcessMessage(TPCANMsg theMsg, TPCANTimestamp itsTimeStamp, CANLib.CanMessageData myData)
