@@ -421,7 +421,7 @@ namespace VectorCANLib
                     if (waitResult == WaitResults.WAIT_FAILED) throw new Exception("Wait Failed in Vector Read Thread (" + Name + ")");
 
                     xlStatus = XLDefine.XL_Status.XL_SUCCESS;
-                    while (xlStatus != XLDefine.XL_Status.XL_ERR_QUEUE_IS_EMPTY)
+                    while (xlStatus == XLDefine.XL_Status.XL_SUCCESS && _receiveThreadRun)
                     {
                         CanMessageData messageData = new CanMessageData();
                         XLClass.xl_event receivedEvent = new XLClass.xl_event();
