@@ -1117,9 +1117,9 @@ namespace Fenlerio.UsbKit
 			// create the xml declaration
 			xDec = doc.CreateXmlDeclaration("1.0", "utf-8", "yes");
 			// and the root element
-			xRoot = doc.CreateElement("sensor");
-			// The declared namespace is set only as an xmlns attribute; the child elements are
-			// created unqualified by name.
+			xRoot = doc.CreateElement("sensor", TempSensor.SENSOR_SCHEMA_URL);
+			// The root and every child element are created in the declared namespace, which the
+			// xmlns attribute names.
 			xRoot.Attributes.Append(doc.CreateAttribute("xmlns")).Value = TempSensor.SENSOR_SCHEMA_URL;
 
 			doc.AppendChild(xDec);
@@ -1166,7 +1166,7 @@ namespace Fenlerio.UsbKit
 		{
 			XmlElement x;
 
-			x = Doc.CreateElement(FldName);
+			x = Doc.CreateElement(FldName, TempSensor.SENSOR_SCHEMA_URL);
 			x.AppendChild(Doc.CreateTextNode(Content));
 
 			Parent.AppendChild(x);
@@ -1174,7 +1174,7 @@ namespace Fenlerio.UsbKit
 
 		protected bool SaveHead(ref XmlDocument Doc)
 		{
-			XmlElement head = Doc.CreateElement("head");			
+			XmlElement head = Doc.CreateElement("head", TempSensor.SENSOR_SCHEMA_URL);			
 
 			if (this.SensorType == SensorTypeEnum.None)
 				return false;
@@ -1190,8 +1190,8 @@ namespace Fenlerio.UsbKit
 
 		protected bool SaveLinear(ref XmlDocument Doc)
 		{
-			XmlElement cal = Doc.CreateElement("cal");
-			XmlElement linear = Doc.CreateElement("linear");
+			XmlElement cal = Doc.CreateElement("cal", TempSensor.SENSOR_SCHEMA_URL);
+			XmlElement linear = Doc.CreateElement("linear", TempSensor.SENSOR_SCHEMA_URL);
 
 			this.AddNode(ref Doc, ref linear, "slope", this.Slope.ToString("e", this.Language));
 			this.AddNode(ref Doc, ref linear, "offset", this.Offset.ToString("e", this.Language));
@@ -1204,8 +1204,8 @@ namespace Fenlerio.UsbKit
 
 		protected bool SaveRtd(ref XmlDocument Doc)
 		{
-			XmlElement cal = Doc.CreateElement("cal");
-			XmlElement rtd = Doc.CreateElement("rtd");
+			XmlElement cal = Doc.CreateElement("cal", TempSensor.SENSOR_SCHEMA_URL);
+			XmlElement rtd = Doc.CreateElement("rtd", TempSensor.SENSOR_SCHEMA_URL);
 
 			this.AddNode(ref Doc, ref rtd, "bias", this.Bias.ToString("e", this.Language));
 			this.AddNode(ref Doc, ref rtd, "r0c", this.ShhA.ToString("N", this.Language));
@@ -1220,15 +1220,15 @@ namespace Fenlerio.UsbKit
 
 		protected bool SaveThermistor(XmlDocument Doc)
 		{
-			XmlElement cal = Doc.CreateElement("cal");
-			XmlElement therm = Doc.CreateElement("thermistor");
-			XmlElement pairs = Doc.CreateElement("pairs");
+			XmlElement cal = Doc.CreateElement("cal", TempSensor.SENSOR_SCHEMA_URL);
+			XmlElement therm = Doc.CreateElement("thermistor", TempSensor.SENSOR_SCHEMA_URL);
+			XmlElement pairs = Doc.CreateElement("pairs", TempSensor.SENSOR_SCHEMA_URL);
 
 			this.AddNode(ref Doc, ref therm, "bias", this.Bias.ToString("e", this.Language));
 
 			foreach (RTPair rp in this.Pairs)
 			{
-				XmlElement pair = Doc.CreateElement("pair");
+				XmlElement pair = Doc.CreateElement("pair", TempSensor.SENSOR_SCHEMA_URL);
 
 				this.AddNode(ref Doc, ref pair, "resistance", rp.Resistance.ToString("e", this.Language));
 				// Temperatures are written with two decimals, so reloading refits from rounded
