@@ -651,7 +651,6 @@ namespace GraphControl {
             } else {
                 foreach(PlotAnnotationLine line in ui_graphViewPlotComponent.Annotations) {
                     line.Pen.Thickness = GraphComponentPropertySetter.GRIDLINE_THICKNESS + 1;
-                    line.Pen.Thickness = GraphComponentPropertySetter.GRIDLINE_THICKNESS + 1;
                 }
             }
 
@@ -664,7 +663,6 @@ namespace GraphControl {
                 }
             } else {
                 foreach(PlotAnnotationLine line in ui_graphViewPlotComponent.Annotations) {
-                    line.Pen.Thickness = GraphComponentPropertySetter.GRIDLINE_THICKNESS;
                     line.Pen.Thickness = GraphComponentPropertySetter.GRIDLINE_THICKNESS;
                 }
             }
