@@ -79,8 +79,6 @@ namespace CanCommon
             {
                 dbcListCopy.Add(_dataGridList[i]);
             }
-            string[] softwareChannelTexts = new string[softwareChannelsListBindingSource.Count];
-            softwareChannelsListBindingSource.CopyTo(softwareChannelTexts, 0);
             DataBasesManager.Instance.LoadDatabases(dbcListCopy);
             Close();
         }
