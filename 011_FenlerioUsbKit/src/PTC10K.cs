@@ -350,9 +350,9 @@ namespace Fenlerio.UsbKit
 		private void CreateIoFunctions()
 		{
 			// create the base settings for I/O requirements
-			m_SetT = this.CreateLogical(IoFunctionEnum.TempSetpoint, IoTypeEnum.IoAnalogOut, (double)0.0, (double)5.0, "Temp Set", "Sets the temperature set point via the remote set point input");
-			m_ActT = this.CreateLogical(IoFunctionEnum.TempActualMonitor, IoTypeEnum.IoAnalogInSingleEnded, (double)0.0, (double)5.0, "Temp Act", "Indicates the measured temperature of the load");
-			m_SetTMon = this.CreateLogical(IoFunctionEnum.TempSetMonitor, IoTypeEnum.IoAnalogInSingleEnded, (double)0.0, (double)5.0, "Set Monitor", "Indicates the set point monitor value from the unit");
+			m_SetT = this.CreateLogical(IoFunctionEnum.TempSetpoint, IoTypeEnum.IoAnalogOut, 0.0, 5.0, "Temp Set", "Sets the temperature set point via the remote set point input");
+			m_ActT = this.CreateLogical(IoFunctionEnum.TempActualMonitor, IoTypeEnum.IoAnalogInSingleEnded, 0.0, 5.0, "Temp Act", "Indicates the measured temperature of the load");
+			m_SetTMon = this.CreateLogical(IoFunctionEnum.TempSetMonitor, IoTypeEnum.IoAnalogInSingleEnded, 0.0, 5.0, "Set Monitor", "Indicates the set point monitor value from the unit");
 			m_Enabled = this.CreateLogical(IoFunctionEnum.TempEnable, IoTypeEnum.IoDigitalOut, false, true, "Temp Enable", "Enables or disables the temperature controller via the remote enable");
 		}
 

@@ -60,7 +60,7 @@ namespace Fenlerio.UsbKit
 
 		override public int SystemOrdinal
 		{
-			get{return (int)99;}
+			get{return 99;}
 		}
 
 		#endregion
