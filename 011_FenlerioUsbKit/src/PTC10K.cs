@@ -317,7 +317,7 @@ namespace Fenlerio.UsbKit
 			this.View.HandleIO();
 
 			// report the result of the temperature limit check
-			Interlock = IsInTempLimit;
+			Interlock = IsBeyondTempLimit;
 		}
 
 		private double IoFilter(double Current, double NewVal)
@@ -688,7 +688,7 @@ namespace Fenlerio.UsbKit
 		/// Gets a value indicating whether or not the current temperature
 		/// lies beyond the defined temperature limits.
 		/// </summary>
-		public bool IsInTempLimit
+		public bool IsBeyondTempLimit
 		{
 			get
 			{

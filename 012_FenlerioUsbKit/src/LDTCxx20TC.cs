@@ -211,7 +211,7 @@ namespace Fenlerio.UsbKit
 			}
 			// The interlock is raised when the actual temperature is outside the limits, judged on
 			// the last value that converted.
-			Interlock = IsInTempLimit;
+			Interlock = IsBeyondTempLimit;
 			View.UpdateMonitors();
 		}
 
@@ -366,7 +366,7 @@ namespace Fenlerio.UsbKit
 		/// True when the actual temperature is above TempLimitHigh or below TempLimitLow. A value
 		/// equal to either limit gives false.
 		/// </summary>
-		public bool IsInTempLimit
+		public bool IsBeyondTempLimit
 		{
 			get
 			{
