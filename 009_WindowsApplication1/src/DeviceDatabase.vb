@@ -182,6 +182,8 @@ Public Class DeviceDatabase
             MsgBox("GetCommandDataFromDB(): " & ex.Message)
             clsGlobal.AppendToErrorLog("GetCommandDataFromDB(): " & ex.Message)
             GetCommandDataFromDB = False
+        Finally
+            dbConnection.Close()
         End Try
     End Function
 
@@ -325,6 +327,8 @@ Public Class DeviceDatabase
             clsGlobal.AppendToErrorLog("GetCommandGroups(): " & ex.Message)
             GetCommandGroups = False
             Exit Function
+        Finally
+            dbConnection.Close()
         End Try
     End Function
 
