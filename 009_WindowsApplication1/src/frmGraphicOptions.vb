@@ -79,7 +79,7 @@ Public Class frmGraphicOptions
         ' Setting Text on a DropDownList selects the matching item and raises
         ' SelectedIndexChanged, which updates both unit labels. A stored index past the list
         ' leaves nothing selected.
-        If gXAxisUnit <= cboXAxisUnit.Items.Count - 1 Then
+        If gXAxisUnit >= 0 AndAlso gXAxisUnit <= cboXAxisUnit.Items.Count - 1 Then
             cboXAxisUnit.Text = CStr(cboXAxisUnit.Items(gXAxisUnit))
         End If
 
