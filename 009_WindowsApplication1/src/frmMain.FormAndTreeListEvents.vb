@@ -32,6 +32,7 @@ Partial Public Class frmMain
 
         ' This call is required by the Windows Form Designer.
         InitializeComponent()
+        lastTab = TabConfig
 
     End Sub
 
