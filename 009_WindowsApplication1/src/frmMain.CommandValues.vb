@@ -133,6 +133,7 @@ Partial Public Class frmMain
             MsgBox("InitializeCommandValuesTableByQuery(): " + exData.Message)
             clsGlobal.AppendToErrorLog("InitializeCommandValuesTableByQuery(): " + exData.Message)
             InitializeCommandValuesTableByQuery = False
+            db.CloseCommandValueTable()
 
         End Try
 
