@@ -30,11 +30,11 @@ Partial Public Class frmMain
         tempstring = ""
         IDhash = ""
         TH = ""
+        Dim currentID As String = Nothing
 
         Try
             ' True is the default; the failure paths below set it to False where needed.
             UpdateDevice = True
-            Dim currentID As String
 
             currentID = comPort.DevId
             Command = node.GetValue(0)
@@ -126,8 +126,9 @@ Partial Public Class frmMain
                         ' so it runs at the new rate. The selected device, the registry copy and
                         ' the status bar are then all given the same new baud, so the next start
                         ' uses it too.
+                        Dim newBaud As Integer = CInt(newval)
                         comPort.ClosePort()
-                        comPort.Baud = CInt(newval)
+                        comPort.Baud = newBaud
                         comPort.OpenPort()
                         UpdateCommandValueTable("BR", newval)
                         device.BaudRate = newval
@@ -408,6 +409,9 @@ Partial Public Class frmMain
             MsgBox("UpdateDevice(): " & ex.Message)
             clsGlobal.AppendToErrorLog("UpdateDevice(): " & ex.Message)
             UpdateDevice = False
+            If currentID IsNot Nothing Then
+                comPort.DevID = currentID
+            End If
         End Try
     End Function
 
