@@ -19,8 +19,8 @@ Partial Public Class frmMain
     Private Sub InitializeConfigTab()
         Dim IQDeviceDetected As Boolean = False
         ' MET4 and MET4A are rewritten to "MET" below and restored near the end of the Try block.
-        ' The Catch does not restore them, so after an exception device.DeviceType still reads
-        ' "MET".
+        ' The Catch restores them as well, so after an exception device.DeviceType reads its
+        ' original value.
         Dim DeviceType As String = device.DeviceType    'save device type in a temporary variable
 
         Try
@@ -140,6 +140,7 @@ Partial Public Class frmMain
             ConfigTabUIIdle()
 
         Catch ex As Exception
+            If device.DeviceType = "MET" Then device.DeviceType = DeviceType
             MsgBox("InitializeConfigTab(): " & ex.Message)
             AppendToErrorLog("InitializeConfigTab(): " & ex.Message)
         End Try
@@ -463,7 +464,7 @@ Partial Public Class frmMain
             Dim node As TreeListNode
             Dim valueRead As Boolean
 
-            ' Both flags cover the whole load and are reset only on the success path.
+            ' Both flags cover the whole load and are reset when it ends or fails.
             dgvInitializing = True
             configUnderway = True
 
@@ -541,6 +542,9 @@ Partial Public Class frmMain
             dgvInitializing = False
 
         Catch ex As Exception
+            configUnderway = False
+            dgvInitializing = False
+            db.CloseCommandValueTable()
             MsgBox("PopulateTreeList(): " & ex.Message)
             AppendToErrorLog("PopulateTreeList(): " & ex.Message)
         End Try
@@ -686,7 +690,7 @@ Partial Public Class frmMain
                 If fbdia.ShowDialog() <> DialogResult.OK Then        'if the OK button is not pressed on the dialog...
                     fbdia.Dispose()
                     Exit Sub                            'do not save the setup file and get out of the subroutine
-                ElseIf Path.GetDirectoryName(fbdia.SelectedPath).Contains("Program Files") Then 'If a folder within the Program Files folder is selected...
+                ElseIf If(Path.GetDirectoryName(fbdia.SelectedPath), "").Contains("Program Files") Then 'If a folder within the Program Files folder is selected...
                     MsgBox("Cannot store user files under the Program Files folder.  Please choose another location.", MsgBoxStyle.OkOnly)     'tell the user to choose another folder
 
                 Else
@@ -704,7 +708,7 @@ Partial Public Class frmMain
                     ' This gives "SN<serial>_MMddyyyy HHmmss.cfg" with one-second resolution. Two
                     ' saves within the same second produce the same name and trigger the overwrite
                     ' prompt.
-                    setupFilename = fbdia.SelectedPath & "\SN" & device.SerialNumber & "_" & timeDateStamp & ".cfg"
+                    setupFilename = Path.Combine(fbdia.SelectedPath, "SN" & device.SerialNumber & "_" & timeDateStamp & ".cfg")
 
                     setupFilePath = fbdia.SelectedPath              'The setupFilePath obtained from the user dialog is now assigned
                     SaveFilePathsToRegistry()                      'Save the DQI file paths to the Registry
@@ -722,40 +726,43 @@ Partial Public Class frmMain
                     ' Opening the writer truncates any existing file, so this must stay after the
                     ' overwrite confirmation.
                     Dim setup_sw As New StreamWriter(setupFilename)             'Open the file stream for the setup file
+                    Try
 
-                    db.OpenCommandValueTable(databaseFilename)                  'Open the command value table
+                        db.OpenCommandValueTable(databaseFilename)                  'Open the command value table
 
-                    If device.IQSupported = True Then
+                        If device.IQSupported = True Then
 
-                        'Load the value of each command in the 745 GUI tree into the setup file
-                        For i As Integer = 0 To iq.Database.Commands.Count - 1
-                            cmdname = iq.Database.Commands(i).CommandName       'get the command name
-                            ' The value table is queried under the renamed name, and the setup
-                            ' file carries only BR and IA, never BR1 or IA1.
-                            If cmdname = "BR1" Then cmdname = "BR"              'BR1 is the radio button equivalent to BR on a 745.  Replace in the setup file
-                            If cmdname = "IA1" Then cmdname = "IA"              'replace IA1 with IA
+                            'Load the value of each command in the 745 GUI tree into the setup file
+                            For i As Integer = 0 To iq.Database.Commands.Count - 1
+                                cmdname = iq.Database.Commands(i).CommandName       'get the command name
+                                ' The value table is queried under the renamed name, and the setup
+                                ' file carries only BR and IA, never BR1 or IA1.
+                                If cmdname = "BR1" Then cmdname = "BR"              'BR1 is the radio button equivalent to BR on a 745.  Replace in the setup file
+                                If cmdname = "IA1" Then cmdname = "IA"              'replace IA1 with IA
 
-                            Dim valesRead As Boolean = db.QueryCommandValueTable(cmdname, cmdValue, cmdNextValue, True)
-                            If valesRead = True Then
-                                ' Each line is "name|value". Commands the value table cannot
-                                ' supply are left out of the file rather than written empty.
-                                setup_sw.WriteLine(cmdname & "|" & cmdValue)
-                            End If
-                        Next
-                    Else
-                        'Load the value of each command displayed in the treelist1 into the setup file
-                        For i As Integer = 0 To db.Database.CommandCount - 1
-                            cmdname = db.Database.Commands(i).CommandName    'get the command name
+                                Dim valesRead As Boolean = db.QueryCommandValueTable(cmdname, cmdValue, cmdNextValue, True)
+                                If valesRead = True Then
+                                    ' Each line is "name|value". Commands the value table cannot
+                                    ' supply are left out of the file rather than written empty.
+                                    setup_sw.WriteLine(cmdname & "|" & cmdValue)
+                                End If
+                            Next
+                        Else
+                            'Load the value of each command displayed in the treelist1 into the setup file
+                            For i As Integer = 0 To db.Database.CommandCount - 1
+                                cmdname = db.Database.Commands(i).CommandName    'get the command name
 
-                            Dim valesRead As Boolean = db.QueryCommandValueTable(cmdname, cmdValue, cmdNextValue, True)
-                            If valesRead = True Then
-                                setup_sw.WriteLine(cmdname & "|" & cmdValue)
-                            End If
-                        Next
-                    End If
+                                Dim valesRead As Boolean = db.QueryCommandValueTable(cmdname, cmdValue, cmdNextValue, True)
+                                If valesRead = True Then
+                                    setup_sw.WriteLine(cmdname & "|" & cmdValue)
+                                End If
+                            Next
+                        End If
 
-                    setup_sw.Close()
-                    db.CloseCommandValueTable()
+                    Finally
+                        setup_sw.Close()
+                        db.CloseCommandValueTable()
+                    End Try
 
                     UpdateStatusMessageNoError("Setup file successfully saved.")
                     browseAgain = False

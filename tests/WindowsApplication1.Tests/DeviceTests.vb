@@ -246,6 +246,12 @@ Public Class DeviceTests
         Assert.Equal("Device successfully set up from file.", main.ssMessage.Text)
         Assert.Equal("321", NodeOf(main.TreeList1, "PI").GetValue(3))
         Directory.Delete(folder, True)
+
+        ' The root of a drive has no parent folder and takes the file too.
+        Dim root As String = Path.GetPathRoot(folder)
+        SaveSetting("DQI3", "Settings", "SetupFilePath", root)
+        Answering(Function(dialog) Press(dialog, "OK"), Sub() main.SaveSetupFileToolStripMenuItem.PerformClick())
+        File.Delete(Directory.GetFiles(root, "SN104523_*.cfg").Single())
     End Sub
 
     <Fact>
