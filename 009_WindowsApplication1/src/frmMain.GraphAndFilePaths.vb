@@ -73,6 +73,7 @@ Partial Public Class frmMain
                     If comPort.Success = False And (comPort.SerialErrorMessage = "Serial timeout") = False Then
                         MsgBox("UpdateGraph():  Serial error while getting TP value: " & comPort.SerialErrorMessage)
                         clsGlobal.AppendToErrorLog("UpdateGraph():  Serial error while getting TP value: " & comPort.SerialErrorMessage)
+                        GraphicTabUIIdle()
                         Exit Sub
                     End If
                 Else
@@ -87,6 +88,7 @@ Partial Public Class frmMain
                     If comPort.Success = False And (comPort.SerialErrorMessage = "Serial timeout") = False Then
                         MsgBox("UpdateGraph():  Serial error while getting TP value: " & comPort.SerialErrorMessage)
                         clsGlobal.AppendToErrorLog("UpdateGraph():  Serial error while getting TP value: " & comPort.SerialErrorMessage)
+                        GraphicTabUIIdle()
                         Exit Sub
                     End If
                 Else
@@ -101,6 +103,7 @@ Partial Public Class frmMain
                     If comPort.Success = False And (comPort.SerialErrorMessage = "Serial timeout") = False Then
                         MsgBox("UpdateGraph():  Serial error while getting TS value: " & comPort.SerialErrorMessage)
                         clsGlobal.AppendToErrorLog("UpdateGraph():  Serial error while getting TS value: " & comPort.SerialErrorMessage)
+                        GraphicTabUIIdle()
                         Exit Sub
                     End If
                 Else
@@ -113,6 +116,7 @@ Partial Public Class frmMain
                     If comPort.Success = False And (comPort.SerialErrorMessage = "Serial timeout") = False Then
                         MsgBox("UpdateGraph():  Serial error while getting TS value: " & comPort.SerialErrorMessage)
                         clsGlobal.AppendToErrorLog("UpdateGraph():  Serial error while getting TS value: " & comPort.SerialErrorMessage)
+                        GraphicTabUIIdle()
                         Exit Sub
                     End If
                 Else
@@ -127,6 +131,7 @@ Partial Public Class frmMain
                     If comPort.Success = False And (comPort.SerialErrorMessage = "Serial timeout") = False Then
                         MsgBox("UpdateGraph():  Serial error while getting CO value: " & comPort.SerialErrorMessage)
                         clsGlobal.AppendToErrorLog("UpdateGraph():  Serial error while getting CO value: " & comPort.SerialErrorMessage)
+                        GraphicTabUIIdle()
                         Exit Sub
                     End If
                 Else
@@ -139,6 +144,7 @@ Partial Public Class frmMain
                     If comPort.Success = False And (comPort.SerialErrorMessage = "Serial timeout") = False Then
                         MsgBox("UpdateGraph():  Serial error while getting CO value: " & comPort.SerialErrorMessage)
                         clsGlobal.AppendToErrorLog("UpdateGraph():  Serial error while getting CO value: " & comPort.SerialErrorMessage)
+                        GraphicTabUIIdle()
                         Exit Sub
                     End If
                 Else
@@ -153,6 +159,7 @@ Partial Public Class frmMain
                     If comPort.Success = False And (comPort.SerialErrorMessage = "Serial timeout") = False Then
                         MsgBox("UpdateGraph():  Serial error while getting GE value: " & comPort.SerialErrorMessage)
                         clsGlobal.AppendToErrorLog("UpdateGraph():  Serial error while getting GE value: " & comPort.SerialErrorMessage)
+                        GraphicTabUIIdle()
                         Exit Sub
                     End If
                 Else
@@ -165,6 +172,7 @@ Partial Public Class frmMain
                     If comPort.Success = False And (comPort.SerialErrorMessage = "Serial timeout") = False Then
                         MsgBox("UpdateGraph():  Serial error while getting GE value: " & comPort.SerialErrorMessage)
                         clsGlobal.AppendToErrorLog("UpdateGraph():  Serial error while getting GE value: " & comPort.SerialErrorMessage)
+                        GraphicTabUIIdle()
                         Exit Sub
                     End If
                 Else
@@ -378,11 +386,11 @@ Partial Public Class frmMain
 
                     If chkGraphicLogData.Checked Then
 
-                        ' TimeSpan.Hours runs 0 to 23, so a log that runs 25 hours writes "01" for
-                        ' the hour field.
+                        ' The hour field uses the whole elapsed hours, so a log that runs 25 hours
+                        ' writes "25" for the hour field.
                         end_time = Now.Subtract(start_date)
 
-                        elapsedString = end_time.Hours.ToString("0#") & ":" & end_time.Minutes.ToString("0#") _
+                        elapsedString = CLng(Math.Floor(end_time.TotalHours)).ToString("0#") & ":" & end_time.Minutes.ToString("0#") _
                             & ":" & end_time.Seconds.ToString("0#") & "." & end_time.Milliseconds.ToString("00#")
 
                         ' dataValue changes only on numeric readings, so a non-numeric reading
