@@ -32,38 +32,38 @@ namespace DBCMessageLogger
             mutex.WaitOne();
             try
             {
-            if(_loggingSettings.UseDatabase)
-            {
-                // The clear-text comment is written before the frame itself, so it precedes the
-                // frame in the trace.
-                if (_loggingSettings.MessageNamesInClearText || _loggingSettings.SignalsInClearText)
+                if(_loggingSettings.UseDatabase)
                 {
-                    LogWrapper.LogWrapper.CML_LogComment(LoggerHandle, GetDatabaseText(inData, _loggingSettings));
+                    // The clear-text comment is written before the frame itself, so it precedes the
+                    // frame in the trace.
+                    if (_loggingSettings.MessageNamesInClearText || _loggingSettings.SignalsInClearText)
+                    {
+                        LogWrapper.LogWrapper.CML_LogComment(LoggerHandle, GetDatabaseText(inData, _loggingSettings));
+                    }
                 }
-            }
 
-            if(inData.isErrorFrame)
-            {
-                // Error frames carry no id or data; only time, channel and the FD flag are passed
-                // along with a fixed constant.
-                LogWrapper.LogWrapper.CML_LogErrorFrame(LoggerHandle, inData.Time, (Int16)inData.SoftwareChannel, inData.isFDChannel, 11011001);
-            }
-            else
-            {
-                LogWrapper.LogWrapper.CML_LogCanMessage(LoggerHandle,
-                    inData.Time,
-                    (Int16)inData.SoftwareChannel,
-                    (Int32)inData.CanId_29bit,
-                    inData.isExtended,
-                    inData.IsTx,
-                    inData.isRemoteFrame,
-                    (byte)inData.Dlc,
-                    inData.CanData,
-                    inData.isFDChannel,
-                    inData.isFDFormatIndicator,
-                    inData.isBitRateSwitch,
-                    inData.isFDErrorStateIndicator);
-            }
+                if(inData.isErrorFrame)
+                {
+                    // Error frames carry no id or data; only time, channel and the FD flag are passed
+                    // along with a fixed constant.
+                    LogWrapper.LogWrapper.CML_LogErrorFrame(LoggerHandle, inData.Time, (Int16)inData.SoftwareChannel, inData.isFDChannel, 11011001);
+                }
+                else
+                {
+                    LogWrapper.LogWrapper.CML_LogCanMessage(LoggerHandle,
+                        inData.Time,
+                        (Int16)inData.SoftwareChannel,
+                        (Int32)inData.CanId_29bit,
+                        inData.isExtended,
+                        inData.IsTx,
+                        inData.isRemoteFrame,
+                        (byte)inData.Dlc,
+                        inData.CanData,
+                        inData.isFDChannel,
+                        inData.isFDFormatIndicator,
+                        inData.isBitRateSwitch,
+                        inData.isFDErrorStateIndicator);
+                }
             }
             finally
             {

@@ -1958,36 +1958,36 @@ namespace GraphControl {
             // configured when it was built, so the cache is cleared whenever the signal list is
             // replaced.
             lock(this) {
-            if(!_databaseSignalCache.TryGetValue(CanMessage.CanId_32bit.ToString() + CanMessage.SoftwareChannel.ToString(), out extendedSignalList)) {
-                CCanMessageObject canMessage = CanCommon.DataBasesManager.Instance.GetMessageFromMessageList(CanMessage.CanId_32bit, CanMessage.SoftwareChannel);
-                extendedSignalList = new List<ExtendedSignalObject>();
+                if(!_databaseSignalCache.TryGetValue(CanMessage.CanId_32bit.ToString() + CanMessage.SoftwareChannel.ToString(), out extendedSignalList)) {
+                    CCanMessageObject canMessage = CanCommon.DataBasesManager.Instance.GetMessageFromMessageList(CanMessage.CanId_32bit, CanMessage.SoftwareChannel);
+                    extendedSignalList = new List<ExtendedSignalObject>();
 
-                for(int signalId = 0; signalId < canMessage.getSignalCount(); signalId++) {
-                    ExtendedSignalObject extendedSignalObject;
-                    extendedSignalObject.SignalObject = CanCommon.DataBasesManager.Instance.GetSignal(CanMessage.CanId_32bit,
-                                                                                                      CanMessage.SoftwareChannel,
-                                                                                                      signalId);
+                    for(int signalId = 0; signalId < canMessage.getSignalCount(); signalId++) {
+                        ExtendedSignalObject extendedSignalObject;
+                        extendedSignalObject.SignalObject = CanCommon.DataBasesManager.Instance.GetSignal(CanMessage.CanId_32bit,
+                                                                                                          CanMessage.SoftwareChannel,
+                                                                                                          signalId);
 
-                    extendedSignalObject.SignalUniqueIdentifier = DBCSignal.GetUniqueKey(CanMessage.SoftwareChannel,
-                                                                                         CanCommon.DataBasesManager.Instance.GetDatabaseName(CanMessage.CanId_32bit, CanMessage.SoftwareChannel),
-                                                                                            canMessage.STRMESSAGE,
-                                                                                            extendedSignalObject.SignalObject.SignalName,
-                                                                                            extendedSignalObject.SignalObject.isMultiplexed,
-                                                                                            extendedSignalObject.SignalObject.MultiplexorValue);
+                        extendedSignalObject.SignalUniqueIdentifier = DBCSignal.GetUniqueKey(CanMessage.SoftwareChannel,
+                                                                                             CanCommon.DataBasesManager.Instance.GetDatabaseName(CanMessage.CanId_32bit, CanMessage.SoftwareChannel),
+                                                                                                canMessage.STRMESSAGE,
+                                                                                                extendedSignalObject.SignalObject.SignalName,
+                                                                                                extendedSignalObject.SignalObject.isMultiplexed,
+                                                                                                extendedSignalObject.SignalObject.MultiplexorValue);
 
 
-                    // Only signals whose unique key matches a configured signal are kept. A
-                    // message with no configured signals is cached as an empty list, so its
-                    // database lookup is not repeated.
-                    foreach(DBCSignal configuredSignal in _configuredSignalList) {
-                        if(extendedSignalObject.SignalUniqueIdentifier == configuredSignal.SignalUniqueIdentifier) {
-                            extendedSignalList.Add(extendedSignalObject);
+                        // Only signals whose unique key matches a configured signal are kept. A
+                        // message with no configured signals is cached as an empty list, so its
+                        // database lookup is not repeated.
+                        foreach(DBCSignal configuredSignal in _configuredSignalList) {
+                            if(extendedSignalObject.SignalUniqueIdentifier == configuredSignal.SignalUniqueIdentifier) {
+                                extendedSignalList.Add(extendedSignalObject);
+                            }
                         }
                     }
-                }
 
-                _databaseSignalCache.Add(CanMessage.CanId_32bit.ToString() + CanMessage.SoftwareChannel.ToString(), extendedSignalList);
-            }
+                    _databaseSignalCache.Add(CanMessage.CanId_32bit.ToString() + CanMessage.SoftwareChannel.ToString(), extendedSignalList);
+                }
             }
 
             // Only frames that feed at least one configured signal go into the export buffer.
