@@ -125,7 +125,6 @@ Partial Public Class frmMain
                 Application.DoEvents()
             Next
 
-            db.CloseCommandValueTable()
             InitializeCommandValuesTableByQuery = True
 
         Catch exData As Exception
@@ -133,8 +132,9 @@ Partial Public Class frmMain
             MsgBox("InitializeCommandValuesTableByQuery(): " + exData.Message)
             clsGlobal.AppendToErrorLog("InitializeCommandValuesTableByQuery(): " + exData.Message)
             InitializeCommandValuesTableByQuery = False
-            db.CloseCommandValueTable()
 
+        Finally
+            db.CloseCommandValueTable()
         End Try
 
     End Function

@@ -536,17 +536,14 @@ Partial Public Class frmMain
                 TreeList1.EndUnboundLoad()
             End If
 
-            db.CloseCommandValueTable()
-
-            configUnderway = False
-            dgvInitializing = False
-
         Catch ex As Exception
-            configUnderway = False
-            dgvInitializing = False
-            db.CloseCommandValueTable()
             MsgBox("PopulateTreeList(): " & ex.Message)
             AppendToErrorLog("PopulateTreeList(): " & ex.Message)
+        Finally
+            db.CloseCommandValueTable()
+
+            configUnderway = False
+            dgvInitializing = False
         End Try
     End Sub
 
