@@ -5,7 +5,7 @@ Imports System.Math
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
-    Private lastTab As TabPage = TabConfig
+    Private lastTab As TabPage
     Private abortNumeric As Boolean = False
     Private configUnderway As Boolean = False
     Private numericUnderway As Boolean = False
