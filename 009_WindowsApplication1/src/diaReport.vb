@@ -538,7 +538,7 @@ Public Class diaReport
                             'If we've printed the maximum number of lines (excluding headers and footers),
                             'then append 2 extra returns to force wrapping to the next page.  This is needed
                             'as the richtextbox is never filled with lines unless the entire report is printed.
-                            If totalCount = linesPerBlankPage Then
+                            If totalCount >= linesPerBlankPage Then
                                 myRichTextBoxEx.AppendText(vbCrLf)
                                 ' The footer goes before the next page's headers. The extra blank
                                 ' line above it separates it from the last record.
