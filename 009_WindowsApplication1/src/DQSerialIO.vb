@@ -441,7 +441,7 @@ Public Class DQSerialIO
                 ' TICKS_PER_SECOND \ MILLISECS_PER_MINUTE is 10,000 ticks per millisecond, so the
                 ' default measTimeoutMs of 1000 allows 10,000,000 ticks (1 s). serialTimeout
                 ' restarts whenever bytes arrive, so this limits idle time, not total time.
-                If DateTime.Now.Ticks > (serialTimeout + (measTimeoutMs * (TICKS_PER_SECOND \ MILLISECS_PER_MINUTE))) Then Throw New Exception("Serial timeout")
+                If DateTime.Now.Ticks > (serialTimeout + (CLng(measTimeoutMs) * (TICKS_PER_SECOND \ MILLISECS_PER_MINUTE))) Then Throw New Exception("Serial timeout")
 
             Loop While Not serialSuccess
             GetResponse = receiveBuffer
@@ -759,8 +759,6 @@ Public Class DQSerialIO
         continueWaiting = False
         serialTimeout = DateTime.Now.Ticks
 
-        comPort.Encoding = System.Text.Encoding.GetEncoding(28591)
-
         ' Every rate that Baud and FindDevices can set is listed here, so timeoutUsec is always
         ' assigned. The values are DateTime ticks of 100 ns; 5,000,000 is 0.5 s.
         Select Case baudRate
@@ -780,6 +778,7 @@ Public Class DQSerialIO
         Try
             If comPort Is Nothing Then Throw New Exception("Must open COM port prior to calling GetIFReport()")
             If Not comPort.IsOpen Then Throw New Exception("Must open COM port prior to calling GetIFReport()")
+            comPort.Encoding = System.Text.Encoding.GetEncoding(28591)
             ' ReadBufferSize cannot be changed while the port is open, so the port is closed and
             ' reopened. Unread input is lost.
             comPort.Close()
@@ -811,7 +810,7 @@ Public Class DQSerialIO
                 ' Before the first byte arrives, this is the only exit. It allows measTimeoutMs ×
                 ' 10,000 ticks plus timeoutUsec, which is 1.5 s at the default 1000 ms and 9600
                 ' baud.
-                If DateTime.Now.Ticks > (serialTimeout + (measTimeoutMs * 10000) + timeoutUsec) Then Throw New Exception("Serial timeout")
+                If DateTime.Now.Ticks > (serialTimeout + (CLng(measTimeoutMs) * 10000) + timeoutUsec) Then Throw New Exception("Serial timeout")
             Loop While Not serialSuccess
 
 
