@@ -211,6 +211,9 @@ Public Class DeviceTests
     <Fact>
     Public Sub MeasurementIsParsedToTheValueBeforeAnyUnitLabel()
         Dim device As New DQSerialIO()
+        ' Before a port is opened, the IF report is refused with an error, not an exception.
+        Assert.Equal("", device.GetIFReport(4))
+        Assert.False(device.Success)
         device.PortNum = PORT
         device.DevID = "01"
         Assert.True(device.OpenPort())
@@ -223,6 +226,11 @@ Public Class DeviceTests
             Dim labelled As String = device.TakeMeasurement()
             Assert.EndsWith(" psi", labelled)
             Assert.InRange(Double.Parse(ParseMeasurementValue(labelled, New ParseData()), CultureInfo.InvariantCulture), 14.6, 14.8)
+
+            ' A timeout as long as the graph sets for long integration times measures too.
+            device.MeasurementTimeoutMs = 300000
+            Assert.EndsWith(" psi", device.TakeMeasurement())
+            Assert.Contains("IF1=SN 104523", device.GetIFReport(4))
         Finally
             device.ClosePort()
         End Try
@@ -256,7 +264,10 @@ Public Class DeviceTests
 
     <Fact>
     Public Sub ConfigurationReportListsTheCoefficientsOnceAndTheParameters()
-        OpenMain()
+        Dim main As frmMain = OpenMain()
+        ' A value too long for one line wraps over several: US's nine lines pass the first page's
+        ' limit of 26 lines, and the page still ends after them.
+        Edit(main, "US", "0." & New String("0"c, 165) & "1")
         Dim report As New diaReport()
         Answering(Nothing, Sub() report.Show())
 
@@ -266,6 +277,12 @@ Public Class DeviceTests
         Assert.Equal({"  C1  -18459.12             Pressure coefficient C1"}, lines.Where(Function(l) l.StartsWith("  C1 ")))
         Assert.Contains("  PI  200                   Pressure integration time (ms)", lines)
         Assert.Contains("  UM  user                  User pressure unit label", lines)
+
+        ' The print copy breaks its pages by counting lines.
+        Answering(Function(dialog) Press(dialog, "Cancel"), Sub() report.btnPrintReport.PerformClick())
+        Dim printed As String = CType(GetType(diaReport).GetField("myRichTextBoxEx", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(report), RichTextBoxEx).Text
+        lines = printed.Split(ControlChars.Lf).Select(Function(l) l.Trim()).ToArray()
+        Assert.Equal(lines.ToList().FindIndex(Function(l) l.StartsWith("US  0.000")) + 10, Array.IndexOf(lines, "--- Page 1 ---"))
     End Sub
 
     <Fact>
