@@ -182,6 +182,56 @@ public class MainWindowTests : IDisposable
         string text = File.ReadAllText(Path.Combine(sibling, "copy.cantrace"));
         Directory.Delete(sibling, true);
         Assert.Contains("<LOGFILENAME>" + _dir, text);
+
+        // Saved where no file can be written (its folder's path), Save shows the error and no
+        // success, and Open keeps the changed project instead of asking for a file. A project
+        // file that can't be read is shown as an error when opened from the menu.
+        var boxes = new List<string>();
+        string openFile = null;
+        var answer = new Timer { Interval = 50 };
+        answer.Tick += (sender, e) =>
+        {
+            foreach (Form shown in Application.OpenForms.Cast<Form>().Where(f => f.Visible && !(f is CanPc) && !(f is FloatingTabForm)).ToList())
+            {
+                var controls = new List<Control> { shown };
+                for (int i = 0; i < controls.Count; i++)
+                {
+                    controls.AddRange(controls[i].Controls.Cast<Control>());
+                }
+                boxes.Add(shown.Text);
+                if (shown.Text == "Open" && openFile != null)
+                {
+                    controls.OfType<ComboBox>().First(c => c.DropDownStyle == ComboBoxStyle.DropDown).Text = openFile;
+                    controls.OfType<Button>().First(b => b.Text == "Open").PerformClick();
+                }
+                else if (shown.Text == "Open Project")
+                {
+                    controls.OfType<Button>().First(b => b.Text.Replace("&", "") == "Yes").PerformClick();
+                }
+                else
+                {
+                    shown.Close();
+                }
+            }
+        };
+        answer.Start();
+        typeof(CanPc).GetField("_projectFilePath", Any).SetValue(again, _dir);
+        Call(again, "Save", null, EventArgs.Empty);
+        Assert.Equal(new[] { "Error saving" }, boxes);
+        typeof(CanPc).GetField("_pauseMaxLength", Any).SetValue(again, 4321);
+        Call(again, "OpenProjMenuItem_Click", null, EventArgs.Empty);
+        Assert.Equal(new[] { "Error saving", "Open Project", "Error saving" }, boxes);
+        Assert.Equal(4321, Get(again, "_pauseMaxLength"));
+
+        // The file dialog opens on the desktop folder, which a fresh home lacks.
+        Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory));
+        openFile = Path.Combine(_dir, "bad.cantrace");
+        File.WriteAllLines(openFile, File.ReadAllLines(Path.Combine(_dir, "sample.cantrace")).Where(l => !l.Contains("<LOGFILENAME>")));
+        Call(again, "MakeCopyOfTheActiveProject");
+        boxes.Clear();
+        Call(again, "OpenProjMenuItem_Click", null, EventArgs.Empty);
+        answer.Stop();
+        Assert.Equal(new[] { "Open", "Error Opening Project" }, boxes);
     }
 
     // Floating the selected tab shows its page in its own window and the next tab's page in the

@@ -772,6 +772,7 @@ namespace CanLoggerApp
 					try
 					{
 						Save(sender, e);
+						OpenFlag = !ActiveProjectWasChanged();
 					}
 					catch (Exception PError)
 					{
@@ -799,7 +800,7 @@ namespace CanLoggerApp
             				MessageBoxButtons.OK, MessageBoxIcon.Information,
             				MessageBoxDefaultButton.Button1, (MessageBoxOptions) 0);
 				}
-				catch (XMLParserException PError)
+				catch (Exception PError)
 				{
 					ModernMessageBox.Show(PError.Message.ToString(), "Error Opening Project",
             				MessageBoxButtons.OK, MessageBoxIcon.Error,
@@ -828,11 +829,11 @@ namespace CanLoggerApp
 			}
 			else
 			{
-			    SaveXmlFile(_projectFilePath);
-			    ModernMessageBox.Show("Project is saved at "+_projectFilePath.ToString(), "Save Project",
-			                          MessageBoxButtons.OK, MessageBoxIcon.Information, 
-			                          MessageBoxDefaultButton.Button1, 
-			                          (MessageBoxOptions) 0);
+			    if (SaveXmlFile(_projectFilePath))
+			        ModernMessageBox.Show("Project is saved at "+_projectFilePath.ToString(), "Save Project",
+			                              MessageBoxButtons.OK, MessageBoxIcon.Information, 
+			                              MessageBoxDefaultButton.Button1, 
+			                              (MessageBoxOptions) 0);
 			}	
 		}
 		
@@ -886,11 +887,11 @@ namespace CanLoggerApp
 			}
 			catch (Exception PError)
 			{
-			    // Only XML and null-reference errors are shown here. Other errors are rethrown;
-			    // SaveAs catches FileNotFoundException, and the other callers handle the rest.
+			    // XML, null-reference, file and access errors are shown here. Other errors are
+			    // rethrown to the callers.
 			    ret = false;
 			    // If serializationDataDefinition.txt deoesn exists... or other if is used nullreferenceexcpetion can also be the problem..
-			    if (PError is System.Xml.XmlException || PError is System.NullReferenceException)
+			    if (PError is System.Xml.XmlException || PError is System.NullReferenceException || PError is System.IO.IOException || PError is UnauthorizedAccessException)
 			    {
 			        ModernMessageBox.Show(PError.ToString(), "Error saving",
                               MessageBoxButtons.OK, MessageBoxIcon.Error,
