@@ -24,7 +24,9 @@ namespace J1939
 
 		private ManualResetEvent _clearToSend = new ManualResetEvent(false);
 
-		private ManualResetEvent _sendingOnGoingMutex = new ManualResetEvent(true);
+		private AutoResetEvent _sendingOnGoingMutex = new AutoResetEvent(true);
+
+		private int _packetsThatCanBeSent;
 
 		private bool _isTransmitting;
 
@@ -158,6 +160,7 @@ namespace J1939
 										// receiver's permission.
 										if (_isTransmitting)
 										{
+											_packetsThatCanBeSent = newMessageData.CanData[1];
 											_clearToSend.Set();
 										}
 									}
@@ -252,9 +255,11 @@ namespace J1939
 		/// </summary>
 		public void StartSendingTransportProtocol(CanMessageData canMsgData, StopSendDelegate func)
 		{
+			bool gateTaken = false;
 			try
 			{
-				if (_sendingOnGoingMutex.WaitOne(1, false) == true)
+				gateTaken = _sendingOnGoingMutex.WaitOne(1, false);
+				if (gateTaken == true)
 				{
 					_isTransmitting = true;
 					// A PDU1 identifier has a specific destination, so the receiver handshake is
@@ -278,15 +283,22 @@ namespace J1939
 						messageToSend.CanData[6] = (byte)((_layer.GetPGN(canMsgData.CanId_32bit) >> 8) & 0xFF);
 						messageToSend.CanData[7] = (byte)((_layer.GetPGN(canMsgData.CanId_32bit) >> 16) & 0xFF);
 						int packageQty = messageToSend.CanData[3];
+						int packetsCleared = 0;
 						NewExternalCanMessageEvent((messageToSend));
 
 						for (int index = 1; index <= packageQty; ++index)
 						{
-							// Each packet waits up to 2 s for a clear-to-send; a timeout ends the
-							// loop early.
-							if (_clearToSend.WaitOne(2000, false) == true)
+							// A clear-to-send allows as many packets as its byte 1 says; once they
+							// are sent, the next packet waits up to 2 s for a new one, and a timeout
+							// ends the loop early.
+							if (packetsCleared > 0)
+							{
+								packetsCleared--;
+							}
+							else if (_clearToSend.WaitOne(2000, false) == true)
 							{
 								_clearToSend.Reset();
+								packetsCleared = _packetsThatCanBeSent - 1;
 							}
 							else
 							{
@@ -344,9 +356,13 @@ namespace J1939
 			}
 			finally
 			{
-				// Runs even on early return or exception, reopening the gate for the next send.
-				_isTransmitting = false;
-				_sendingOnGoingMutex.Set();
+				// Runs even on early return or exception; the send that took the gate reopens it
+				// for the next send.
+				if (gateTaken)
+				{
+					_isTransmitting = false;
+					_sendingOnGoingMutex.Set();
+				}
 			}
 		}
 

@@ -99,10 +99,13 @@ namespace Drivers.Tests
         }
 
         // 0x23 sends PGN 0xEF00 to 0x45 by RTS/CTS. The sending engine takes its channel's frames
-        // but no reassembled messages, as the send grid wires it; 0x45 answers each packet with a
-        // CTS and the last with an end-of-message ack; a third node watching the bus reassembles.
-        [Fact]
-        public void J1939ConnectionMode()
+        // but no reassembled messages, as the send grid wires it; 0x45 answers with a CTS for the
+        // given number of packets at a time and the last packet with an end-of-message ack; a third
+        // node watching the bus reassembles.
+        [Theory]
+        [InlineData(1)]
+        [InlineData(3)]
+        public void J1939ConnectionMode(int packetsPerCts)
         {
             List<IDevice> d = Devices();
             using (Channel a = new Channel(d[0], 1), watch = new Channel(d[1], 2), c = new Channel(d[2], 3))
@@ -112,9 +115,12 @@ namespace Drivers.Tests
                     uint pf = (m.CanId_29bit >> 16) & 0xFF, da = (m.CanId_29bit >> 8) & 0xFF;
                     if (m.TXRX != "Rx" || da != 0x45 || (pf != 0xEC && pf != 0xEB))
                         return;
-                    byte[] control = pf == 0xEC ? new byte[] { 17, 1, 1, 0xFF, 0xFF }                    // CTS for packet 1
-                                   : m.CanData[0] < 3 ? new byte[] { 17, 1, (byte)(m.CanData[0] + 1), 0xFF, 0xFF }
-                                   : new byte[] { 19, 20, 0, 3, 0xFF };                                 // end of message ack
+                    byte[] control = pf == 0xEC ? new byte[] { 17, (byte)packetsPerCts, 1, 0xFF, 0xFF }  // CTS from packet 1
+                                   : m.CanData[0] == 3 ? new byte[] { 19, 20, 0, 3, 0xFF }              // end of message ack
+                                   : m.CanData[0] % packetsPerCts == 0 ? new byte[] { 17, (byte)packetsPerCts, (byte)(m.CanData[0] + 1), 0xFF, 0xFF }
+                                   : null;
+                    if (control == null)
+                        return;
                     CanMessageData reply = new CanMessageData { CanId_29bit = 0x18EC2345, isExtended = true, Dlc = 8, SoftwareChannel = 3 };
                     control.Concat(new byte[] { 0x00, 0xEF, 0x00 }).ToArray().CopyTo(reply.CanData, 0);
                     c.Device.Send(reply);
