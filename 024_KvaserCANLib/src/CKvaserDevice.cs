@@ -245,7 +245,7 @@ namespace KvaserCANLib
 			WAIT_ABANDONED = 128,
 			WAIT_TIMEOUT = 258,
 			INFINITE = 65535,
-			WAIT_FAILED = 268435455
+			WAIT_FAILED = -1
 		}
 
 		private uint _eventHandle = 1;
@@ -289,7 +289,7 @@ namespace KvaserCANLib
 					if (result == WaitResults.WAIT_FAILED)
 						throw new Exception("Wait Failed in Kvaser Read Thread (" + base.Name + ")");
 
-                    while (true)
+                    while (_receiveThreadRun)
                     {
                         lock (staticLockObj)
                         {

@@ -23,7 +23,7 @@ namespace VectorCANLib
         public uint dllVersion;
         public override event CANChipStateChangeDelegate onCANChipStateChange;
 
-        private enum WaitResults { WAIT_OBJECT_0 = 0, WAIT_ABANDONED = 0x00000080, WAIT_TIMEOUT = 0x00000102, INFINITE = 0xFFFF, WAIT_FAILED = 0x0FFFFFFF };
+        private enum WaitResults { WAIT_OBJECT_0 = 0, WAIT_ABANDONED = 0x00000080, WAIT_TIMEOUT = 0x00000102, INFINITE = 0xFFFF, WAIT_FAILED = unchecked((int)0xFFFFFFFF) };
         XLClass.xl_channel_config _vectorChannelConfig = new XLClass.xl_channel_config();
         /// <summary>
         /// Negative values mean no port is open; Close resets the handle to -100 after closing the

@@ -5,6 +5,7 @@
  * Event handles are Linux eventfd descriptors; the canlib32 stand-in hands out the same kind.
  * A successful wait consumes the signal, as an auto-reset event does.
  */
+#include <errno.h>
 #include <poll.h>
 #include <stdint.h>
 #include <sys/eventfd.h>
@@ -19,7 +20,11 @@
 unsigned int WaitForSingleObject(int handle, unsigned int timeout)
 {
     struct pollfd p = { handle, POLLIN, 0 };
-    int r = poll(&p, 1, timeout == INFINITE ? -1 : (int)timeout);
+    int r;
+    /* A signal (Mono stops threads with them) breaks off the poll; a Windows wait goes on. */
+    do
+        r = poll(&p, 1, timeout == INFINITE ? -1 : (int)timeout);
+    while (r < 0 && errno == EINTR);
     if (r == 0)
         return WAIT_TIMEOUT;
     if (r < 0 || (p.revents & POLLNVAL))
