@@ -819,12 +819,17 @@ namespace Fenlerio.UsbKit
 				MessageBox.Show(sMessage, sTitle, MessageBoxButtons.OK, MessageBoxIcon.Error);
 			}
 
-			catch (FileNotFoundException fnfe)
+			catch (XmlException)
+			{
+				// A file that is not well-formed XML is not a sensor file, and false is returned.
+			}
+
+			catch (Exception fnfe) when (fnfe is IOException || fnfe is UnauthorizedAccessException)
 			{
 				string sTitle = "File Access Error";
 				string sMessage = string.Format("The file '{0}' could not be opened.  Please verify that the file exists and that you " +
 					"have permission to access the file.  If the problem continues please contact Northwind Instruments for further " +
-					"assistance.", fnfe.FileName);
+					"assistance.", FilePath);
 				MessageBox.Show(sMessage, sTitle, MessageBoxButtons.OK, MessageBoxIcon.Error);
 			}
 

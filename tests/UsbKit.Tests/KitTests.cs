@@ -300,6 +300,10 @@ namespace UsbKit.Tests
 					Assert.Equal(S.TempToSourceUnits(30), Back.TempToSourceUnits(30), 6);
 				}
 				Assert.True(Sensors[3].SaveFile(Path.Combine(TempSensor.DefaultSensorFolder, "SAME" + TempSensor.DefaultExtension)));
+				// A file that is not XML fails to load and is left out of the list without a message.
+				string Broken = Path.Combine(TempSensor.DefaultSensorFolder, "BROKEN" + TempSensor.DefaultExtension);
+				File.WriteAllText(Broken, "<tsp");
+				Assert.False(new TempSensor().LoadFile(Broken));
 				List<TempSensor> Listed = new List<TempSensor>();
 				Answer.Start();
 				Assert.True(Kit.GetSensorList(ref Listed));
@@ -309,8 +313,8 @@ namespace UsbKit.Tests
 			finally
 			{
 				Answer.Dispose();
-				foreach (TempSensor S in Sensors)
-					File.Delete(Path.Combine(TempSensor.DefaultSensorFolder, S.Name + TempSensor.DefaultExtension));
+				foreach (string Name in Sensors.Select(S => S.Name).Concat(new[] { "BROKEN" }))
+					File.Delete(Path.Combine(TempSensor.DefaultSensorFolder, Name + TempSensor.DefaultExtension));
 			}
 		}
 	}
