@@ -824,7 +824,7 @@ namespace Fenlerio.UsbKit
 				// A file that is not well-formed XML is not a sensor file, and false is returned.
 			}
 
-			catch (Exception fnfe) when (fnfe is IOException || fnfe is UnauthorizedAccessException)
+			catch (Exception fileError) when (fileError is IOException || fileError is UnauthorizedAccessException)
 			{
 				string sTitle = "File Access Error";
 				string sMessage = string.Format("The file '{0}' could not be opened.  Please verify that the file exists and that you " +

@@ -967,16 +967,7 @@ namespace CanLoggerApp
 			filedialog.CreatePrompt = false;
 			if (DialogResult.OK == filedialog.ShowDialog(this) )
 			{
-				try
-				{
-					SaveXmlFile(filedialog.FileName);
-				}
-				catch (System.IO.FileNotFoundException PError)
-				{
-					ModernMessageBox.Show(this, PError.ToString(), "Error saving",
-            				MessageBoxButtons.YesNo, MessageBoxIcon.Information,
-            				MessageBoxDefaultButton.Button1, (MessageBoxOptions) 0);				
-				}
+				SaveXmlFile(filedialog.FileName);
 			}
 
 			return ;
