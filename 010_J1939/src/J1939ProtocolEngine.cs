@@ -54,11 +54,20 @@ namespace J1939
 		/// </summary>
 		private void processingCanFrames()
 		{
-			while (_shouldStop == false || _multiPacketsSessionList.Count != 0 || _messageQueue.Count != 0)
+			while (true)
 			{
 				CanMessageData newMessageData;
 				lock (_messageQueue)
 				{
+					// The worker ends only here, under the lock that Activate takes, so Activate
+					// either keeps this worker on or starts one after it has ended.
+					if (_shouldStop && _multiPacketsSessionList.Count == 0 && _messageQueue.Count == 0)
+					{
+						_multiPacketsSessionList.Clear();
+						_messageQueue.Clear();
+						_canFrameProcessingThread = null;
+						break;
+					}
 					if (_messageQueue.Count > 0)
 					{
 						newMessageData = _messageQueue.Dequeue();
@@ -241,9 +250,6 @@ namespace J1939
 					catch (J1939BadParamException) { }
 				}
 			}
-
-			_multiPacketsSessionList.Clear();
-			_messageQueue.Clear();
 		}
 
 
@@ -416,15 +422,23 @@ namespace J1939
 
 
 		/// <summary>
-		/// Starts a new worker thread each call; DeActivate only asks it to stop.
+		/// Starts the worker thread, or keeps on the one still draining after DeActivate, as a
+		/// second worker would share its sessions; DeActivate only asks it to stop.
 		/// </summary>
 		public void Activate(string name)
 		{
-			_shouldStop = false;
-			_canFrameProcessingThread = new Thread(new ThreadStart(processingCanFrames));
+			lock (_messageQueue)
+			{
+				_shouldStop = false;
+				if (_canFrameProcessingThread != null)
+				{
+					return;
+				}
+				_canFrameProcessingThread = new Thread(new ThreadStart(processingCanFrames));
 
-			_canFrameProcessingThread.Name = _protocolName + " thread " + name;
-			_canFrameProcessingThread.Start();
+				_canFrameProcessingThread.Name = _protocolName + " thread " + name;
+				_canFrameProcessingThread.Start();
+			}
 		}
 
 		public void DeActivate()

@@ -86,6 +86,40 @@ namespace CanData.Tests
         }
 
         [Fact]
+        public void ActivatedAgainWhileDrainingKeepsTheOneWorker()
+        {
+            var engine = new J1939ProtocolEngine();
+            var workers = new List<int>();
+            var delivered = new AutoResetEvent(false);
+            engine.NewExternalCanMessageEvent += m => { };
+            engine.NewInternalCanMessageEvent += m => { lock (workers) workers.Add(Thread.CurrentThread.ManagedThreadId); delivered.Set(); };
+            void Broadcast(uint source)
+            {
+                engine.ProcessNewCanFrame(Frame(0x18ECFF00 | source, 0x20, 20, 0, 3, 0xFF, 0xCA, 0xFE, 0x00));
+                foreach (CanMessageData packet in DataPackets(0x18EBFF00 | source))
+                    engine.ProcessNewCanFrame(packet);
+                Assert.True(delivered.WaitOne(1000), "transfer from 0x" + source.ToString("X") + " not reassembled");
+            }
+            engine.Activate("test");
+            Broadcast(0x0F);
+            // A broadcast left open keeps the worker draining for a second after DeActivate.
+            engine.ProcessNewCanFrame(Frame(0x18ECFF01, 0x20, 20, 0, 3, 0xFF, 0xCA, 0xFE, 0x00));
+            engine.DeActivate();
+            engine.Activate("test");
+            try
+            {
+                for (uint source = 0x10; source < 0x30; source++)
+                    Broadcast(source);
+                lock (workers)
+                    Assert.Single(workers.Distinct());
+            }
+            finally
+            {
+                engine.DeActivate();
+            }
+        }
+
+        [Fact]
         public void InterpretsPgnAndNamesSpn()
         {
             J1939Interpretation interpretation = J1939Interpretation.GetInstance();
