@@ -63,8 +63,6 @@ namespace J1939
 					// either keeps this worker on or starts one after it has ended.
 					if (_shouldStop && _multiPacketsSessionList.Count == 0 && _messageQueue.Count == 0)
 					{
-						_multiPacketsSessionList.Clear();
-						_messageQueue.Clear();
 						_canFrameProcessingThread = null;
 						break;
 					}
